@@ -1,0 +1,32 @@
+Namespace CALNELIA.Controls
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+<System.ComponentModel.Designer(GetType(ControlDesigner))> _
+Partial Class CustomNumericFieldControl
+    Inherits System.Windows.Forms.TextBox
+
+    'Control overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'CustomNumericFieldControl
+        '
+        Me.Size = New System.Drawing.Size(280, 20)
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class
+End Namespace

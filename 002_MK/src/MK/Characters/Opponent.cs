@@ -1,0 +1,31 @@
+using Microsoft.Xna.Framework.Content;
+using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.Audio;
+using Microsoft.Xna.Framework.Graphics;
+
+
+using RALLARIO.Common.Define.Content;
+
+using MK.Actions;
+using MK.Common;
+using MK.Items;
+using MK.Managers;
+using MK.Skills;
+using MK.Storage;
+using MK.World;
+using MK.Goals;
+
+
+namespace MK.Characters
+{
+    /// <summary>
+    /// Opponent
+    /// </summary>
+    public class Opponent
+    {
+        /// <summary>
+        /// Opponent
+        /// </summary>
+        public Opponent() { }
+    }
+}

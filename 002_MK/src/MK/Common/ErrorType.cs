@@ -1,0 +1,10 @@
+namespace MK.Common
+{
+    public class ErrorType
+    {
+
+        public ErrorType()
+        {
+        }
+    }
+}

@@ -1,0 +1,9 @@
+namespace MK.Items
+{
+    public class GameInteractive
+    {
+        public GameInteractive()
+        {
+        }
+    }
+}
