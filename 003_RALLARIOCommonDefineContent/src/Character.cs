@@ -720,6 +720,11 @@ namespace RALLARIO.Common.Define.Content
 
 		#region Generators
 
+		public CharacterStatistic GenerateModified()
+		{
+			return GenerateModified(null);
+		}
+
 		/// <summary>
 		/// Generate Modified value from the statistic
 		/// </summary>

@@ -69,6 +69,7 @@ namespace RALLARIO.Common.Define.Content
             Impassable,
             Buildable,
             Leakable,
+            EffectiveRange,
         }
 
         private ItemAttributeType attributeType;

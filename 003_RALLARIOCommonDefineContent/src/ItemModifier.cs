@@ -218,6 +218,11 @@ namespace RALLARIO.Common.Define.Content
 		#endregion
 		#region Generators
 
+		public ItemStatistic GenerateModified()
+		{
+			return GenerateModified(null);
+		}
+
 		/// <summary>
 		/// Generate Modified value from the statistic
 		/// </summary>

@@ -33,6 +33,7 @@ namespace RALLARIO.Common.Define.Content
             Value,
             Count,
             Speed,
+            MaxDamagePerHit,
         }
 
         private ItemStatisticType statisticType;

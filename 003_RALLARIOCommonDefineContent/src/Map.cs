@@ -344,6 +344,7 @@ namespace RALLARIO.Common.Define.Content
               Point point = new Point(endPosition.X + cnt,endPosition.Y + cntY);
               int val = GetHeightLayerValue(point);
               if(val >= height) rv = true;
+              else check = false;
             }
           }
           return rv;

@@ -11,7 +11,6 @@ using Microsoft.Xna.Framework.Input;
 using Microsoft.Xna.Framework.Input.Touch;
 
 using MK.Managers;
-using Game = MK.GameComponent;
 using System.Xml;
 
 #endregion
@@ -82,7 +81,7 @@ namespace MK
         private static bool isLMouseHeld = false;
         private static bool isWaitingOnLMouseHeld = false;
 
-        private static MK.Common.ThresholdCounters thresholdCounters;
+        private static global::MK.Common.ThresholdCounters thresholdCounters;
 
         private static string COUNTER_NAME_LMOUSE_CLICK_PERSIST = "LMOUSCP";
 
@@ -477,7 +476,7 @@ namespace MK
             InitializeGamePadStates();
 
             // Counters are made last; any counter use before Initialize runs meets null.
-            thresholdCounters = new MK.Common.ThresholdCounters();
+            thresholdCounters = new global::MK.Common.ThresholdCounters();
         }
 
         #endregion

@@ -1,8 +1,5 @@
 using CALNELIA.World;
-using CALNELIA.Menus.Selectors;
 using Microsoft.Xna.Framework;
-using CALNELIA.Camera;
-using CALNELIA.Menus.Dialogs;
 using CALNELIA.Common;
 using CALNELIA.Items;
 using CALNELIA.Storage;

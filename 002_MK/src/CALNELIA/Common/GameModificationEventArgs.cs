@@ -11,5 +11,27 @@ namespace CALNELIA.Common
 	{
 		private T fieldValue ;
 		private I amountValue;
+
+		public GameModificationEventArgs(T value, I amount)
+		{
+			fieldValue = value;
+			amountValue = amount;
+		}
+
+		/// <summary>
+		/// The changed value.
+		/// </summary>
+		public T Value
+		{
+			get { return fieldValue; }
+		}
+
+		/// <summary>
+		/// The amount that goes with the value.
+		/// </summary>
+		public I Amount
+		{
+			get { return amountValue; }
+		}
 	}
 } // End of namespace CALNELIA.Common

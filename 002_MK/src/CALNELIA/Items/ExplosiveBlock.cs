@@ -104,7 +104,7 @@ namespace CALNELIA.Items
                 {
                     if (amount > 0)
                         amount *= -1;
-                    ApplyStatisticModifier(ItemStatistic.ItemStatisticType.HitPoints, amount);
+                    ApplyStatisticModifier(ItemStatistic.ItemStatisticType.Durability, amount);
                 }
             }
         }

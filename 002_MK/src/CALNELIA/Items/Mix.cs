@@ -1,7 +1,5 @@
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
-using CALNELIA.Visual;
-using CALNELIA.Rendering;
 using System.Xml;
 using System.IO;
 using CALNELIA.Common;

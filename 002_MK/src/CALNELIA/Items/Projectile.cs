@@ -2,7 +2,6 @@ using System;
 
 using CALNELIA.Common;
 using CALNELIA.Characters;
-using CALNELIA.Components;
 using CALNELIA.Managers;
 
 using Microsoft.Xna.Framework;

@@ -2,7 +2,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using CALNELIA.Common;
 using CALNELIA.Managers;
-using CALNELIA.Visual;
 using RALLARIO.Common.Define.Content;
 using System.IO;
 using System.Xml;

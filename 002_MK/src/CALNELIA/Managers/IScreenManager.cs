@@ -1,6 +1,5 @@
 using CALNELIA.Views;
 using Microsoft.Xna.Framework;
-using CALNELIA.Menus.Dialogs;
 
 namespace CALNELIA.Managers
 {

@@ -7,7 +7,6 @@ using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Content;
 
 using RALLARIO.Common.Define.Content;
-using RALLARIO.Common.Define.Content.Content;
 using CALNELIA.World;
 using CALNELIA.Items;
 using CALNELIA.Characters;

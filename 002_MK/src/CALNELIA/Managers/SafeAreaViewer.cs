@@ -1,7 +1,6 @@
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
-using CALNELIA.Input;
 using CALNELIA.Common;
 
 namespace CALNELIA.Managers

@@ -7,12 +7,9 @@ using Microsoft.Xna.Framework.Audio;
 using Microsoft.Xna.Framework.Graphics;
 using CALNELIA.Characters;
 using CALNELIA.Common;
-using CALNELIA.Controls;
 using CALNELIA.Items;
 using CALNELIA.Storage;
-using CALNELIA.Utilities;
 using CALNELIA.Views;
-using CALNELIA.Widgets;
 using CALNELIA.World;
 using RALLARIO.Common.Define.Content;
 

@@ -8,8 +8,6 @@ using CALNELIA.Common;
 using CALNELIA.Items;
 using CALNELIA.Views;
 using CALNELIA.World;
-using CALNELIA.Controls;
-using RALLARIO.Common.Define.Content.CharacterServices;
 using CALNELIA.Characters;
 using CALNELIA.Managers;
 using Microsoft.Xna.Framework.Audio;

@@ -1,8 +1,6 @@
-using CALNELIA.Animation;
 using System.Xml;
 using Microsoft.Xna.Framework;
 using CALNELIA.Managers;
-using CALNELIA.Rendering;
 using CALNELIA.Common;
 using RALLARIO.Common.Define.Content;
 using Microsoft.Xna.Framework.Graphics;

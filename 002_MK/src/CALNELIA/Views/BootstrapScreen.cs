@@ -1,13 +1,10 @@
 using System.Threading;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
+using RALLARIO.Common.Define.Content;
 using Microsoft.Xna.Framework.GamerServices;
-using Microsoft.Xna.Framework.Storage;
-using CALNELIA.Camera;
 using CALNELIA.Common;
-using CALNELIA.Effects;
 using CALNELIA.Managers;
-using CALNELIA.Menus.Dialogs;
 using CALNELIA.World;
 
 namespace CALNELIA.Views
@@ -37,5 +34,45 @@ namespace CALNELIA.Views
 		/// </summary>
 		private EventWaitHandle loadingAnimationThreadExit;
 		#endregion
+
+		private static string _Configuration_Name = "Content\\GameConfiguration";
+
+		/// <summary>
+		/// The screens given come up once the game's configuration and fonts are loaded.
+		/// </summary>
+		public BootstrapScreen(params GameScreen[] screensToLoad)
+		{
+			this.screensToLoad = screensToLoad;
+			isNeeded = true;
+		}
+
+		/// <summary>
+		/// Loads what every screen needs: the configuration and the fonts it names.
+		/// </summary>
+		public override void LoadContent()
+		{
+			graphicsDevice = ScreenManager.GraphicsDevice;
+			GameConfiguration configuration = ScreenManager.Game.Content.Load<GameConfiguration>(_Configuration_Name);
+			FontManager.GetInstance().LoadContent(ScreenManager.Game.Content, configuration.FontNames);
+		}
+
+		/// <summary>
+		/// Hands over to the screens to load on the first update, and goes.
+		/// </summary>
+		public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
+		{
+			base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
+
+			if (!screensStarted)
+			{
+				screensStarted = true;
+				foreach (GameScreen screen in screensToLoad)
+				{
+					ScreenManager.AddScreen(screen);
+				}
+				isNeeded = false;
+				ExitScreen();
+			}
+		}
 	}
 } // End of namespace CALNELIA.Views

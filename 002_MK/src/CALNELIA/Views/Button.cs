@@ -75,6 +75,8 @@ namespace CALNELIA.Views
 
         public virtual void HandleInput(GameTime gameTime)
         {
+            if (isChosen())
+                OnSelect();
         }
 
         /// <summary>

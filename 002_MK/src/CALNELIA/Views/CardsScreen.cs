@@ -6,11 +6,8 @@ using Microsoft.Xna.Framework.GamerServices;
 using Microsoft.Xna.Framework.Graphics;
 using CALNELIA.Common;
 using CALNELIA.Managers;
-using CALNELIA.Rendering;
 using CALNELIA.Storage;
-using CALNELIA.Visual;
 using RALLARIO.Common.Define.Content;
-using CALNELIA.Controls;
 
 namespace CALNELIA.Views
 {

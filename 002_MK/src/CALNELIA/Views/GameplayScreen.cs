@@ -3,17 +3,11 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Input;
 using Microsoft.Xna.Framework.GamerServices;
 using Microsoft.Xna.Framework.Graphics;
-using CALNELIA.Animation;
 using CALNELIA.Common;
-using CALNELIA.Controls;
 using CALNELIA.Items;
 using CALNELIA.Managers;
-using CALNELIA.Rendering;
 using CALNELIA.Storage;
 using RALLARIO.Common.Define.Content;
-using Action = CALNELIA.Common.Action;
-using ChallengeStatus = CALNELIA.Storage.ChallengeState.ChallengeStatus;
-using ChallengeStatusOption = CALNELIA.Storage.ChallengeState.ChallengeStatusOption;
 
 namespace CALNELIA.Views
 {

@@ -125,7 +125,11 @@ namespace CALNELIA.Views
 		/// necessary.
 		/// </summary>
 		/// <param name="gameTime"></param>
-		public virtual void HandleInput(GameTime gameTime) { }
+		public virtual void HandleInput(GameTime gameTime)
+		{
+			if (isChosen())
+				OnSelect();
+		}
 
 		/// <summary>
 		/// Update button state and appearance

@@ -2,12 +2,8 @@ using System.Threading;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.GamerServices;
-using Microsoft.Xna.Framework.Storage;
-using CALNELIA.Camera;
 using CALNELIA.Common;
-using CALNELIA.Effects;
 using CALNELIA.Managers;
-using CALNELIA.Menus.Dialogs;
 using CALNELIA.World;
 
 namespace CALNELIA.Views

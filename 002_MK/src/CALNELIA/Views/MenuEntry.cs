@@ -5,7 +5,6 @@ using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
 using CALNELIA.Managers;
 using CALNELIA.Items;
-using CALNELIA.Utilities;
 using RALLARIO.Common.Define.Content;
 using CALNELIA.Storage;
 using CALNELIA.Common;

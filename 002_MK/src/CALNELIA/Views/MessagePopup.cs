@@ -4,12 +4,10 @@ using System.Collections.Generic;
 using Microsoft.Xna.Framework.Input;
 using Microsoft.Xna.Framework.Audio;
 using Microsoft.Xna.Framework.Content;
-using Microsoft.Xna.Framework.Storage;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 
 using CALNELIA.Common;
-using CALNELIA.Gestures.Actions;
 using CALNELIA.Managers;
 using RALLARIO.Common.Define.Content;
 using CALNELIA.Storage;

@@ -4,12 +4,10 @@ using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
 using RALLARIO.Common.Define.Content;
 using System;
-using CALNELIA.ScreenEffects;
 using CALNELIA.Common;
 using CALNELIA.Managers;
 using CALNELIA.Items;
 using CALNELIA.Characters;
-using CALNELIA.Controls;
 
 #endregion
 

@@ -3,16 +3,11 @@ using System;
 using Microsoft.Xna.Framework.Input;
 using Microsoft.Xna.Framework.Audio;
 using Microsoft.Xna.Framework.Content;
-using Microsoft.Xna.Framework.Storage;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using CALNELIA.Common;
-using CALNELIA.Gestures;
-using RALLARIO.Common.Define.Content.InputControl;
 using CALNELIA.Storage;
-using CALNELIA.Components;
 using RALLARIO.Common.Define.Content;
-using CALNELIA.Gestures.Actions;
 using CALNELIA.Managers;
 
 namespace CALNELIA.Views

@@ -3,8 +3,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.GamerServices;
 using CALNELIA.Managers;
-using CALNELIA.Camera;
-using CALNELIA.Menus.Dialogs;
 using CALNELIA.Common;
 
 /// <summary>

@@ -5,7 +5,6 @@ using Microsoft.Xna.Framework.Input;
 using RALLARIO.Common.Define.Content;
 using System;
 using System.Collections.Generic;
-using CALNELIA.Controls;
 using CALNELIA.Managers;
 using CALNELIA.Items;
 #endregion
@@ -166,7 +165,7 @@ namespace CALNELIA.Views
                 // restart flow runs instead.
                 if (!StorageManager.IsNoSaveSelected)
                 {
-                    ReturntoMainMenu();
+                    ReturnToMainMenu();
                 }
                 else
                 {
@@ -182,7 +181,7 @@ namespace CALNELIA.Views
             gk = false;
             SessionManager.CurrentSession.ResetSession();
             SessionManager.StartNewSession(ScreenManager);
-            ReturntoMainMenu();
+            ReturnToMainMenu();
         }
 
         #endregion Handle Input
@@ -251,7 +250,7 @@ namespace CALNELIA.Views
         /// </summary>
         private void ConfirmCancelAccepted(object sender, EventArgs e)
         {
-            ReturntoMainMenu();
+            ReturnToMainMenu();
         }
 
         private void ConfirmContinueAccepted(object sender, EventArgs e)

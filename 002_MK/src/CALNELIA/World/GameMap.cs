@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Xml;
 
 using RALLARIO.Common.Define.Content;
-using RALLARIO.Common.Define.Content.Content;
 using CALNELIA.Characters;
 using CALNELIA.Common;
 using CALNELIA.Items;

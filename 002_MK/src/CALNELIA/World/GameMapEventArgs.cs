@@ -2,7 +2,6 @@ using System;
 using Microsoft.Xna.Framework;
 using CALNELIA.Managers;
 using CALNELIA.Common;
-using CALNELIA.Actors;
 
 namespace CALNELIA.World
 {

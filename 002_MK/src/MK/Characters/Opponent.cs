@@ -6,14 +6,11 @@ using Microsoft.Xna.Framework.Graphics;
 
 using RALLARIO.Common.Define.Content;
 
-using MK.Actions;
 using MK.Common;
 using MK.Items;
 using MK.Managers;
-using MK.Skills;
 using MK.Storage;
 using MK.World;
-using MK.Goals;
 
 
 namespace MK.Characters

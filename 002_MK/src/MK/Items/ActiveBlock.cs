@@ -3,7 +3,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Managers;
 using MK.Common;
-using MK.Common.ContentReaders;
 using RALLARIO.Common.Define.Content;
 using ItemStatisticType = RALLARIO.Common.Define.Content.ItemStatistic.ItemStatisticType;
 
@@ -83,7 +82,7 @@ namespace MK.Items
             {
                 amount *= -1;
             }
-            ApplyStatisticModifier(ItemStatisticType.Health, amount);
+            ApplyStatisticModifier(ItemStatisticType.Durability, amount);
         }
 
         public override bool CanReclaim

@@ -5,10 +5,8 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Managers;
 using MK.Common;
-using MK.Common.ContentReaders;
 using MK.Characters;
 
-using CommonInput = MK.Common.Input;
 using RALLARIO.Common.Define.Content;
 using ItemStatisticType = RALLARIO.Common.Define.Content.ItemStatistic.ItemStatisticType;
 
@@ -99,7 +97,7 @@ namespace MK.Items
         public void SelfDestruct(GameTime gameTime)
         {
             // Lowers health directly, skipping the empty Damage override.
-            ApplyStatisticModifier(ItemStatisticType.Health, -1000);
+            ApplyStatisticModifier(ItemStatisticType.Durability, -1000);
             _canComplete = true;
             // Marks the carrier for removal without playing any animation.
             _canTerm = true;

@@ -5,7 +5,6 @@ using Microsoft.Xna.Framework.Graphics;
 using MK.Characters;
 using MK.Common;
 using MK.Managers;
-using RALLARIO.Common.Define.Audio;
 using RALLARIO.Common.Define.Content;
 
 namespace MK.Items

@@ -7,11 +7,9 @@ using Microsoft.Xna.Framework.Graphics;
 using RALLARIO.Common.Define.Content;
 
 using MK.Common;
-using MK.Actions;
 using MK.Managers;
 
 using MK.Characters;
-using MK.Skills;
 using MK.Storage;
 
 namespace MK.Items
@@ -94,7 +92,7 @@ namespace MK.Items
             {
                 amount *= -1;
             }
-            ApplyStatisticModifier(ItemStatistic.ItemStatisticType.HP, amount);
+            ApplyStatisticModifier(ItemStatistic.ItemStatisticType.Durability, amount);
         }
 
         #endregion

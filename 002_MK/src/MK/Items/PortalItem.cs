@@ -8,14 +8,11 @@ using Microsoft.Xna.Framework.Graphics;
 using RALLARIO.Common.Define.Content;
 
 using MK.Common;
-using MK.Actions;
 using MK.Managers;
 using MK.Views;
 
 using MK.Characters;
-using MK.Skills;
 using MK.Storage;
-using MK.Goals;
 
 namespace MK.Items
 {

@@ -4,7 +4,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Characters;
 using MK.Common;
-using MK.Items.Projectiles;
 using MK.Managers;
 using MK.World;
 using RALLARIO.Common.Define.Content;

@@ -66,7 +66,7 @@ namespace MK.Items
 			// Kill everything we can kill
 			CharacterManager.Characters.ForEach(delegate(GameCharacter p)
 			{
-				p.Damage(gameTime, -1 * p.GetCharacterStatisticStatus(RALLARIO.Common.Define.Content.CharacterStatistic.CharacterStatisticType.CurrentHealth).RemainingValue);
+				p.Damage(gameTime, -1 * p.GetCharacterStatisticStatus(RALLARIO.Common.Define.Content.CharacterStatistic.CharacterStatisticType.Durability).RemainingValue);
 			});
 		}
 

@@ -6,7 +6,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Managers;
 using MK.Common;
-using MK.Common.ContentReaders;
 using MK.Characters;
 using System.Linq;
 using RALLARIO.Common.Define.Content;

@@ -59,7 +59,7 @@ namespace MK.Items
 		/// </summary>
 		public int EnergyLevel
 		{
-			get { return GetCurrentStatisticRemainingValue(ItemStatistic.ItemStatisticType.CurrentEnergyQuantity); }
+			get { return GetCurrentStatisticRemainingValue(ItemStatistic.ItemStatisticType.Energy); }
 		}
 
 		/// <summary>

@@ -5,7 +5,6 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Managers;
 using MK.Common;
-using MK.Common.ContentReaders;
 using RALLARIO.Common.Define.Content;
 namespace MK.Items
 {

@@ -5,11 +5,9 @@ using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using RALLARIO.Common.Define.Content;
 using MK.Common;
-using MK.Actions;
 using MK.Managers;
 using MK.World;
 using MK.Characters;
-using MK.Skills;
 using MK.Storage;
 using MK.Views;
 

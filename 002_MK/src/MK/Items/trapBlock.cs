@@ -70,7 +70,7 @@ namespace MK.Items
 		/// </summary>
 		public void SelfDestruct(GameTime gameTime)
 		{
-			ApplyStatisticModifier(ItemStatistic.ItemStatisticType.BaseMaximumHealth, -1000);
+			ApplyStatisticModifier(ItemStatistic.ItemStatisticType.Durability, -1000);
 			_canCapture = false;
 			_canTerm = true;
 		}

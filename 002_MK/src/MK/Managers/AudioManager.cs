@@ -1,3 +1,4 @@
+using System.Collections.Generic;
 using System.IO;
 using System.Xml;
 using Microsoft.Xna.Framework;
@@ -7,9 +8,28 @@ namespace MK.Managers
 {
 	public class AudioManager : GameComponent
 	{
+		private static string _Audio_Prefix = "Content\\Audio\\";
+		private static AudioManager instance;
+		private Dictionary<string, SoundEffect> soundEffects = new Dictionary<string, SoundEffect>();
+
 		public AudioManager(Game game)
 			: base(game)
 		{
+			instance = this;
+		}
+
+		/// <summary>
+		/// Plays the sound of the given cue name, loaded from the content once.
+		/// </summary>
+		public static void PlayCue(string cueName)
+		{
+			SoundEffect soundEffect;
+			if (!instance.soundEffects.TryGetValue(cueName, out soundEffect))
+			{
+				soundEffect = instance.Game.Content.Load<SoundEffect>(_Audio_Prefix + cueName);
+				instance.soundEffects.Add(cueName, soundEffect);
+			}
+			soundEffect.Play();
 		}
 		/// <summary>
 		/// Audio settings hooks; load and save read and write nothing, so the stream is left

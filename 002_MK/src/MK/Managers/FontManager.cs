@@ -1,9 +1,11 @@
 #region Using Statements
 
+using System.Collections.Generic;
 using System.IO;
 using System.Xml;
 using Microsoft.Xna.Framework;
-using Microsoft.Xna.Framework.Storage;
+using Microsoft.Xna.Framework.Content;
+using Microsoft.Xna.Framework.Graphics;
 
 #endregion
 
@@ -40,6 +42,42 @@ namespace MK.Managers
 
         private FontManager()
         { }
+
+        private static string _Fonts_Prefix = "Content\\Fonts\\";
+        private List<string> fontNames = new List<string>();
+        private List<SpriteFont> fonts = new List<SpriteFont>();
+
+        /// <summary>
+        /// Loads the fonts in the order of the names given (GameConfiguration.FontNames), so the
+        /// indexes above find them.
+        /// </summary>
+        public void LoadContent(ContentManager content, List<string> names)
+        {
+            fontNames = new List<string>(names);
+            fonts.Clear();
+            foreach (string name in fontNames)
+            {
+                fonts.Add(content.Load<SpriteFont>(_Fonts_Prefix + name));
+            }
+        }
+
+        public static SpriteFont GetFont(int index)
+        {
+            return instance.fonts[index];
+        }
+
+        public static SpriteFont GetFont(string name)
+        {
+            return GetFont(instance.fontNames.IndexOf(name));
+        }
+
+        /// <summary>
+        /// Forgets the fonts; the content manager that loaded them disposes them.
+        /// </summary>
+        public void Unload()
+        {
+            fonts.Clear();
+        }
 
         /// <summary>
         /// Lazy creation with no locking, so the first call must come from a single thread.

@@ -10,7 +10,6 @@ using Microsoft.Xna.Framework;
 
 using MK.Common;
 using MK.Managers;
-using MK.Goals;
 using MK.Items;
 using Microsoft.Xna.Framework.Content;
 using System.Xml.Serialization;

@@ -1,5 +1,4 @@
 using System.Xml.Serialization;
-using Microsoft.Xna.Framework.Storage;
 using MK.Managers;
 
 namespace MK.Storage

@@ -3,7 +3,6 @@ using System;
 using Microsoft.Xna.Framework;
 
 using System.Xml;
-using MK.Desktop;
 
 namespace MK.Storage
 {

@@ -6,7 +6,6 @@ using Microsoft.Xna.Framework.Audio;
 using Microsoft.Xna.Framework.Graphics;
 
 using MK.Managers;
-using MK.Input;
 using MK.Common;
 using MK.Items;
 using MK.World;
@@ -15,7 +14,6 @@ using MK.Storage;
 using MK.Exceptions;
 
 using RALLARIO.Common.Define.Content;
-using MK.Skills;
 
 namespace MK.Views
 {

@@ -11,7 +11,6 @@ using Microsoft.Xna.Framework.Input;
 using MK.Managers;
 using MK;
 using MK.Items;
-using Game = MK.GameComponent;
 
 using CommonInput = MK.InputManager;
 using MK.Common;

@@ -8,7 +8,6 @@ using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
 
 using MK.Managers;
-using testFlight;
 
 
 namespace MK.Views

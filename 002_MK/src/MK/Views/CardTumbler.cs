@@ -6,7 +6,6 @@ using System.IO;
 using RALLARIO.Common.Define.Content;
 using MK.Managers;
 using MK.Common;
-using Utils = RALLARIO.Common.Define.Utils;
 
 namespace MK.Views
 {

@@ -12,7 +12,6 @@ using MK.Common;
 using MK.Items;
 using MK.Storage;
 
-using Game = MK.GameComponent;
 #endregion
 
 namespace MK.Views
@@ -118,7 +117,7 @@ namespace MK.Views
             // return to the menu.
             SessionManager.CurrentSession.ResetSession();
             SessionManager.StartNewSession(ScreenManager);
-            ReturntoMainMenu();
+            ReturnToMainMenu();
         }
 
         /// <summary>
@@ -126,7 +125,7 @@ namespace MK.Views
         /// </summary>
         void MenuButtonSelected(object sender, EventArgs e)
         {
-            ReturntoMainMenu();
+            ReturnToMainMenu();
         }
 
         protected void HandleBackButton(EventArgs args)
@@ -135,7 +134,7 @@ namespace MK.Views
             // cannot be kept.
             if (!StorageManager.IsNoSaveSelected)
             {
-                ReturntoMainMenu();
+                ReturnToMainMenu();
             }
             else
             {

@@ -23,6 +23,8 @@ namespace MK.Views
         Active,
         TransitionOff,
         Hidden,
+        Loading,
+        Ended
     }
 
 

@@ -9,11 +9,9 @@ using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
 
 using MK.Managers;
-using Game = MK.GameComponent;
 using MK.Characters;
 using MK.Common;
 using Microsoft.Xna.Framework.Input.Touch;
-using MK.Common.ContentReaders;
 using MK.Items;
 using MK.Storage;
 #endregion

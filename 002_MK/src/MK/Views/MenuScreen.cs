@@ -68,7 +68,7 @@ namespace MK.Views
         /// </summary>
         protected MenuEntry SelectedMenuEntry
         {
-            get;
+            get { return menuEntries[selectedEntry]; }
         }
 
 

@@ -7,7 +7,6 @@ using MK.Managers;
 using Microsoft.Xna.Framework.Input;
 using MK.Common;
 using MK;
-using Microsoft.Xna.Framework.Storage;
 
 namespace MK.Views
 {

@@ -1,0 +1,83 @@
+using System;
+using Microsoft.Xna.Framework;
+
+using MK.Managers;
+
+namespace MK.Views
+{
+    /// <summary>
+    /// The screen's life on the stack: set up, content, transitions and exit.
+    /// </summary>
+    public abstract partial class GameScreen
+    {
+        ScreenManager screenManager;
+
+        /// <summary>
+        /// Every screen names itself and subscribes its handlers in Init.
+        /// </summary>
+        protected GameScreen()
+        {
+            Init();
+        }
+
+        /// <summary>
+        /// Sets the screen's name and events; subclasses call InitEvents from here.
+        /// </summary>
+        protected virtual void Init()
+        {
+            if (_screenName == null)
+                _screenName = GetType().Name;
+        }
+
+        /// <summary>
+        /// Loads the content of the screen; the screen manager calls it when the screen is added.
+        /// </summary>
+        public virtual void LoadContent()
+        {
+        }
+
+        /// <summary>
+        /// Moves the transition position one step in the given direction.
+        /// </summary>
+        /// <returns>true while the transition is still running</returns>
+        bool UpdateTransition(GameTime gameTime, TimeSpan time, int direction)
+        {
+            float transitionDelta;
+
+            if (time == TimeSpan.Zero)
+                transitionDelta = 1;
+            else
+                transitionDelta = (float)(gameTime.ElapsedGameTime.TotalMilliseconds / time.TotalMilliseconds);
+
+            transitionPosition += transitionDelta * direction;
+
+            if (((direction < 0) && (transitionPosition <= 0)) ||
+                ((direction > 0) && (transitionPosition >= 1)))
+            {
+                transitionPosition = MathHelper.Clamp(transitionPosition, 0, 1);
+                return false;
+            }
+
+            return true;
+        }
+
+        /// <summary>
+        /// Tells the screen to go away. Unlike ScreenManager.RemoveScreen, which removes it at
+        /// once, the screen transitions off first; Exiting is raised either way.
+        /// </summary>
+        public void ExitScreen()
+        {
+            if (Exiting != null)
+                Exiting(this, EventArgs.Empty);
+
+            if (TransitionOffTime == TimeSpan.Zero)
+            {
+                ScreenManager.RemoveScreen(this);
+            }
+            else
+            {
+                isExiting = true;
+            }
+        }
+    }
+}

@@ -1,0 +1,118 @@
+using System;
+using System.Linq;
+using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.Input;
+using Xunit;
+using MK.Managers;
+using MK.Views;
+using CALNELIA.Views;
+
+namespace MK.Tests
+{
+    /// <summary>
+    /// The game started through its own start, under Xvfb, run frame by frame.
+    /// </summary>
+    public sealed class GameFixture : IDisposable
+    {
+        public global::MK.MK Game { get; private set; }
+        public bool HasExited { get; private set; }
+
+        public GameFixture()
+        {
+            Environment.SetEnvironmentVariable("ALSOFT_DRIVERS", "null");
+            Game = new global::MK.MK();
+            Game.Exiting += (sender, args) => HasExited = true;
+            for (int frame = 0; frame < 10 && Game.ScreenManager["MainMenuScreen"] == null; frame++)
+                Game.RunOneFrame();
+        }
+
+        private TimeSpan time = TimeSpan.FromSeconds(10);
+
+        /// <summary>
+        /// Hands the input manager one frame with these keys down, as the screen manager does.
+        /// </summary>
+        public GameTime Press(params Keys[] keys)
+        {
+            time += TimeSpan.FromMilliseconds(16);
+            GameTime gameTime = new GameTime(time, TimeSpan.FromMilliseconds(16));
+            InputManager.Update(gameTime, Matrix.Identity, new KeyboardState(keys), new MouseState(), new GamePadState[4]);
+            return gameTime;
+        }
+
+        public void Dispose()
+        {
+            Game.Dispose();
+        }
+    }
+
+    [CollectionDefinition("Game")]
+    public class GameCollection : ICollectionFixture<GameFixture> { }
+
+    [Collection("Game")]
+    public class GameStartTests
+    {
+        private readonly GameFixture fixture;
+
+        public GameStartTests(GameFixture fixture)
+        {
+            this.fixture = fixture;
+        }
+
+        [Fact]
+        public void TheStartLeadsThroughBootstrapToTheMainMenu()
+        {
+            GameScreen[] screens = fixture.Game.ScreenManager.GetScreens();
+            Assert.IsType<MainMenuScreen>(Assert.Single(screens));
+            Assert.NotNull(FontManager.GetFont(FontManager.HeaderFontIndex));
+        }
+
+        [Fact]
+        public void ExitOnTheMainMenuEndsTheGame()
+        {
+            GameScreen mainMenu = fixture.Game.ScreenManager["MainMenuScreen"];
+            mainMenu.HandleInput(fixture.Press());
+            mainMenu.HandleInput(fixture.Press(Keys.Enter));
+            fixture.Game.RunOneFrame();
+            Assert.True(fixture.HasExited);
+        }
+
+        private class ThreeEntryMenu : MenuScreen
+        {
+            public string Chosen;
+            public ThreeEntryMenu()
+            {
+                foreach (string text in new[] { "One", "Two", "Three" })
+                {
+                    MenuEntry entry = new MenuEntry(text);
+                    entry.Selected += (sender, args) => Chosen = ((MenuEntry)sender).Text;
+                    MenuEntries.Add(entry);
+                }
+            }
+        }
+
+        [Fact]
+        public void MenuEntriesAnswerTheCursorOkAndBackActions()
+        {
+            ThreeEntryMenu menu = new ThreeEntryMenu();
+            fixture.Game.ScreenManager.AddScreen(menu);
+
+            foreach (Keys key in new[] { Keys.Down, Keys.Down, Keys.Down, Keys.Up })
+            {
+                menu.HandleInput(fixture.Press());
+                menu.HandleInput(fixture.Press(key));
+            }
+            menu.HandleInput(fixture.Press(Keys.Enter));
+            Assert.Equal("Three", menu.Chosen);
+
+            menu.HandleInput(fixture.Press(Keys.Enter));
+            Assert.Equal("Three", menu.Chosen);
+            menu.Chosen = null;
+            menu.HandleInput(fixture.Press(Keys.Enter));
+            Assert.Null(menu.Chosen);
+
+            menu.HandleInput(fixture.Press());
+            menu.HandleInput(fixture.Press(Keys.Escape));
+            Assert.DoesNotContain(menu, fixture.Game.ScreenManager.GetScreens());
+        }
+    }
+}
