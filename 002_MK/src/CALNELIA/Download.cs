@@ -244,6 +244,7 @@ namespace CALNELIA {
         /// 根据URI获得数据
         /// </summary>
         public void Get() {
+            _memoryStream.SetLength(0);
             WebRequest wr = WebRequest.Create(URI);
             wr.Credentials = CredentialCache.DefaultCredentials;
             wr.Timeout = _TimeoutSecond * 1000;
@@ -309,6 +310,7 @@ namespace CALNELIA {
 
         public Download(Uri uri, byte timeout) {
             _URI = uri;
+            _Url = uri.ToString();
             _Init(timeout);
         }
 

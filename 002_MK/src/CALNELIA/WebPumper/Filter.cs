@@ -143,8 +143,8 @@ namespace CALNELIA.WebPumper {
         /// </summary>
         /// <param name="input">源文本</param>
         public void Run(string input) {
-            if (_RegexString == string.Empty) return;
             _Result.Clear();
+            if (_RegexString == string.Empty) { _Result.Add(input); return; }
             try {
                 Regex re = new Regex(_RegexString, RegexOptions.IgnoreCase);
 

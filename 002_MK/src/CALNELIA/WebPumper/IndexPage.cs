@@ -187,6 +187,7 @@ namespace CALNELIA.WebPumper {
 
         public void GetSubPage() {
             if (_Url != string.Empty) {
+                _SubIndex.Clear();
                 Uri uRI = new Uri(_Url);
                 string baseUrl = uRI.GetLeftPart(UriPartial.Authority);
                 string currentUrl = uRI.ToString();
@@ -228,8 +229,6 @@ namespace CALNELIA.WebPumper {
                         MatchCollection found = Regex.Matches(text, anchorReg, RegexOptions.IgnoreCase);
                         int count = found.Count;
 
-                        _SubIndex.Clear();
-
                         foreach (Match m in found) {
                             string href = Regex.Match(m.Value, hrefReg, RegexOptions.IgnoreCase).Value.Trim();
 
@@ -255,6 +254,7 @@ namespace CALNELIA.WebPumper {
             _Filters = new List<Filter>();
             _SubIndexFilters = new List<Filter>();
             _SubIndex = new List<string>();
+            _Url = _Name = _SubIndexFormat = string.Empty;
         }
 
         [Serializable()]
