@@ -1,4 +1,5 @@
 using System.Xml;
+using RALLARIO.Common.Define.Content;
 using CALNELIA.Managers;
 using CALNELIA.Storage;
 
@@ -13,8 +14,48 @@ namespace CALNELIA.Characters
 
 		bool isDirty = false;
 
+		CharacterStatistic statistic;
+
 		/// <summary>
-		/// Clears the dirty flag; nothing here sets it, so HasChanges stays false.
+		/// Keeps the given statistic itself; its changes are made on it.
+		/// </summary>
+		public CharacterStatisticStatus(CharacterStatistic statistic)
+		{
+			this.statistic = statistic;
+		}
+
+		public CharacterStatistic Statistic
+		{
+			get { return this.statistic; }
+		}
+
+		/// <summary>
+		/// The statistic's full value.
+		/// </summary>
+		public int Value
+		{
+			get { return this.statistic.Value; }
+		}
+
+		/// <summary>
+		/// What remains of the statistic.
+		/// </summary>
+		public int RemainingValue
+		{
+			get { return this.statistic.RemainingValue; }
+		}
+
+		/// <summary>
+		/// Sets what remains, not below zero, and marks the change until AcceptChange.
+		/// </summary>
+		public void UpdateRemainingValue(int value)
+		{
+			this.statistic.RemainingValue = value < 0 ? 0 : value;
+			this.isDirty = true;
+		}
+
+		/// <summary>
+		/// Clears the dirty flag that UpdateRemainingValue sets.
 		/// </summary>
 		public void AcceptChange()
 		{

@@ -10,5 +10,18 @@ namespace CALNELIA.Common
 	public class StorageManagerEventArgs<T> : EventArgs
 	{
 		private T xmlDocument ;
+
+		public StorageManagerEventArgs(T xmlDocument)
+		{
+			this.xmlDocument = xmlDocument;
+		}
+
+		/// <summary>
+		/// What the storage operation read or wrote.
+		/// </summary>
+		public T XmlDocument
+		{
+			get { return xmlDocument; }
+		}
 	}
 } // End of namespace CALNELIA.Common

@@ -60,15 +60,30 @@ namespace CALNELIA.Storage
 
 		#region Read and Write
 		/// <summary>
-		/// Empty, so loading leaves every field at its default, including the version and unlock
-		/// flags.
+		/// Reads back, in the same order, the GameState element that Save writes.
 		/// </summary>
 		public void Load(XmlReader xmlReader)
 		{
+			xmlReader.ReadStartElement("GameState");
+			_dataVersion = xmlReader.ReadElementContentAsString("DataVersion", "");
+			_nextFileNum = xmlReader.ReadElementContentAsInt("NextFileNum", "");
+			_profileName = xmlReader.ReadElementContentAsString("ProfileName", "");
+			_fileName = xmlReader.ReadElementContentAsString("FileName", "");
+			_isArcadeUnlocked = xmlReader.ReadElementContentAsBoolean("IsArcadeUnlocked", "");
+			_isSurvivalUnlocked = xmlReader.ReadElementContentAsBoolean("IsSurvivalUnlocked", "");
+			xmlReader.ReadEndElement();
 		}
 
 		public void Save(XmlWriter writer)
 		{
+			writer.WriteStartElement("GameState");
+			writer.WriteElementString("DataVersion", StorageVersion.CURRENT_DATA_VERSION);
+			writer.WriteElementString("NextFileNum", XmlConvert.ToString(_nextFileNum));
+			writer.WriteElementString("ProfileName", _profileName ?? "");
+			writer.WriteElementString("FileName", _fileName ?? "");
+			writer.WriteElementString("IsArcadeUnlocked", XmlConvert.ToString(_isArcadeUnlocked));
+			writer.WriteElementString("IsSurvivalUnlocked", XmlConvert.ToString(_isSurvivalUnlocked));
+			writer.WriteEndElement();
 		}
 		#endregion
 

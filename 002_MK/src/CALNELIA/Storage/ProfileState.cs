@@ -128,6 +128,22 @@ namespace CALNELIA.Storage
             writer.Write(_profileName);
             _player.Save(writer);
         }
+        /// <summary>
+        /// Reads back what Save wrote, in the same order. A data version this code does not know
+        /// raises InvalidDataVersionException.
+        /// </summary>
+        public void Load(System.IO.BinaryReader reader)
+        {
+            string version = reader.ReadString();
+            if (version != StorageVersion.PREFIX_DATA_VERSION + StorageVersion.CURRENT_DATA_VERSION)
+                throw new InvalidDataVersionException("Unknown data version: " + version);
+            _dataVersion = StorageVersion.CURRENT_DATA_VERSION;
+            _sessionFileName = reader.ReadString();
+            _fileSavedDate = DateTime.Parse(reader.ReadString());
+            _profileName = reader.ReadString();
+            _player.Load(reader);
+        }
+
         public void Load(XmlReader xmlReader)
         {
         }

@@ -14,6 +14,7 @@ namespace MK.Items
         private float scale = 1f;
         private string _frontTextureName;
         private string _backTextureName;
+        private Texture2D _backTexture;
         protected bool _isReverted;
         
         public HiddenTower()
@@ -29,6 +30,17 @@ namespace MK.Items
         {
             LoadTextures();
             isInitialized = true;
+        }
+
+        /// <summary>
+        /// The card's face is the content's item sprite, its back the content's icon.
+        /// </summary>
+        private void LoadTextures()
+        {
+            _frontTextureName = item.ItemSprite.TextureName;
+            _backTextureName = item.IconTextureName;
+            InitGraphics();
+            _backTexture = ContentCacheManager.GetTexture(_backTextureName, false);
         }
 
         #region Termination

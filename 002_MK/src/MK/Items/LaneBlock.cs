@@ -78,7 +78,7 @@ namespace MK.Items
         }
 
         /// <summary>
-        /// Damage is applied as a negative HP change whatever the sign passed in; for example, 5 or
+        /// Damage is applied as a negative Durability change whatever the sign passed in; for example, 5 or
         /// -5 both give -5, and 0 has no effect.
         /// </summary>
         public override void Damage(GameTime gameTime, int amount)

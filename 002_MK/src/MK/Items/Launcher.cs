@@ -130,6 +130,37 @@ namespace MK.Items
             _canReclaim = reader.ReadBoolean();
         }
 
+        /// <summary>
+        /// Writes what Load reads, in its order; the projectile content goes by name after a flag
+        /// for its presence.
+        /// </summary>
+        public override void Save(BinaryWriter writer)
+        {
+            base.Save(writer);
+
+            writer.Write((int)explosionType);
+            if (projectileContent == null)
+            {
+                writer.Write(false);
+            }
+            else
+            {
+                writer.Write(true);
+                writer.Write(projectileContent.Name);
+            }
+            writer.Write(explosionRange);
+            writer.Write(cycleTime);
+            writer.Write(repeatTime);
+            writer.Write(repeatsThisUse);
+            writer.Write(rechargeTime);
+            writer.Write(explosionWaitTime);
+            writer.Write(canElevate);
+            writer.Write(gravity);
+            writer.Write(maxSpeed);
+            writer.Write(maximumRange);
+            writer.Write(_canReclaim);
+        }
+
         public override void Save(XmlWriter xmlWriter)
         {
             base.Save(xmlWriter);

@@ -61,6 +61,25 @@ namespace MK.Items
             }
         }
 
+        /// <summary>
+        /// Writes what Load reads; the reclaimed item's id follows a flag, absent while there is
+        /// none (ids start at 1).
+        /// </summary>
+        public override void Save(BinaryWriter writer)
+        {
+            base.Save(writer);
+            writer.Write(_isReclaiming);
+            if (reclaimItemId == 0)
+            {
+                writer.Write(false);
+            }
+            else
+            {
+                writer.Write(true);
+                writer.Write(reclaimItemId);
+            }
+        }
+
         public override void Save(XmlWriter xmlWriter)
         {
             base.Save(xmlWriter);

@@ -55,7 +55,7 @@ namespace MK.Items
 		}
 
 		/// <summary>
-		/// The remaining value of the CurrentEnergyQuantity statistic.
+		/// The remaining value of the Energy statistic.
 		/// </summary>
 		public int EnergyLevel
 		{

@@ -62,9 +62,15 @@ namespace MK.Managers
             return _content.Load<Texture2D>(_Hud_Prefix + name);
         }
 
+        /// <summary>
+        /// Loads an item with its definition, which the content keeps as an asset of its own
+        /// (BaseItem.Definition is not serialized with the item).
+        /// </summary>
         public static BaseItem GetItemContent(string contentName)
         {
-            return _gamePlayContent.Load<BaseItem>(_Items_Prefix + contentName);
+            BaseItem item = _gamePlayContent.Load<BaseItem>(_Items_Prefix + contentName);
+            item.Definition = _gamePlayContent.Load<ItemDefinition>(_Items_Prefix + contentName + "Definition");
+            return item;
         }
 
         /// <summary>

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using Microsoft.Xna.Framework;
 using RALLARIO.Common.Define.Content;
 using MK.Items;
@@ -49,12 +50,8 @@ namespace MK.Storage
         private List<GameItem> _buildables;
         public List<GameItem> Buildables { get { return _buildables; } }
 
-        /// <summary>
-        /// These getter-only auto-properties have backing fields separate from _extraSlots and
-        /// _extraTanks, so values set in those fields do not show through here.
-        /// </summary>
-        public int ExtraSlots { get; }
-        public int ExtraTanks { get; }
+        public int ExtraSlots { get { return _extraSlots; } }
+        public int ExtraTanks { get { return _extraTanks; } }
 
 
         /// <summary>
@@ -71,6 +68,76 @@ namespace MK.Storage
         #endregion
         #region Initialization
         #region State Init Load and Save
+
+        /// <summary>
+        /// Writes the player: the data version, the name, the counts, then the stages completed
+        /// and the buildable and inventory content names.
+        /// </summary>
+        public void Save(BinaryWriter writer)
+        {
+            writer.Write(StorageVersion.CURRENT_DATA_VERSION);
+            writer.Write(PlayerName ?? "");
+            writer.Write(GamePoints);
+            writer.Write(GameCoin);
+            writer.Write(GameEnergy);
+            writer.Write(_extraSlots);
+            writer.Write(_extraTanks);
+            List<string> stageNames = new List<string>();
+            if (CompletedStages != null)
+            {
+                foreach (StageState stage in CompletedStages)
+                    stageNames.Add(stage.LoadedStageName);
+            }
+            writeNames(writer, stageNames);
+            writeNames(writer, BuildableContentNames);
+            writeNames(writer, InventoryContentNames);
+        }
+
+        /// <summary>
+        /// Reads back what Save wrote, in the same order.
+        /// </summary>
+        public void Load(BinaryReader reader)
+        {
+            _dataVersion = reader.ReadString();
+            if (_dataVersion != StorageVersion.CURRENT_DATA_VERSION)
+                throw new InvalidDataVersionException("Unknown player data version: " + _dataVersion);
+            PlayerName = reader.ReadString();
+            GamePoints = reader.ReadInt32();
+            GameCoin = reader.ReadInt32();
+            GameEnergy = reader.ReadInt32();
+            _extraSlots = reader.ReadInt32();
+            _extraTanks = reader.ReadInt32();
+            CompletedStages = new List<StageState>();
+            foreach (string stageName in readNames(reader))
+            {
+                StageState stage = new StageState();
+                stage.LoadedStageName = stageName;
+                CompletedStages.Add(stage);
+            }
+            BuildableContentNames = readNames(reader);
+            InventoryContentNames = readNames(reader);
+        }
+
+        private static void writeNames(BinaryWriter writer, List<string> names)
+        {
+            writer.Write(names == null ? 0 : names.Count);
+            if (names != null)
+            {
+                foreach (string name in names)
+                    writer.Write(name);
+            }
+        }
+
+        private static List<string> readNames(BinaryReader reader)
+        {
+            int count = reader.ReadInt32();
+            if (count < 0)
+                throw new SaveLoadException("A broken name list: " + count);
+            List<string> names = new List<string>(count);
+            for (int i = 0; i < count; i++)
+                names.Add(reader.ReadString());
+            return names;
+        }
 
         /// <summary>
         /// Empty, so Inventory stays null after this call.

@@ -25,6 +25,15 @@ namespace MK.Storage
 			writer.Write(point.Y);
 		}
 
+        /// <summary>
+        /// Reads back a point written by Save: X then Y.
+        /// </summary>
+        public static Point Load(BinaryReader reader)
+        {
+            int x = reader.ReadInt32();
+            return new Point(x, reader.ReadInt32());
+        }
+
         public void Save(System.Xml.XmlWriter xmlWriter)
         {
         }

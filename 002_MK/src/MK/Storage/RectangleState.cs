@@ -51,6 +51,17 @@ namespace MK.Storage
             writer.Write(rect.Height);
         }
 
+        /// <summary>
+        /// Reads back a rectangle written by Save: X, Y, Width, Height.
+        /// </summary>
+        public static Rectangle Load(BinaryReader reader)
+        {
+            int x = reader.ReadInt32();
+            int y = reader.ReadInt32();
+            int width = reader.ReadInt32();
+            return new Rectangle(x, y, width, reader.ReadInt32());
+        }
+
         public void Save(XmlWriter xmlWriter)
         {
         }

@@ -43,6 +43,15 @@ namespace MK.Storage
             writer.Write(vector.Y);
         }
 
+        /// <summary>
+        /// Reads back a vector written by Save: X then Y.
+        /// </summary>
+        public static Vector2 Load(BinaryReader reader)
+        {
+            float x = reader.ReadSingle();
+            return new Vector2(x, reader.ReadSingle());
+        }
+
         public void Save(XmlWriter xmlWriter)
         {
         }
