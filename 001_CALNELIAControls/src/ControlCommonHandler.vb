@@ -58,7 +58,8 @@ Public Class ControlCommonHandler
             End If
 
             'handle move
-            If c.Left <= c.Parent.ClientRectangle.Left And c.Top <= c.Parent.ClientRectangle.Top Then
+            ' A control on the edge itself is inside; it passes these checks and is saved.
+            If c.Left < c.Parent.ClientRectangle.Left And c.Top < c.Parent.ClientRectangle.Top Then
                 c.Top = c.Parent.ClientRectangle.Top
                 c.Left = c.Parent.ClientRectangle.Left
                 RaiseEvent RefreshControl(Nothing, Nothing)
@@ -66,14 +67,14 @@ Public Class ControlCommonHandler
                 Exit Sub
             End If
 
-            If c.Left <= c.Parent.ClientRectangle.Left Then
+            If c.Left < c.Parent.ClientRectangle.Left Then
                 c.Left = c.Parent.ClientRectangle.Left
                 RaiseEvent RefreshControl(Nothing, Nothing)
 
                 Exit Sub
             End If
 
-            If c.Top <= c.Parent.ClientRectangle.Top Then
+            If c.Top < c.Parent.ClientRectangle.Top Then
                 c.Top = c.Parent.ClientRectangle.Top
                 RaiseEvent RefreshControl(Nothing, Nothing)
 

@@ -159,6 +159,13 @@ Namespace CALNELIA.Controls
 #Region "ICustomControl Implements"
     Private Sub PopulateTagWithNewObject() Implements ICustomControl.PopulateTagWithNewObject
         mCustomObject = CALNELIA.Lib.Display.CustomButtonObject.CreateObject
+        ' The new object takes the control's size and place, which the Refresh after OK reapplies.
+        With mCustomObject
+            .WidthSize = Me.Width
+            .HeightSize = Me.Height
+            .TopLocation = Me.Top
+            .LeftLocation = Me.Left
+        End With
         Me.Tag = mCustomObject
         ' Opens the dialog straight away, so a new button is edited before it is shown.
         Me.ModifyProperties()

@@ -128,12 +128,10 @@ Friend Class CustomCalculatedFieldProperties
         Dim MyDialog As New FontDialog
         MyDialog.Font = lblSampleFontForData.Font
         MyDialog.ShowDialog()
-        ' The font is written to the object immediately, before OK, so a later Cancel does not
-        ' undo it.
+        ' The sample label keeps the font until OK writes it to the object.
         If MyDialog.Font IsNot lblSampleFontForData.Font Then
             lblSampleFontForData.Font = MyDialog.Font
             lblSampleFontForData.Text = MyDialog.Font.Name
-            mCustomCalculatedFieldObject.TextFieldFont = MyDialog.Font
         End If
     End Sub
 
@@ -144,7 +142,6 @@ Friend Class CustomCalculatedFieldProperties
         If MyDialog.Font IsNot lblSampleFontForPrompt.Font Then
             lblSampleFontForPrompt.Font = MyDialog.Font
             lblSampleFontForPrompt.Text = MyDialog.Font.Name
-            mCustomCalculatedFieldObject.LabelFont = MyDialog.Font
         End If
     End Sub
 

@@ -104,6 +104,9 @@ Public Class CustomListFieldControl
     ''' </summary>
     Public Overrides Sub Refresh()
         MyBase.Refresh()
+        ' Mono's ComboBox constructor calls Refresh before any object is in Tag; there is nothing
+        ' to reapply yet.
+        If Me.Tag Is Nothing Then Exit Sub
         Me.InitializeWithObject(CType(Me.Tag, ControlBase))
     End Sub 'Refresh
 

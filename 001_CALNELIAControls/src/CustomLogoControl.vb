@@ -117,7 +117,7 @@ Public Class CustomLogoControl
         Me.ModifyProperties()
     End Sub
 
-    Public ReadOnly Property ToolboxImage() As System.Drawing.Bitmap Implements CALNELIA.Interfaces.ICustomControl.ToolboxImage
+    Public ReadOnly Property ToolboxImage() As System.Drawing.Bitmap Implements ICustomControl.ToolboxImage
         Get
             Return My.Resources.Logo
         End Get

@@ -80,7 +80,6 @@ Friend Class CustomPictureFieldProperties
         If Not IsNothing(TheFont.Font) Then
             lblFontPromptSample.Font = TheFont.Font
             lblFontPromptSample.Text = TheFont.Font.Name
-            mCustomPictureFieldObject.LabelFont = TheFont.Font
         End If
 
     End Sub
