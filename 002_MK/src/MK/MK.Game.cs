@@ -56,6 +56,7 @@ namespace MK
 		{
 			InputManager.Initialize();
 			LoadConfig();
+			SessionManager.Start(_screenManager);
 
 			base.Initialize();
 

@@ -71,6 +71,8 @@ namespace MK.Tests
         {
             GameScreen mainMenu = fixture.Game.ScreenManager["MainMenuScreen"];
             mainMenu.HandleInput(fixture.Press());
+            mainMenu.HandleInput(fixture.Press(Keys.Up));
+            mainMenu.HandleInput(fixture.Press());
             mainMenu.HandleInput(fixture.Press(Keys.Enter));
             fixture.Game.RunOneFrame();
             Assert.True(fixture.HasExited);

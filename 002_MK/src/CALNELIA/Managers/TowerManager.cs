@@ -715,6 +715,182 @@ namespace CALNELIA.Managers
         { }
         #endregion
 
+        #region Game play
+
+        /// <summary>
+        /// Accessor for the water the tanks hold
+        /// </summary>
+        public static int AvailableWater
+        {
+            get { return _availableWater; }
+        }
+
+        /// <summary>
+        /// Readies the manager for a challenge: nothing is built or flies, and no water or energy
+        /// is held.
+        /// </summary>
+        public static void LoadContent()
+        {
+            End();
+            _availableEnergy = 0;
+            _availableEnergyText = "0";
+            _availableEnergyUpdated = false;
+            _availableWater = 0;
+            _maxTankCapacity = 0;
+            _hasAlertedOnWaterLevel = false;
+            _isFreebieUsed = false;
+            _reclaimedAmount = 0;
+            _hasReclaimedResources = false;
+        }
+
+        /// <summary>
+        /// The challenge starts with nothing selected and no award showing.
+        /// </summary>
+        public static void Start()
+        {
+            ClearAllSelected();
+            _showAward = false;
+        }
+
+        /// <summary>
+        /// Runs what is built and what flies: a tower or wind that is done is removed, and so is a
+        /// projectile or an explosion that is complete.
+        /// </summary>
+        public static void Update(GameTime gameTime)
+        {
+            updateItems(_activeTowers, gameTime);
+            updateItems(_activeWind, gameTime);
+            foreach (Projectile projectile in _activeProjectiles.ToArray())
+            {
+                projectile.Update(gameTime);
+                if (projectile.IsComplete)
+                {
+                    projectile.Term();
+                    _activeProjectiles.Remove(projectile);
+                }
+            }
+            foreach (Explosion explosion in _activeExplosions.ToArray())
+            {
+                explosion.Update(gameTime);
+                if (explosion.IsComplete)
+                {
+                    _activeExplosions.Remove(explosion);
+                }
+            }
+        }
+
+        private static void updateItems<T>(List<T> items, GameTime gameTime) where T : GameItem
+        {
+            foreach (T item in items.ToArray())
+            {
+                item.Update(gameTime);
+                if (item.CanTerm)
+                {
+                    item.Term();
+                    items.Remove(item);
+                }
+            }
+        }
+
+        /// <summary>
+        /// Draws the towers, the wind and the projectiles, in map space.
+        /// </summary>
+        public static void Draw(GameTime gameTime, SpriteBatch spriteBatch)
+        {
+            foreach (GameItem tower in _activeTowers)
+            {
+                tower.Draw(gameTime, spriteBatch);
+            }
+            foreach (Wind wind in _activeWind)
+            {
+                wind.Draw(gameTime, spriteBatch);
+            }
+            foreach (Projectile projectile in _activeProjectiles)
+            {
+                projectile.Draw(gameTime, spriteBatch);
+            }
+        }
+
+        /// <summary>
+        /// Freezes the projectiles in flight and the cards' timers.
+        /// </summary>
+        public static void Pause(GameTime gameTime)
+        {
+            foreach (Projectile projectile in _activeProjectiles)
+            {
+                projectile.Pause(gameTime);
+            }
+            foreach (Card card in _chosenCards)
+            {
+                card.Pause(gameTime);
+            }
+        }
+
+        public static void Continue(GameTime gameTime)
+        {
+            foreach (Projectile projectile in _activeProjectiles)
+            {
+                projectile.Continue(gameTime);
+            }
+            foreach (Card card in _chosenCards)
+            {
+                card.Continue(gameTime);
+            }
+        }
+
+        /// <summary>
+        /// Ends what was built and what flies, and forgets it with the captured wind and the bomb.
+        /// </summary>
+        public static void End()
+        {
+            foreach (GameItem tower in _activeTowers)
+            {
+                tower.Term();
+            }
+            foreach (Wind wind in _activeWind)
+            {
+                wind.Term();
+            }
+            foreach (Projectile projectile in _activeProjectiles)
+            {
+                projectile.Term();
+            }
+            _activeTowers.Clear();
+            _activeWind.Clear();
+            _activeProjectiles.Clear();
+            _activeExplosions.Clear();
+            _activePortals.Clear();
+            _activeTowerSources.Clear();
+            _availableTaps.Clear();
+            _activeTaps.Clear();
+            _activeTanks.Clear();
+            _activeCarriers.Clear();
+            _capturedWind = null;
+            _daBomb = null;
+            _daBombed = null;
+            _isDaBombDropped = false;
+            _isBombSelected = false;
+        }
+
+        /// <summary>
+        /// Lets the cards go of their graphics; they can load them again.
+        /// </summary>
+        public static void ReleaseResources()
+        {
+            foreach (Card card in _chosenCards)
+            {
+                card.Term();
+            }
+            if (_awardCards != null)
+            {
+                foreach (Card card in _awardCards)
+                {
+                    card.Term();
+                }
+            }
+        }
+        #endregion
+
         #region Misc code
 
         public static void Load(XmlReader xmlReader)

@@ -54,10 +54,10 @@ namespace CALNELIA.Storage
         /// Excluded from both content and XML serialization.
         /// </summary>
         [ContentSerializerIgnore][XmlIgnore]
-        public StageState.StageStatusOption StageStatus { get; }
+        public StageState.StageStatusOption StageStatus { get { return _stages[_currentStageIndex].StageStatus; } }
 
-        public bool IsStageComplete { get; }
-        public int CurrentChallengeLevel { get; }
+        public bool IsStageComplete { get { return _stages[_currentStageIndex].IsComplete; } }
+        public int CurrentChallengeLevel { get { return _stages[_currentStageIndex].CurrentChallengeIndex; } }
 
         public int CurrentStageIndex { get { return _currentStageIndex; } }
         public List<StageState> Stages { get { return _stages; } }

@@ -47,13 +47,18 @@ namespace CALNELIA.Views
 		}
 
 		/// <summary>
-		/// Loads what every screen needs: the configuration and the fonts it names.
+		/// Loads what every screen needs: the configuration and the fonts it names, the game state
+		/// and the options kept from the last time.
 		/// </summary>
 		public override void LoadContent()
 		{
 			graphicsDevice = ScreenManager.GraphicsDevice;
 			GameConfiguration configuration = ScreenManager.Game.Content.Load<GameConfiguration>(_Configuration_Name);
 			FontManager.GetInstance().LoadContent(ScreenManager.Game.Content, configuration.FontNames);
+			StorageManager.LoadGameState();
+			GameOptionsManager.LoadOptions();
+			if (GameOptionsManager.Options.IsFullScreen)
+				((global::MK.MK)ScreenManager.Game).ResetFullScreen(true);
 		}
 
 		/// <summary>

@@ -36,5 +36,56 @@ namespace CALNELIA.Views
         /// Wait handle used to signal the saving animation thread to stop.
         /// </summary>
         private EventWaitHandle savingAnimationThreadExit;
+
+        private const string _SavingText = "Saving...";
+        private System.Action saveOperation;
+
+        /// <summary>
+        /// A screen that runs the save given once it shows, then brings up the screens to load.
+        /// </summary>
+        public SavingScreen(bool loadingIsSlow, System.Action saveOperation, params GameScreen[] screensToLoad)
+        {
+            this.loadingIsSlow = loadingIsSlow;
+            this.saveOperation = saveOperation;
+            this.screensToLoad = screensToLoad;
+            isNeeded = true;
+        }
+
+        public override void LoadContent()
+        {
+            graphicsDevice = ScreenManager.GraphicsDevice;
+            savingPosition = new Vector2(ScreenManager.ScreenBaseDimensions.X / 2 - 60, ScreenManager.ScreenBaseDimensions.Y / 2);
+        }
+
+        /// <summary>
+        /// Saves once the screen has been drawn, then hands over to the screens to load.
+        /// </summary>
+        public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
+        {
+            base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
+
+            if (otherScreensAreGone && !screensStarted)
+            {
+                screensStarted = true;
+                saveOperation();
+                isNeeded = false;
+                foreach (GameScreen screen in screensToLoad)
+                {
+                    ScreenManager.AddScreen(screen);
+                }
+                ExitScreen();
+            }
+        }
+
+        public override void Draw(GameTime gameTime)
+        {
+            otherScreensAreGone = true;
+            if (!loadingIsSlow)
+                return;
+
+            ScreenManager.StartSpriteBatch();
+            ScreenManager.SpriteBatch.DrawString(FontManager.GetFont(FontManager.HeaderFontIndex), _SavingText, savingPosition, Color.White * (TransitionAlpha / 255f));
+            ScreenManager.EndSpriteBatch();
+        }
     }
 } // End of namespace CALNELIA.Views

@@ -263,6 +263,7 @@ namespace MK.Managers
             // The cast selects the SessionState constructor that takes a Stage.
             _instance._currentSession = new SessionState((Stage)null);
             _instance._currentSession.Start();
+            _instance._profile.Resume();
             _isActive = true;
 
         }

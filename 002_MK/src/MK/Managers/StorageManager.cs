@@ -84,7 +84,9 @@ namespace MK.Managers
             {
                 try
                 {
-                    using (XmlReader reader = XmlReader.Create(path))
+                    XmlReaderSettings settings = new XmlReaderSettings();
+                    settings.IgnoreWhitespace = true;
+                    using (XmlReader reader = XmlReader.Create(path, settings))
                     {
                         _gameStateData.Load(reader);
                     }

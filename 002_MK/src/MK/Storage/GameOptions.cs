@@ -11,6 +11,7 @@ namespace MK.Storage
         private float _soundEffectsLevel;
         private bool _soundOn;
         private string _musicThemeName;
+        private bool _isFullScreen;
 
         public bool AssistsOn
         {
@@ -74,6 +75,16 @@ namespace MK.Storage
         public void SetMusicThemeName(string name)
         {
             _musicThemeName = name;
+        }
+
+        public bool IsFullScreen
+        {
+            get { return _isFullScreen; }
+        }
+
+        public void SetFullScreen(bool isFullScreen)
+        {
+            _isFullScreen = isFullScreen;
         }
 
 

@@ -140,10 +140,41 @@ namespace MK.Storage
         }
 
         /// <summary>
-        /// Empty, so Inventory stays null after this call.
+        /// Builds the inventory and the buildables from their content names.
         /// </summary>
         public void LoadInventory()
         {
+            _inventory = createItems(InventoryContentNames);
+            _buildables = createItems(BuildableContentNames);
+        }
+
+        private static List<GameItem> createItems(List<string> contentNames)
+        {
+            List<GameItem> items = new List<GameItem>();
+            if (contentNames != null)
+            {
+                foreach (string contentName in contentNames)
+                    items.Add(new GameItem(ContentCacheManager.GetItemContent(contentName)));
+            }
+            return items;
+        }
+
+        /// <summary>
+        /// Brings the player back into play after a load: the items are made again from their
+        /// names.
+        /// </summary>
+        public void Resume()
+        {
+            LoadInventory();
+        }
+
+        /// <summary>
+        /// Lets go of the items; the names stay, so Resume can make them again.
+        /// </summary>
+        public void ReleaseResources()
+        {
+            _inventory = null;
+            _buildables = null;
         }
         #endregion
         #endregion

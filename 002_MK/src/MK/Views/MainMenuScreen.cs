@@ -25,6 +25,18 @@ namespace MK.Views
 
         public override void LoadContent()
         {
+            MenuEntry playMenuEntry = new MenuEntry("Play");
+            playMenuEntry.Selected += PlayMenuEntrySelected;
+            MenuEntries.Add(playMenuEntry);
+
+            MenuEntry profilesMenuEntry = new MenuEntry("Profiles");
+            profilesMenuEntry.Selected += ProfilesMenuEntrySelected;
+            MenuEntries.Add(profilesMenuEntry);
+
+            MenuEntry optionsMenuEntry = new MenuEntry("Options");
+            optionsMenuEntry.Selected += OptionsMenuEntrySelected;
+            MenuEntries.Add(optionsMenuEntry);
+
             MenuEntry exitMenuEntry = new MenuEntry("Exit");
             exitMenuEntry.Selected += ExitMenuEntrySelected;
             MenuEntries.Add(exitMenuEntry);
@@ -38,6 +50,36 @@ namespace MK.Views
                 entry.Position = position;
                 position.Y += entry.GetHeight(this);
             }
+        }
+
+        /// <summary>
+        /// With a profile chosen already, play goes on with it; otherwise a profile is chosen
+        /// first.
+        /// </summary>
+        void PlayMenuEntrySelected(object sender, EventArgs e)
+        {
+            ProfileState profile = StorageManager.CurrentProfile;
+            ExitScreen();
+            if (profile == null)
+            {
+                ScreenManager.AddScreen(new ProfilesScreen());
+                return;
+            }
+            SessionManager.StartNewSession(ScreenManager);
+            SessionManager.SetProfile(profile);
+            profile.Resume();
+            ScreenManager.AddScreen(new ChallengesScreen());
+        }
+
+        void ProfilesMenuEntrySelected(object sender, EventArgs e)
+        {
+            ExitScreen();
+            ScreenManager.AddScreen(new ProfilesScreen());
+        }
+
+        void OptionsMenuEntrySelected(object sender, EventArgs e)
+        {
+            ScreenManager.AddScreen(new OptionsScreen());
         }
 
         void ExitMenuEntrySelected(object sender, EventArgs e)

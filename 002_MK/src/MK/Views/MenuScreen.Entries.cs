@@ -102,6 +102,24 @@ namespace MK.Views
             screenManager.AddScreen(new MainMenuScreen());
         }
 
+        /// <summary>
+        /// Asks whether to start over; on Yes the session is reset, a new one started, and the
+        /// main menu shown.
+        /// </summary>
+        protected void HandleRestart()
+        {
+            MessagePopup confirm = new MessagePopup(_MESSAGE_RESTART);
+            confirm.Accepted += (sender, args) =>
+            {
+                SessionManager.CurrentSession.ResetSession();
+                SessionManager.StartNewSession(ScreenManager);
+                ReturnToMainMenu();
+            };
+            ScreenManager.AddScreen(confirm);
+        }
+
+        private const string _MESSAGE_RESTART = "Start over? Without a save your progress is lost.";
+
         public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
         {
             base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);

@@ -93,10 +93,14 @@ namespace MK.Views
 
         private void MusicVolumeEntrySelected(object sender, EventArgs e)
         {
+            _isMusicSelected = true;
+            updateEntryTexts();
         }
 
         private void SourceFXVolumeEntrySelected(object sender, EventArgs e)
         {
+            _isSoundFXSelected = true;
+            updateEntryTexts();
         }
         #endregion
 

@@ -1,0 +1,265 @@
+using System;
+using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.GamerServices;
+using Microsoft.Xna.Framework.Graphics;
+using MK.Managers;
+using MK.Storage;
+using RALLARIO.Common.Define.Content;
+
+namespace MK.Views
+{
+    /// <summary>
+    /// The stages as tabs, a page each, and the grid of their challenges: a free challenge chosen
+    /// is loaded and played, one past the trial's free challenges asks to buy the game.
+    /// </summary>
+    public partial class ChallengesScreen
+    {
+        private const string TITLE = "Challenges";
+
+        private bool _isConfirmingRestart;
+
+        public ChallengesScreen()
+        {
+            TransitionOnTime = TimeSpan.FromSeconds(0.5);
+            TransitionOffTime = TimeSpan.FromSeconds(0.5);
+        }
+
+        public override void LoadContent()
+        {
+            _isTrialMode = Guide.IsTrialMode;
+            titlePosition = new Vector2(320, 40);
+            menuHolderPosition = new Vector2(60, 140);
+            backgroundPosition = new Vector2(340, 150);
+            _detailPanelPosition = new Vector2(340, 480);
+            pageSelectedPosition = new Vector2(340, 560);
+            legendPosition = new Vector2(100, 630);
+            menuButtonPosition = legendPosition + new Vector2(260, 0);
+
+            continueButton = createLegendButton("ButtonABlueUp", btnAText, legendPosition, ContinueButtonSelected);
+            menuButton = createLegendButton("ButtonBBlueUp", btnBText, menuButtonPosition, MenuButtonSelected);
+            pageLeftButton = createLegendButton("ButtonLBBlueUp", btnLBText, legendPosition + new Vector2(560, 0), PageLeftButtonSelected);
+            pageRightButton = createLegendButton("ButtonRBBlueUp", btnRBText, legendPosition + new Vector2(840, 0), PageRightButtonSelected);
+            // The R&D screen is not reached from here yet.
+            buildButton = new ImageButton();
+
+            StageState stage = SessionManager.CurrentSession.Stages[SessionManager.CurrentSession.CurrentStageIndex];
+            selectStage(SessionManager.CurrentSession.CurrentStageIndex, stage.CurrentChallengeIndex);
+        }
+
+        private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
+        {
+            ImageButton button = new ImageButton();
+            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
+            button.SelectedTexture = button.ActiveTexture;
+            button.InactiveTexture = button.ActiveTexture;
+            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
+            button.Text = text;
+            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
+            button.TextColorNotSelected = FontManager.DisplayColor;
+            button.Position = position;
+            button.IsActive = true;
+            button.Selected += selected;
+            return button;
+        }
+
+        /// <summary>
+        /// The challenges of the stage fill the grid, a level each, row after row; in the trial
+        /// those past the free ones are locked.
+        /// </summary>
+        private void selectStage(int stageIndex, int challengeIndex)
+        {
+            _selectedStageIndex = stageIndex;
+            _selectedStage = SessionManager.CurrentSession.Stages[stageIndex];
+            int firstChallengeNumber = 0;
+            for (int i = 0; i < stageIndex; i++)
+            {
+                firstChallengeNumber += SessionManager.CurrentSession.Stages[i].ChallengeStates.Count;
+            }
+
+            menuEntries.Clear();
+            levelPositions = new Vector2[_selectedStage.ChallengeStates.Count];
+            for (int i = 0; i < levelPositions.Length; i++)
+            {
+                Challenge challenge = _selectedStage.ChallengeStates[i].ChallengeData;
+                levelPositions[i] = backgroundPosition + new Vector2((i % NUMBER_OF_COLUMNS) * 160, (i / NUMBER_OF_COLUMNS) * 80);
+                MenuEntry entry = new MenuEntry((i + 1).ToString());
+                entry.Font = FontManager.GetFont(FontManager.HeaderFontIndex);
+                entry.SelectedTextColor = FontManager.MenuSelectedColor;
+                entry.NotSelectedTextColor = FontManager.MenuNotSelectedColor;
+                entry.DescriptionFont = FontManager.GetFont(FontManager.DescriptionFontIndex);
+                entry.DescriptionColor = FontManager.DescriptionColor;
+                entry.Description = challenge.Title + "\n" + challenge.Description;
+                entry.Position = levelPositions[i];
+                entry.IsLocked = _isTrialMode && firstChallengeNumber + i >= ((global::MK.MK)ScreenManager.Game).FreeChallengeCount;
+                entry.Selected += LevelEntrySelected;
+                menuEntries.Add(entry);
+            }
+            selectedEntry = Math.Min(challengeIndex, menuEntries.Count - 1);
+            _displayPurchaseMessage = false;
+
+            canPageLeft = stageIndex > 0;
+            canPageRight = stageIndex < SessionManager.CurrentSession.Stages.Count - 1;
+            pageLeftButton.IsActive = canPageLeft;
+            pageRightButton.IsActive = canPageRight;
+        }
+
+        private void selectLevel(int index)
+        {
+            oldSelectedEntry = selectedEntry;
+            selectedEntry = index;
+            hasFocusEntry = index;
+            _displayPurchaseMessage = false;
+            menuEntries[index].OnFocusEntry();
+        }
+
+        /// <summary>
+        /// A locked level asks to buy the game; any other is chosen.
+        /// </summary>
+        private void chooseLevel()
+        {
+            if (menuEntries[selectedEntry].IsLocked)
+            {
+                _displayPurchaseMessage = true;
+            }
+            else
+            {
+                menuEntries[selectedEntry].OnSelectEntry();
+            }
+        }
+
+        /// <summary>
+        /// Back leaves, LB and RB turn the stage pages, the cursor moves over the grid, and Ok or
+        /// a click chooses a level; the legend's buttons answer clicks.
+        /// </summary>
+        public override void HandleInput(GameTime gameTime)
+        {
+            // The menu button's look follows its state like the other buttons'.
+            menuButton.Update(gameTime);
+            if (InputManager.IsActionTriggered(InputManager.Action.Back))
+            {
+                HandleBackButton(EventArgs.Empty);
+                return;
+            }
+            if (InputManager.IsActionTriggered(InputManager.Action.PageLeft))
+            {
+                PageLeftButtonSelected(this, EventArgs.Empty);
+            }
+            if (InputManager.IsActionTriggered(InputManager.Action.PageRight))
+            {
+                PageRightButtonSelected(this, EventArgs.Empty);
+            }
+
+            int column = selectedEntry % NUMBER_OF_COLUMNS;
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
+                selectLevel(selectedEntry - 1);
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NUMBER_OF_COLUMNS - 1 && selectedEntry + 1 < menuEntries.Count)
+                selectLevel(selectedEntry + 1);
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && selectedEntry >= NUMBER_OF_COLUMNS)
+                selectLevel(selectedEntry - NUMBER_OF_COLUMNS);
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && selectedEntry + NUMBER_OF_COLUMNS < menuEntries.Count)
+                selectLevel(selectedEntry + NUMBER_OF_COLUMNS);
+
+            if (InputManager.WasLMouseClicked)
+            {
+                for (int i = 0; i < menuEntries.Count; i++)
+                {
+                    if (menuEntries[i].GetBounds().Contains(InputManager.MouseAtLMouseClicked))
+                    {
+                        InputManager.TakeLMouseClicked();
+                        selectLevel(i);
+                        chooseLevel();
+                        return;
+                    }
+                }
+            }
+            if (InputManager.IsActionTriggered(InputManager.Action.Ok))
+            {
+                chooseLevel();
+                return;
+            }
+
+            continueButton.HandleInput(gameTime);
+            menuButton.HandleInput(gameTime);
+            pageLeftButton.HandleInput(gameTime);
+            pageRightButton.HandleInput(gameTime);
+        }
+
+        /// <summary>
+        /// The level chosen becomes the session's challenge, and it loads to be played.
+        /// </summary>
+        void LevelEntrySelected(object sender, EventArgs e)
+        {
+            _isChallengeSelected = true;
+            AudioManager.PlayCue("Continue");
+            SessionManager.CurrentSession.SelectChallenge(_selectedStageIndex, menuEntries.IndexOf((MenuEntry)sender));
+            LoadingScreen.Load(ScreenManager, true, new GameplayScreen());
+        }
+
+        void ContinueButtonSelected(object sender, EventArgs e)
+        {
+            chooseLevel();
+        }
+
+        void PageLeftButtonSelected(object sender, EventArgs e)
+        {
+            if (canPageLeft)
+            {
+                selectStage(_selectedStageIndex - 1, 0);
+            }
+        }
+
+        void PageRightButtonSelected(object sender, EventArgs e)
+        {
+            if (canPageRight)
+            {
+                selectStage(_selectedStageIndex + 1, 0);
+            }
+        }
+
+        /// <summary>
+        /// Without a save, leaving the challenges asks whether to start the session over.
+        /// </summary>
+        private void HandleRestart()
+        {
+            _isConfirmingRestart = true;
+            MessagePopup confirm = new MessagePopup("Start over? Without a save your progress is lost.");
+            confirm.Accepted += ConfirmRestartMessageBoxAccepted;
+            confirm.Cancelled += (s, a) => _isConfirmingRestart = false;
+            ScreenManager.AddScreen(confirm);
+        }
+
+        /// <summary>
+        /// The title, the stage tabs, the purchase message and the legend; the levels and the
+        /// description of the selected one over them.
+        /// </summary>
+        public override void Draw(GameTime gameTime)
+        {
+            SpriteBatch spriteBatch = ScreenManager.SpriteBatch;
+            SpriteFont headerFont = FontManager.GetFont(FontManager.HeaderFontIndex);
+            SpriteFont captionFont = FontManager.GetFont(FontManager.CaptionFontIndex);
+            float alpha = TransitionAlpha / 255f;
+
+            ScreenManager.StartSpriteBatch();
+            spriteBatch.DrawString(headerFont, TITLE + ": " + _selectedStage.StageDisplayname, titlePosition, FontManager.TitleColor * alpha);
+            for (int i = 0; i < SessionManager.CurrentSession.Stages.Count; i++)
+            {
+                Color color = i == _selectedStageIndex ? FontManager.MenuSelectedColor : FontManager.MenuNotSelectedColor;
+                spriteBatch.DrawString(captionFont, SessionManager.CurrentSession.Stages[i].StageDisplayname,
+                    menuHolderPosition + new Vector2(0, i * captionFont.LineSpacing * 2), color * alpha);
+            }
+            if (_displayPurchaseMessage)
+            {
+                spriteBatch.DrawString(headerFont, MESSAGE_PURCHASE, pageSelectedPosition, FontManager.RestrictionColor * alpha);
+            }
+            continueButton.Draw(spriteBatch, TransitionAlpha);
+            menuButton.Draw(spriteBatch, TransitionAlpha);
+            if (canPageLeft)
+                pageLeftButton.Draw(spriteBatch, TransitionAlpha);
+            if (canPageRight)
+                pageRightButton.Draw(spriteBatch, TransitionAlpha);
+            ScreenManager.EndSpriteBatch();
+
+            base.Draw(gameTime);
+        }
+    }
+}
