@@ -38,6 +38,12 @@ namespace CALNELIA.Managers
         private static GroupRequirement _currentGroup;
         private static bool _isOverrun;
 
+        /// <summary>
+        /// The katz that stand at a tower bite it once a cycle of this many milliseconds.
+        /// </summary>
+        private const int _ATTACK_TIME = 1000;
+        private static string COUNTER_NAME_ATTACK_WAIT = "ATTACK_WAIT";
+
         static CharacterManager()
         {
             _counters = new ThresholdCounters();
@@ -126,6 +132,8 @@ namespace CALNELIA.Managers
         {
             _counters = new ThresholdCounters();
             _counters.Add(COUNTER_NAME_GROUP_SPAWN_WAIT, handleGroupSpawnWaitStop);
+            _counters.Add(COUNTER_NAME_ATTACK_WAIT, handleAttackWaitStop);
+            _counters.Start(COUNTER_NAME_ATTACK_WAIT, null, _ATTACK_TIME);
             _isOverrun = false;
             _isActive = true;
         }
@@ -142,8 +150,9 @@ namespace CALNELIA.Managers
 
         /// <summary>
         /// Times the next spawn, takes the next group once the current one has spawned and gone,
-        /// and moves the katz: a disapurred one is removed and its points are won, one that
-        /// reached the home base at the end of its path overruns it.
+        /// and moves the katz: one that stands at a tower stays there, a disapurred one is removed,
+        /// its points are won and its items dropped, one that reached the home base at the end of
+        /// its path overruns it. Collars not claimed in time go.
         /// </summary>
         public static void Update(GameTime gameTime)
         {
@@ -157,14 +166,18 @@ namespace CALNELIA.Managers
                 _counters.Start(COUNTER_NAME_GROUP_SPAWN_WAIT, gameTime, _currentGroup.SpawnDelay.GenerateValue(random));
             _counters.Update(gameTime);
 
+            CharacterAttackController controller = SessionManager.GamePlayScreen as CharacterAttackController;
             foreach (GameCharacter character in currentCharacters.ToArray())
             {
+                if (getAttackedTower(character, controller) != null)
+                    continue;
                 character.Update(gameTime);
                 if (character.CanTerm)
                 {
                     CharacterStatisticStatus points = character.GetCharacterStatisticStatus(CharacterStatistic.CharacterStatisticType.Points);
                     if (points != null)
                         SessionManager.UpdateGamePoints(points.Value);
+                    dropItems(gameTime, character);
                     removeCharacter(character);
                 }
                 else if (!character.IsDestroyed && character.Path.Count == 0)
@@ -173,12 +186,89 @@ namespace CALNELIA.Managers
                     removeCharacter(character);
                 }
             }
+
+            foreach (ClaimItem claim in activeClaims.ToArray())
+            {
+                claim.Update(gameTime);
+                if (claim.IsComplete)
+                {
+                    activeClaims.Remove(claim);
+                    claim.Term();
+                }
+            }
         }
 
         private static void removeCharacter(GameCharacter character)
         {
             currentCharacters.Remove(character);
             character.Term();
+        }
+
+        /// <summary>
+        /// The tower a walking katz attacks: the one on the tile it walks to next, when the katz
+        /// has come to the line the controller gives for that tower, at most a tile from it, and
+        /// the tower does not let it pass; null when there is none.
+        /// </summary>
+        private static GameItem getAttackedTower(GameCharacter character, CharacterAttackController controller)
+        {
+            if (controller == null || character.IsFlying || character.IsDestroyed || character.Path.Count == 0)
+                return null;
+            Point tile = TileManager.GetGameTile(character.Path.Peek().Position);
+            GameItem tower = TowerManager.GetTowerAt(tile);
+            if (tower == null || tower.IsDestroyed
+                || tower.CanMoveHere(TileManager.Map.MapData, TileManager.GetGameTile(character.Position), tile, character))
+                return null;
+            GameMarker line = controller.GetLinePosition(tower.Id);
+            return Vector2.Distance(character.Position, line.Position) <= TileManager.Map.ScaledGameTileSize.X ? tower : null;
+        }
+
+        /// <summary>
+        /// Each katz at a tower bites it by its Energy, 1 when it has none.
+        /// </summary>
+        private static void handleAttackWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            GameTime gameTime = gameModificationArgs.Value;
+            CharacterAttackController controller = SessionManager.GamePlayScreen as CharacterAttackController;
+            foreach (GameCharacter character in currentCharacters)
+            {
+                GameItem tower = getAttackedTower(character, controller);
+                if (tower != null)
+                {
+                    CharacterStatisticStatus energy = character.GetCharacterStatisticStatus(CharacterStatistic.CharacterStatisticType.Energy);
+                    tower.Damage(gameTime, energy == null ? 1 : energy.Value);
+                }
+            }
+            _counters.Start(COUNTER_NAME_ATTACK_WAIT, gameTime, _ATTACK_TIME);
+        }
+
+        /// <summary>
+        /// A katz that disapurrs drops the items it carries, its collar, on its tile.
+        /// </summary>
+        private static void dropItems(GameTime gameTime, GameCharacter character)
+        {
+            Point tileSize = TileManager.Map.ScaledGameTileSize;
+            Point tile = TileManager.GetGameTile(character.Position + new Vector2(tileSize.X / 2, tileSize.Y / 2));
+            foreach (string contentName in character.Content.Definition.InitialItemContentNames)
+            {
+                ClaimItem claim = new ClaimItem(ContentCacheManager.GetItemContent(contentName));
+                claim.Init();
+                claim.SetGameTile(tile);
+                claim.SetPosition(TileManager.GetPosition(tile));
+                claim.Drop(gameTime);
+                activeClaims.Add(claim);
+            }
+        }
+
+        /// <summary>
+        /// Claims the collar: what it is worth is paid in coin, and shown among what was reclaimed.
+        /// </summary>
+        public static void Claim(GameTime gameTime, ClaimItem claim)
+        {
+            int value = claim.Claim(gameTime);
+            activeClaims.Remove(claim);
+            claim.Term();
+            SessionManager.UpdateGameCurrency(value);
+            HudManager.SetReclaimedAmount(HudManager.ReclaimedAmount + value);
         }
 
         /// <summary>
@@ -216,10 +306,12 @@ namespace CALNELIA.Managers
         }
 
         /// <summary>
-        /// Draws the katz on the map, in map space.
+        /// Draws the collars and the katz on the map, in map space.
         /// </summary>
         public static void Draw(GameTime gameTime, SpriteBatch spriteBatch)
         {
+            foreach (ClaimItem claim in activeClaims)
+                claim.Draw(gameTime, spriteBatch);
             foreach (GameCharacter character in currentCharacters)
                 character.Draw(gameTime, spriteBatch);
         }

@@ -567,8 +567,20 @@ namespace CALNELIA.Managers
 
         #region Award sshowing code
 
+        /// <summary>
+        /// The kardz the challenge awards, in a row over the top of the map.
+        /// </summary>
         private static void doShowAward(GameTime gameTime, SpriteBatch spriteBatch)
-        { }
+        {
+            float scale = 0.75f;
+            int width = (int)(Card.Size.X * scale) + 16;
+            Vector2 position = new Vector2((TileManager.Map.MapData.GameArea.Width - _awardCards.Count * width) / 2, 16);
+            foreach (Card card in _awardCards)
+            {
+                card.Draw(spriteBatch, position, scale, true, gameTime);
+                position.X += width;
+            }
+        }
 
 
         /// <summary>
@@ -589,6 +601,14 @@ namespace CALNELIA.Managers
             get { return _showAward; }
         }
 
+        /// <summary>
+        /// The kardz the challenge awards when it is won.
+        /// </summary>
+        public static List<Card> AwardCards
+        {
+            get { return _awardCards; }
+        }
+
         #endregion
 
         #region player deselect code
@@ -601,6 +621,27 @@ namespace CALNELIA.Managers
             _selectedTowerCardIndex = -1;
         }
 
+
+        /// <summary>
+        /// Selects the chosen card of that index, counted round the cards, and not the bomb.
+        /// </summary>
+        public static void SelectTowerCard(GameTime gameTime, int index)
+        {
+            if (_chosenCards.Count == 0)
+            {
+                return;
+            }
+            _selectedTowerCardIndex = (index % _chosenCards.Count + _chosenCards.Count) % _chosenCards.Count;
+            _isBombSelected = false;
+        }
+
+        /// <summary>
+        /// The chosen card selected, or null.
+        /// </summary>
+        public static Card SelectedTowerCard
+        {
+            get { return _selectedTowerCardIndex >= 0 && _selectedTowerCardIndex < _chosenCards.Count ? _chosenCards[_selectedTowerCardIndex] : null; }
+        }
 
         /// <summary>
         /// Deselect all towers.
@@ -690,29 +731,485 @@ namespace CALNELIA.Managers
         }
 
         #region Tower management code
+
+        /// <summary>
+        /// A cycle of the built towers: the taps pump, the shooters and launchers fire.
+        /// </summary>
+        private const int _CYCLE_TIME = 1000;
+
+        /// <summary>
+        /// Milliseconds DaBomb takes to reclaim what it was dropped on.
+        /// </summary>
+        private const int _DABOMB_WAIT_TIME = 500;
+
+        /// <summary>
+        /// Milliseconds a tumbler spins before it lands on a kard.
+        /// </summary>
+        private const int _TUMBLER_SPIN_TIME = 2000;
+
+        /// <summary>
+        /// Water a shot or a throw takes from the tanks.
+        /// </summary>
+        private const int _WATER_PER_SHOT = 1;
+
+        /// <summary>
+        /// Seconds a launcher's projectile flies.
+        /// </summary>
+        private const float _FLIGHT_TIME = 1f;
+
+        private const string _CARD_TEXTURE_NAME = "Cards\\Kard";
+        private const string _DABOMB_CONTENT_NAME = "DaBomb";
+        private const string _PROJECTILE_CONTENT_NAME = "WaterBall";
+
+        static ThresholdCounters _counters = new ThresholdCounters();
+        static string COUNTER_NAME_CYCLE_WAIT = "CYCLE_WAIT";
+        static string COUNTER_NAME_DABOMB_WAIT = "DABOMB_WAIT";
+
+        /// <summary>
+        /// The energy a kard costs to construct: its Powerable attribute.
+        /// </summary>
+        public static int GetEnergyCost(BaseItem item)
+        {
+            return getAttributeValue(item, ItemAttribute.ItemAttributeType.Powerable);
+        }
+
+        private static int getAttributeValue(BaseItem item, ItemAttribute.ItemAttributeType type)
+        {
+            ItemAttributeRange attribute = item.GetItemAttribute(type);
+            return attribute == null ? 0 : attribute.Range.Minimum;
+        }
+
+        private static int getStatisticValue(GameItem item, ItemStatistic.ItemStatisticType type)
+        {
+            ItemStatisticStatus status = item.GetStatisticStatus(type);
+            return status == null ? 0 : status.CurrentValue;
+        }
+
+        /// <summary>
+        /// A card of the kard: its name, its energy cost under it, and the cool-down its
+        /// Rechargeable attribute gives.
+        /// </summary>
+        public static Card CreateCard(BaseItem item)
+        {
+            Card card = new Card(item.Name, GetEnergyCost(item).ToString());
+            setCardTextures(card);
+            setKard(card, item);
+            card.CanSelect = true;
+            card.CanChoose = true;
+            return card;
+        }
+
+        private static void setCardTextures(Card card)
+        {
+            card.Font = FontManager.GetFont(FontManager.HudDetailFontIndex);
+            card.SetCanSelectTexture(_CARD_TEXTURE_NAME);
+            card.SetCannotSelectTexture(_CARD_TEXTURE_NAME);
+            card.SetCoolDownTexture(_CARD_TEXTURE_NAME);
+            card.SetLockedTexture(_CARD_TEXTURE_NAME);
+        }
+
+        private static void setKard(Card card, BaseItem item)
+        {
+            card.Item = item;
+            card.Text = item.Name;
+            card.SubText = GetEnergyCost(item).ToString();
+            card.RechargeTime = getAttributeValue(item, ItemAttribute.ItemAttributeType.Rechargeable);
+        }
+
+        /// <summary>
+        /// The item a kard makes in play, by its type: a weapon whose throws explode is a launcher.
+        /// </summary>
+        private static GameItem createItem(BaseItem item)
+        {
+            switch (item.TypeOfItem)
+            {
+                case BaseItem.ItemType.Tap:
+                    return new SourceTap(item);
+                case BaseItem.ItemType.Source:
+                    return new TowerSource(item);
+                case BaseItem.ItemType.Container:
+                    return new SourceContainer(item);
+                case BaseItem.ItemType.Weapon:
+                    if (item.GetItemAttribute(ItemAttribute.ItemAttributeType.Explodable) != null)
+                        return new Launcher(item);
+                    return new Shooter(item);
+                case BaseItem.ItemType.Block:
+                    return new LaneBlock(item);
+                default:
+                    return null;
+            }
+        }
+
+        private static Card getSelectedCard(BaseItem item)
+        {
+            Card card = SelectedTowerCard;
+            return card != null && card.Item == item ? card : null;
+        }
+
+        private static TowerSource getSourceAt(Point gameTile)
+        {
+            return _activeTowerSources.Find(delegate(TowerSource source) { return source.GameTile == gameTile; });
+        }
+
+        /// <summary>
+        /// The tower standing on the tile, or null.
+        /// </summary>
+        public static GameItem GetTowerAt(Point gameTile)
+        {
+            return _activeTowers.Find(delegate(GameItem tower) { return tower.GameTile == gameTile; });
+        }
+
+        /// <summary>
+        /// Whether the item may be built on the tile: never where the map is blocked or on the
+        /// home base; a tap only on a source not yet tapped, anything else only on a tile with no
+        /// source and no tower.
+        /// </summary>
+        public static bool CanConstructOn(GameItem item, Point gameTile)
+        {
+            Map map = TileManager.Map.MapData;
+            if (map.IsBlocked(gameTile) || map.HomeArea.Contains(TileManager.GetPosition(gameTile)))
+                return false;
+            TowerSource source = getSourceAt(gameTile);
+            if (item is SourceTap)
+                return source != null && !source.IsTapped;
+            return source == null && GetTowerAt(gameTile) == null;
+        }
+
+        private static void place(GameItem item, Point gameTile)
+        {
+            item.SetGameTile(gameTile);
+            item.SetPosition(TileManager.GetPosition(gameTile));
+        }
+
         /// <summary>
         /// Constructs the selected tower on the current level in the specified Position.
         /// </summary>
+        /// <remarks>
+        /// The position is the HUD's selected tile. DaBomb is dropped there instead. A kard is
+        /// built when its card can be chosen, the energy it costs is there and the tile takes it;
+        /// the cost is paid, and the card cools down, or spins again when it is a tumbler.
+        /// </remarks>
         /// <param name="gameTime"></param>
         public static void Construct(GameTime gameTime, BaseItem item) 
-        { }
+        {
+            Point gameTile = HudManager.SelectedGameTilePoint;
+            if (item.TypeOfItem == BaseItem.ItemType.Reclaimer)
+            {
+                dropDaBomb(gameTime, gameTile);
+                return;
+            }
 
+            Card card = getSelectedCard(item);
+            int cost = GetEnergyCost(item);
+            if ((card != null && !card.CanChoose) || cost > _availableEnergy)
+                return;
+            GameItem tower = createItem(item);
+            if (tower == null || !CanConstructOn(tower, gameTile))
+                return;
+
+            tower.Init();
+            place(tower, gameTile);
+            addTower(gameTime, tower);
+            updateAvailableEnergy(-cost);
+            if (card != null)
+            {
+                card.Choose(gameTime);
+                if (card is CardTumbler)
+                    ((CardTumbler)card).StartSpin(gameTime, _TUMBLER_SPIN_TIME);
+                else
+                    card.StartCoolDown(gameTime, card.RechargeTime);
+            }
+        }
+
+        /// <summary>
+        /// A tap taps the source under it; a tank adds its capacity.
+        /// </summary>
+        private static void addTower(GameTime gameTime, GameItem tower)
+        {
+            _activeTowers.Add(tower);
+            SourceTap tap = tower as SourceTap;
+            if (tap != null)
+            {
+                getSourceAt(tower.GameTile).Tap(gameTime, tap);
+                _activeTaps.Add(tap);
+            }
+            SourceContainer tank = tower as SourceContainer;
+            if (tank != null)
+            {
+                _activeTanks.Add(tank);
+                _maxTankCapacity += tank.Capacity;
+            }
+        }
+
+        /// <summary>
+        /// A tap leaves its source; a tank takes its capacity, and what water no longer fits, away.
+        /// </summary>
+        private static void removeTower(GameTime gameTime, GameItem tower)
+        {
+            _activeTowers.Remove(tower);
+            SourceTap tap = tower as SourceTap;
+            if (tap != null)
+            {
+                _activeTaps.Remove(tap);
+                getSourceAt(tower.GameTile).UnTap(gameTime);
+            }
+            SourceContainer tank = tower as SourceContainer;
+            if (tank != null)
+            {
+                _activeTanks.Remove(tank);
+                _maxTankCapacity -= tank.Capacity;
+                _availableWater = Math.Min(_availableWater, _maxTankCapacity);
+            }
+            tower.Term();
+        }
+
+        private static void updateAvailableEnergy(int amount)
+        {
+            _availableEnergy += amount;
+            _availableEnergyUpdated = true;
+            SessionManager.UpdateGameEnergy(amount);
+        }
 
         /// <summary>
         /// Picks up a tower and returns it back to the player's collection
         /// </summary>
+        /// <remarks>
+        /// Its energy comes back as much as is left of it: its cost times what remains of its
+        /// Durability.
+        /// </remarks>
         /// <param name="gameTime"></param>
         /// <param name="towerId">Id of tower to remove</param>
         public static void Pickup(GameTime gameTime, int towerId) 
-        { }
+        {
+            GameItem tower = _activeTowers.Find(delegate(GameItem item) { return item.Id == towerId; });
+            if (tower == null)
+                return;
+            int reclaimed = GetEnergyCost(tower.ItemContent);
+            ItemStatisticStatus durability = tower.GetStatisticStatus(ItemStatistic.ItemStatisticType.Durability);
+            if (durability != null && durability.Value > 0)
+                reclaimed = reclaimed * durability.CurrentValue / durability.Value;
+            removeTower(gameTime, tower);
+            _reclaimedAmount += reclaimed;
+            _hasReclaimedResources = true;
+            updateAvailableEnergy(reclaimed);
+        }
 
 
         /// <summary>
         ///  Destroy the selected tower on the current level in the specified Position.
         /// </summary>
-        /// <param name="gameTime"></param>
         public static void Destroy(GameTime gameTime, int towerId) 
-        { }
+        {
+            GameItem tower = _activeTowers.Find(delegate(GameItem item) { return item.Id == towerId; });
+            if (tower != null)
+                removeTower(gameTime, tower);
+        }
+
+        private static Reclaimer createDaBomb()
+        {
+            Reclaimer daBomb = new Reclaimer(ContentCacheManager.GetItemContent(_DABOMB_CONTENT_NAME));
+            daBomb.Init();
+            return daBomb;
+        }
+
+        /// <summary>
+        /// DaBomb goes off on the tower on the tile, one that may be reclaimed; it is picked up
+        /// when the bomb has done.
+        /// </summary>
+        private static void dropDaBomb(GameTime gameTime, Point gameTile)
+        {
+            if (!IsDaBombAvailable || _isDaBombDropped)
+                return;
+            Tower tower = GetTowerAt(gameTile) as Tower;
+            Reclaimable reclaimable = tower as Reclaimable;
+            if (tower == null || (reclaimable != null && !reclaimable.CanReclaim))
+                return;
+
+            _daBombed = tower;
+            daBombedId = tower.Id;
+            place(_daBomb, gameTile);
+            _daBomb.StartReclaim(gameTime);
+            _isDaBombDropped = true;
+            _counters.Start(COUNTER_NAME_DABOMB_WAIT, gameTime, _DABOMB_WAIT_TIME);
+        }
+
+        private static void handleDaBombWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            Pickup(gameModificationArgs.Value, daBombedId);
+            _daBombed = null;
+            _isDaBombDropped = false;
+            _isBombSelected = false;
+            _daBomb.Term();
+            _daBomb = createDaBomb();
+        }
+
+        /// <summary>
+        /// Each cycle the taps pump and the shooters and launchers that have started fire.
+        /// </summary>
+        private static void handleCycleWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            GameTime gameTime = gameModificationArgs.Value;
+            pump(gameTime);
+            foreach (GameItem tower in _activeTowers.ToArray())
+            {
+                if (tower.IsStarting || tower.IsDestroyed)
+                    continue;
+                if (tower is Launcher)
+                    launch(gameTime, (Launcher)tower);
+                else if (tower is Shooter)
+                    shoot(gameTime, (Shooter)tower);
+            }
+            _counters.Start(COUNTER_NAME_CYCLE_WAIT, gameTime, _CYCLE_TIME);
+        }
+
+        /// <summary>
+        /// A tap takes as much water as its Energy from its source, as much as the source holds
+        /// and the tanks can take; the water pumped into the tanks makes as much energy. Full
+        /// tanks make none.
+        /// </summary>
+        private static void pump(GameTime gameTime)
+        {
+            foreach (SourceTap tap in _activeTaps)
+            {
+                if (tap.IsStarting)
+                    continue;
+                TowerSource source = getSourceAt(tap.GameTile);
+                int amount = Math.Min(getStatisticValue(tap, ItemStatistic.ItemStatisticType.Energy),
+                    Math.Min(source.EnergyLevel, _maxTankCapacity - _availableWater));
+                if (amount <= 0)
+                    continue;
+                source.GetStatisticStatus(ItemStatistic.ItemStatisticType.Energy).UpdateStatisticsValue(source.EnergyLevel - amount);
+                _availableWater += amount;
+                updateAvailableEnergy(amount);
+            }
+        }
+
+        private static Point getGameTile(GameCharacter character)
+        {
+            Point tileSize = TileManager.Map.ScaledGameTileSize;
+            return TileManager.GetGameTile(character.Position + new Vector2(tileSize.X / 2, tileSize.Y / 2));
+        }
+
+        /// <summary>
+        /// The solution of a shooter: the nearest walking katz in its lane, on its tile or at
+        /// most its EffectiveRange tiles ahead of it; null when there is none.
+        /// </summary>
+        private static TargetingSolution getTargetingSolution(Shooter shooter)
+        {
+            int range = getAttributeValue(shooter.ItemContent, ItemAttribute.ItemAttributeType.EffectiveRange);
+            TargetingSolution solution = null;
+            foreach (GameCharacter katz in CharacterManager.Characters)
+            {
+                Point tile = getGameTile(katz);
+                int distance = tile.X - shooter.GameTile.X;
+                if (katz.IsFlying || katz.IsDestroyed || tile.Y != shooter.GameTile.Y || distance < 0 || distance > range)
+                    continue;
+                if (solution == null || distance < solution.TargetDistance)
+                {
+                    solution = new TargetingSolution();
+                    solution.SetTarget(katz);
+                    solution.SetTargetDistance(distance);
+                    solution.SetInitialPosition(shooter.Position);
+                    solution.SetMaximumRange(range);
+                }
+            }
+            return solution;
+        }
+
+        /// <summary>
+        /// A shot soaks the katz targeted by its MaxDamagePerHit; it takes water from the tanks.
+        /// </summary>
+        private static void shoot(GameTime gameTime, Shooter shooter)
+        {
+            TargetingSolution solution = getTargetingSolution(shooter);
+            if (solution == null || _availableWater < _WATER_PER_SHOT)
+                return;
+            _availableWater -= _WATER_PER_SHOT;
+            ((GameCharacter)solution.Target).Damage(gameTime, -getStatisticValue(shooter, ItemStatistic.ItemStatisticType.MaxDamagePerHit));
+        }
+
+        /// <summary>
+        /// The solution of a launcher: the nearest flying katz within its EffectiveRange tiles,
+        /// thrown at where it will be when the projectile comes down, a flight later.
+        /// </summary>
+        private static TargetingSolution getTargetingSolution(Launcher launcher)
+        {
+            Point tileSize = TileManager.Map.ScaledGameTileSize;
+            int range = getAttributeValue(launcher.ItemContent, ItemAttribute.ItemAttributeType.EffectiveRange) * tileSize.X;
+            GameCharacter target = null;
+            foreach (GameCharacter katz in CharacterManager.Characters)
+            {
+                float distance = Vector2.Distance(katz.Position, launcher.Position);
+                if (katz.IsFlying && !katz.IsDestroyed && distance <= range
+                    && (target == null || distance < Vector2.Distance(target.Position, launcher.Position)))
+                    target = katz;
+            }
+            if (target == null)
+                return null;
+
+            float gravity = launcher.Gravity * tileSize.Y;
+            Vector2 offset = target.Position + target.Movement.Velocity * _FLIGHT_TIME - launcher.Position;
+            TargetingSolution solution = new TargetingSolution();
+            solution.SetTarget(target);
+            solution.SetTargetDistance(offset.Length());
+            solution.SetInitialPosition(launcher.Position);
+            solution.SetGravity(gravity);
+            solution.SetInitialVelocity(new Vector2(offset.X / _FLIGHT_TIME, offset.Y / _FLIGHT_TIME - gravity * _FLIGHT_TIME / 2));
+            solution.SetProjectedAngleRadians((float)Math.Atan2(-solution.InitialVelocity.Y, solution.InitialVelocity.X));
+            solution.SetMaximumRange(range * 2);
+            return solution;
+        }
+
+        /// <summary>
+        /// A launcher with no projectile in flight throws one at its target; it takes water from
+        /// the tanks.
+        /// </summary>
+        private static void launch(GameTime gameTime, Launcher launcher)
+        {
+            if (_activeProjectiles.Exists(delegate(Projectile flying) { return flying.LauncherId == launcher.Id; }))
+                return;
+            TargetingSolution solution = getTargetingSolution(launcher);
+            if (solution == null || _availableWater < _WATER_PER_SHOT)
+                return;
+            _availableWater -= _WATER_PER_SHOT;
+
+            Projectile projectile = new Projectile(ContentCacheManager.GetItemContent(_PROJECTILE_CONTENT_NAME));
+            projectile.LauncherId = launcher.Id;
+            projectile.Init();
+            projectile.SetInitialGameTile(launcher.GameTile);
+            projectile.Launch(gameTime, solution, solution.InitialPosition + new Vector2(solution.InitialVelocity.X * _FLIGHT_TIME,
+                solution.InitialVelocity.Y * _FLIGHT_TIME + solution.Gravity * _FLIGHT_TIME * _FLIGHT_TIME / 2));
+            _activeProjectiles.Add(projectile);
+        }
+
+        /// <summary>
+        /// Where a projectile comes down it explodes the way its launcher's Explodable attribute
+        /// says; the katz on the tiles of the explosion are soaked by the projectile's
+        /// MaxDamagePerHit.
+        /// </summary>
+        private static void explode(GameTime gameTime, Projectile projectile)
+        {
+            GameItem launcher = _activeTowers.Find(delegate(GameItem tower) { return tower.Id == projectile.LauncherId; });
+            Explosion.ExplosionTypeOptions explosionType = launcher == null ? Explosion.ExplosionTypeOptions.NONE
+                : (Explosion.ExplosionTypeOptions)getAttributeValue(launcher.ItemContent, ItemAttribute.ItemAttributeType.Explodable);
+            Point tileSize = TileManager.Map.ScaledGameTileSize;
+            Explosion explosion = new Explosion(projectile.ItemContent, TileManager.GetGameTile(projectile.CurrentPosition
+                + new Vector2(tileSize.X / 2, tileSize.Y / 2)), explosionType);
+            explosion.LauncherId = projectile.LauncherId;
+            explosion.Init();
+            ItemStatisticRange damage = projectile.ItemContent.GetItemStatistic(ItemStatistic.ItemStatisticType.MaxDamagePerHit);
+            int amount = damage == null ? 0 : damage.Range.GenerateValue(random);
+            explosion.Exploded += delegate(object sender, EventArgs args)
+            {
+                foreach (GameCharacter katz in CharacterManager.Characters)
+                {
+                    Point tile = getGameTile(katz);
+                    if (!katz.IsDestroyed && explosion.ExplodePoints.Exists(delegate(ExplosionPoint point) { return point.GameTile == tile; }))
+                        katz.Damage(gameTime, -amount);
+                }
+            };
+            _activeExplosions.Add(explosion);
+        }
         #endregion
 
         #region Game play
@@ -726,8 +1223,17 @@ namespace CALNELIA.Managers
         }
 
         /// <summary>
+        /// Accessor for the water the tanks can hold
+        /// </summary>
+        public static int MaxTankCapacity
+        {
+            get { return _maxTankCapacity; }
+        }
+
+        /// <summary>
         /// Readies the manager for a challenge: nothing is built or flies, and no water or energy
-        /// is held.
+        /// is held. The challenge's map items lie on the map, its cards are dealt (chosen on the
+        /// tower select screen, tumblers, or else its starting kardz) and its awards are ready.
         /// </summary>
         public static void LoadContent()
         {
@@ -741,28 +1247,134 @@ namespace CALNELIA.Managers
             _isFreebieUsed = false;
             _reclaimedAmount = 0;
             _hasReclaimedResources = false;
+
+            Challenge challenge = SessionManager.CurrentSession.CurrentChallenge.ChallengeData;
+            foreach (MapContent mapItem in challenge.MapItems)
+            {
+                if (mapItem.MapContentName != TileManager.Map.MapData.Name)
+                    continue;
+                TowerSource source = createItem(ContentCacheManager.GetItemContent(mapItem.ContentName)) as TowerSource;
+                if (source != null)
+                {
+                    source.Init();
+                    place(source, mapItem.MapPosition);
+                    _activeTowerSources.Add(source);
+                }
+            }
+
+            if (challenge.ItemSelectionMethod == Challenge.ItemSelectionMethodOptions.TUMBLER)
+            {
+                _chosenCards.Clear();
+                for (int i = 0; i < challenge.SlotsAvailableForInventory; i++)
+                {
+                    CardTumbler tumbler = new CardTumbler();
+                    setCardTextures(tumbler);
+                    tumbler.SpinStop += handleTumblerSpinStop;
+                    _chosenCards.Add(tumbler);
+                }
+            }
+            else if (challenge.ItemSelectionMethod == Challenge.ItemSelectionMethodOptions.NONE)
+            {
+                _chosenCards.Clear();
+                foreach (ContentNameCount kard in challenge.StartingItems)
+                {
+                    if (_chosenCards.Count < challenge.SlotsAvailableForInventory)
+                        _chosenCards.Add(CreateCard(ContentCacheManager.GetItemContent(kard.ContentName)));
+                }
+            }
+            foreach (Card card in _chosenCards)
+            {
+                card.ReloadTextures();
+            }
+
+            _awardCards = new List<Card>();
+            foreach (ContentNameCount award in challenge.RewardEntries)
+            {
+                _awardCards.Add(CreateCard(ContentCacheManager.GetItemContent(award.ContentName)));
+            }
         }
 
         /// <summary>
-        /// The challenge starts with nothing selected and no award showing.
+        /// A tumbler lands on one of the challenge's starting kardz, at random.
+        /// </summary>
+        private static void handleTumblerSpinStop(object sender, EventArgs e)
+        {
+            List<ContentNameCount> kardz = SessionManager.CurrentSession.CurrentChallenge.ChallengeData.StartingItems;
+            setKard((Card)sender, ContentCacheManager.GetItemContent(kardz[random.Next(kardz.Count)].ContentName));
+        }
+
+        /// <summary>
+        /// The challenge starts with the first card selected, no award showing, the challenge's
+        /// energy, DaBomb ready, the tumblers spinning and the towers' cycle counting.
         /// </summary>
         public static void Start()
         {
             ClearAllSelected();
             _showAward = false;
+            if (_chosenCards.Count > 0)
+            {
+                _selectedTowerCardIndex = 0;
+            }
+            _availableEnergy = SessionManager.CurrentSession.CurrentChallenge.GameEnergy;
+            _availableEnergyUpdated = true;
+            _daBomb = createDaBomb();
+            foreach (Card card in _chosenCards)
+            {
+                if (card is CardTumbler)
+                    ((CardTumbler)card).StartSpin(null, _TUMBLER_SPIN_TIME);
+            }
+            _counters = new ThresholdCounters();
+            _counters.Add(COUNTER_NAME_CYCLE_WAIT, handleCycleWaitStop);
+            _counters.Add(COUNTER_NAME_DABOMB_WAIT, handleDaBombWaitStop);
+            _counters.Start(COUNTER_NAME_CYCLE_WAIT, null, _CYCLE_TIME);
         }
 
         /// <summary>
-        /// Runs what is built and what flies: a tower or wind that is done is removed, and so is a
-        /// projectile or an explosion that is complete.
+        /// Runs what is built and what flies: a tower that is done or destroyed is removed, and so
+        /// is wind that is done, a projectile or an explosion that is complete; a projectile
+        /// explodes where it comes down. The cards count, and can be selected while their energy
+        /// is there.
         /// </summary>
         public static void Update(GameTime gameTime)
         {
-            updateItems(_activeTowers, gameTime);
+            _counters.Update(gameTime);
+            foreach (Card card in _chosenCards)
+            {
+                card.Update(gameTime);
+                BaseItem kard = card.Item as BaseItem;
+                card.CanSelect = kard != null && GetEnergyCost(kard) <= _availableEnergy;
+            }
+            if (_availableEnergyUpdated)
+            {
+                _availableEnergyText = _availableEnergy.ToString();
+                _availableEnergyUpdated = false;
+            }
+
+            foreach (TowerSource source in _activeTowerSources)
+            {
+                source.Update(gameTime);
+            }
+            foreach (GameItem tower in _activeTowers.ToArray())
+            {
+                tower.Update(gameTime);
+                if (tower.CanTerm || tower.IsDestroyed)
+                {
+                    Destroy(gameTime, tower.Id);
+                }
+            }
             updateItems(_activeWind, gameTime);
+            if (_isDaBombDropped)
+            {
+                _daBomb.Update(gameTime);
+            }
             foreach (Projectile projectile in _activeProjectiles.ToArray())
             {
+                bool hasImpacted = projectile.HasImpacted;
                 projectile.Update(gameTime);
+                if (!hasImpacted && projectile.HasImpacted)
+                {
+                    explode(gameTime, projectile);
+                }
                 if (projectile.IsComplete)
                 {
                     projectile.Term();
@@ -793,10 +1405,15 @@ namespace CALNELIA.Managers
         }
 
         /// <summary>
-        /// Draws the towers, the wind and the projectiles, in map space.
+        /// Draws the sources, the towers, the wind, the projectiles and DaBomb, in map space, and
+        /// the awards over them once the challenge is won.
         /// </summary>
         public static void Draw(GameTime gameTime, SpriteBatch spriteBatch)
         {
+            foreach (TowerSource source in _activeTowerSources)
+            {
+                source.Draw(gameTime, spriteBatch);
+            }
             foreach (GameItem tower in _activeTowers)
             {
                 tower.Draw(gameTime, spriteBatch);
@@ -809,13 +1426,22 @@ namespace CALNELIA.Managers
             {
                 projectile.Draw(gameTime, spriteBatch);
             }
+            if (_isDaBombDropped)
+            {
+                _daBomb.Draw(gameTime, spriteBatch);
+            }
+            if (_showAward)
+            {
+                doShowAward(gameTime, spriteBatch);
+            }
         }
 
         /// <summary>
-        /// Freezes the projectiles in flight and the cards' timers.
+        /// Freezes the towers' cycle, the projectiles in flight and the cards' timers.
         /// </summary>
         public static void Pause(GameTime gameTime)
         {
+            _counters.Pause(gameTime);
             foreach (Projectile projectile in _activeProjectiles)
             {
                 projectile.Pause(gameTime);
@@ -828,6 +1454,7 @@ namespace CALNELIA.Managers
 
         public static void Continue(GameTime gameTime)
         {
+            _counters.Continue(gameTime);
             foreach (Projectile projectile in _activeProjectiles)
             {
                 projectile.Continue(gameTime);
@@ -839,13 +1466,19 @@ namespace CALNELIA.Managers
         }
 
         /// <summary>
-        /// Ends what was built and what flies, and forgets it with the captured wind and the bomb.
+        /// Ends what was built and what flies, and forgets it with the sources, the captured wind
+        /// and the bomb.
         /// </summary>
         public static void End()
         {
+            _counters.Term(null);
             foreach (GameItem tower in _activeTowers)
             {
                 tower.Term();
+            }
+            foreach (TowerSource source in _activeTowerSources)
+            {
+                source.Term();
             }
             foreach (Wind wind in _activeWind)
             {

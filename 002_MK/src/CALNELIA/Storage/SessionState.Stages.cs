@@ -53,6 +53,20 @@ namespace CALNELIA.Storage
         }
 
         /// <summary>
+        /// The game is won when the challenge in play, the last of the last stage, is won.
+        /// </summary>
+        public bool IsGameWon
+        {
+            get
+            {
+                StageState stage = _stages[_currentStageIndex];
+                return _currentStageIndex == _stages.Count - 1
+                    && stage.CurrentChallengeIndex == stage.ChallengeStates.Count - 1
+                    && CurrentChallenge.Status == ChallengeState.ChallengeStatusOption.ObjectiveComplete;
+            }
+        }
+
+        /// <summary>
         /// Makes a challenge of a stage the one in play.
         /// </summary>
         public void SelectChallenge(int stageIndex, int challengeIndex)

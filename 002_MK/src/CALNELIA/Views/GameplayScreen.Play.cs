@@ -5,9 +5,10 @@ using Microsoft.Xna.Framework.Graphics;
 namespace CALNELIA.Views
 {
 	/// <summary>
-	/// The challenge on the screen: its loading, its frames, the pause and the prompt at its end.
+	/// The challenge on the screen: its loading, its frames, the pause and the prompt at its end;
+	/// it tells the katz where to stand to attack a tower.
 	/// </summary>
-	public partial class GameplayScreen
+	public partial class GameplayScreen : CharacterAttackController
 	{
 		private Texture2D aButtonTexture;
 
@@ -52,8 +53,8 @@ namespace CALNELIA.Views
 		}
 
 		/// <summary>
-		/// At the prompt, Ok or a tap leaves the challenge for the challenges; otherwise Back
-		/// pauses and the HUD takes the input.
+		/// At the prompt, Ok or a tap leaves the challenge for the awards when it was won, else
+		/// for the challenges; otherwise Back pauses and the HUD takes the input.
 		/// </summary>
 		public override void HandleInput(GameTime gameTime)
 		{
@@ -63,8 +64,12 @@ namespace CALNELIA.Views
 				{
 					AudioManager.PlayCue("Continue");
 					_isWaitingForUser = false;
+					bool showAwards = HudManager.HasWon && TowerManager.ShowAward;
 					ExitScreen();
-					ScreenManager.AddScreen(new ChallengesScreen());
+					if (showAwards)
+						ScreenManager.AddScreen(new CardsScreen(true));
+					else
+						ScreenManager.AddScreen(new ChallengesScreen());
 				}
 				return;
 			}
@@ -110,6 +115,15 @@ namespace CALNELIA.Views
 			spriteBatch.Draw(aButtonTexture, new Rectangle((int)buttonPosition.X, (int)buttonPosition.Y, font.LineSpacing, font.LineSpacing), Color.White);
 			spriteBatch.DrawString(font, MESSAGE_TO_CONTINUE, buttonPosition + new Vector2(font.LineSpacing, 0), FontManager.HighlightColor);
 			ScreenManager.EndSpriteBatch();
+		}
+
+		/// <summary>
+		/// A katz attacks the tower of that id from the tower's own place: the marker there.
+		/// </summary>
+		public GameMarker GetLinePosition(int id)
+		{
+			GameItem tower = TowerManager.ActiveTowers.Find(delegate(GameItem item) { return item.Id == id; });
+			return tower == null ? null : new GameMarker(tower.Position);
 		}
 
 		/// <summary>

@@ -12,6 +12,10 @@ namespace MK.Managers
     public partial class HudManager
     {
         private const String LEGEND_PAUSE = "Pause";
+        private const String LEGEND_DABOMB = "DaBomb";
+        private const String LABEL_ENERGY = "Energy";
+        private const String LABEL_WATER = "Water";
+        private const String LABEL_RECLAIMED = "Reclaimed";
 
         /// <summary>
         /// Shades of the panels; the placeholder panels are plain white.
@@ -36,10 +40,13 @@ namespace MK.Managers
         private static Texture2D slotTexture;
         private static Texture2D selectedTileTexture;
         private static Texture2D bButtonTexture;
+        private static Texture2D xButtonTexture;
 
         private static Rectangle topPanelArea;
         private static Rectangle bottomPanelArea;
         private static Rectangle levelPanelArea;
+        private static Rectangle availableEnergyArea;
+        private static Rectangle daBombSelectionArea;
 
         /// <summary>
         /// The message drawn over the map, whose wait is counting or has run out.
@@ -60,6 +67,11 @@ namespace MK.Managers
             menuPanel = ContentCacheManager.GetHudTexture("MenuPanel");
             selectedTileTexture = ContentCacheManager.GetHudTexture("SelectedTile");
             bButtonTexture = ContentCacheManager.GetHudTexture("ButtonBBlueUp");
+            xButtonTexture = ContentCacheManager.GetHudTexture("ButtonXBlueUp");
+            towerSelectionPanel = ContentCacheManager.GetHudTexture("TowerSelectionPanel");
+            daBombSelectionPanel = ContentCacheManager.GetHudTexture("DaBombSelectionPanel");
+            availableEnergyPanel = ContentCacheManager.GetHudTexture("AvailableEnergyPanel");
+            slotTexture = ContentCacheManager.GetHudTexture("Slot");
 
             Map map = TileManager.Map.MapData;
             mapArea = map.GameArea;
@@ -73,11 +85,23 @@ namespace MK.Managers
             levelPanelArea = new Rectangle(24, 12, 560, topPanelArea.Height - 24);
             menuPanelPosition = new Vector2(960, bottomPanelArea.Top + 36);
 
+            chosenCardScale = 0.5f;
+            _nextSlotPosition = new Vector2(24, bottomPanelArea.Top + 10);
+            _towerCardOffset = new Vector2(80, 0);
+            availableEnergyPosition = new Vector2(690, bottomPanelArea.Top + 10);
+            availableEnergyArea = new Rectangle((int)availableEnergyPosition.X, (int)availableEnergyPosition.Y, 250, 90);
+            availableEnergyTextPosition = availableEnergyPosition + new Vector2(12, 4);
+            daBombSelectionPanelPosition = new Vector2(960, bottomPanelArea.Top + 72);
+            daBombSelectionArea = new Rectangle((int)daBombSelectionPanelPosition.X, (int)daBombSelectionPanelPosition.Y, 170, 28);
+            reclaimedPanelDefaultPosition = new Vector2(1150, SessionManager.ScreenManager.ScreenBaseDimensions.Y);
+            _reclaimPanelMoveAmount = (int)reclaimedPanelDefaultPosition.Y - bottomPanelArea.Top - 10;
+
             _maxSlots = SessionManager.CurrentSession.CurrentChallenge.SlotsAvailableForInventory;
             _bannerWaitThreshold = 3500;
             _counters = new ThresholdCounters();
             _counters.Add(COUNTER_NAME_BANNER_WAIT, handleBannerWaitStop);
             _counters.Add(COUNTER_NAME_MESSAGE_WAIT, handleMessageWaitStop);
+            _counters.Add(COUNTER_NAME_RECLAIMED_PANEL_SHOW, handleReclaimedPanelShowStop);
         }
 
         /// <summary>
@@ -96,6 +120,9 @@ namespace MK.Managers
             _isWaitingOnMessage = false;
             _hudMessage = null;
             _completeCaption = null;
+            _reclaimedAmount = 0;
+            _isReclaimPanelShowing = false;
+            _isReclaimedPanelOpening = false;
             selectTile(new Point(0, TileManager.Map.MapData.MapDimensions.Y / 2));
 
             CharacterManager.UnsubscribeGroupActivated(handleGroupActivated);
@@ -119,6 +146,11 @@ namespace MK.Managers
         private static void handleMessageWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
         {
             _isWaitingOnMessage = false;
+        }
+
+        private static void handleReclaimedPanelShowStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            HideReclaimPanel();
         }
 
         /// <summary>
@@ -151,6 +183,20 @@ namespace MK.Managers
 
             _counters.Update(gameTime);
 
+            if (_autoReclaim)
+            {
+                foreach (ClaimItem collar in CharacterManager.ActiveClaims.ToArray())
+                {
+                    CharacterManager.Claim(gameTime, collar);
+                }
+            }
+            if (!_isReclaimPanelShowing && (_reclaimedAmount > 0 || TowerManager.ReclaimedAmount > 0))
+            {
+                _isReclaimPanelShowing = true;
+                _isReclaimedPanelOpening = true;
+                _counters.Start(COUNTER_NAME_RECLAIMED_PANEL_SHOW, gameTime, _reclaimedPanelShowThreshold);
+            }
+
             if (_isCompleting && _completeCaption == null)
             {
                 _allowInput = false;
@@ -170,7 +216,10 @@ namespace MK.Managers
 
         /// <summary>
         /// Moves the cursor over the map with the cursor actions or a click on a tile; the main
-        /// menu action pauses.
+        /// menu action pauses. The previous and next tower actions, or a click on a slot, select
+        /// a card; the DaBomb action, or a click on its panel, selects DaBomb or lets it go. Using
+        /// the item claims the collar on the cursor's tile, or else drops DaBomb or the selected
+        /// card's kard there.
         /// </summary>
         public static void HandleInput(GameTime gameTime)
         {
@@ -182,6 +231,32 @@ namespace MK.Managers
                 ShowPauseMenu(gameTime);
                 return;
             }
+
+            if (InputManager.IsActionTriggered(InputManager.Action.PreviousTower))
+                TowerManager.SelectTowerCard(gameTime, TowerManager.SelectedTowerCardIndex - 1);
+            if (InputManager.IsActionTriggered(InputManager.Action.NextTower))
+                TowerManager.SelectTowerCard(gameTime, TowerManager.SelectedTowerCardIndex + 1);
+            bool isBombToggled = InputManager.IsActionTriggered(InputManager.Action.DaBomb);
+            if (InputManager.WasLMouseClicked)
+            {
+                for (int i = 0; i < TowerManager.ChosenCards.Count; i++)
+                {
+                    if (getSlotArea(i).Contains(InputManager.MouseAtLMouseClicked))
+                    {
+                        InputManager.TakeLMouseClicked();
+                        TowerManager.SelectTowerCard(gameTime, i);
+                    }
+                }
+                if (InputManager.WasLMouseClicked && daBombSelectionArea.Contains(InputManager.MouseAtLMouseClicked))
+                {
+                    InputManager.TakeLMouseClicked();
+                    isBombToggled = true;
+                }
+            }
+            if (isBombToggled && TowerManager.IsBombSelected)
+                TowerManager.DeSelectBomb(gameTime);
+            else if (isBombToggled)
+                TowerManager.SelectBomb(gameTime);
 
             Point tile = _selectedGameTilePoint;
             if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft))
@@ -198,6 +273,27 @@ namespace MK.Managers
                 tile = TileManager.GetGameTile(InputManager.MouseAtLMouseClicked - TileManager.MapOriginPosition);
             }
             selectTile(tile);
+
+            if (InputManager.IsActionTriggered(InputManager.Action.UseItem))
+                useTile(gameTime);
+        }
+
+        private static void useTile(GameTime gameTime)
+        {
+            ClaimItem collar = CharacterManager.ActiveClaims.Find(delegate(ClaimItem claim) { return claim.GameTile == _selectedGameTilePoint; });
+            Card card = TowerManager.SelectedTowerCard;
+            if (collar != null)
+                CharacterManager.Claim(gameTime, collar);
+            else if (TowerManager.IsBombSelected && TowerManager.IsDaBombAvailable)
+                TowerManager.Construct(gameTime, TowerManager.DaBomb.ItemContent);
+            else if (card != null && card.Item is BaseItem)
+                TowerManager.Construct(gameTime, (BaseItem)card.Item);
+        }
+
+        private static Rectangle getSlotArea(int index)
+        {
+            Vector2 position = _nextSlotPosition + _towerCardOffset * index;
+            return new Rectangle((int)position.X, (int)position.Y, (int)(Card.Size.X * chosenCardScale), (int)(Card.Size.Y * chosenCardScale));
         }
 
         /// <summary>
@@ -247,17 +343,67 @@ namespace MK.Managers
 
             spriteBatch.Draw(bButtonTexture, new Rectangle((int)menuPanelPosition.X, (int)menuPanelPosition.Y, detailFont.LineSpacing, detailFont.LineSpacing), Color.White);
             spriteBatch.DrawString(detailFont, LEGEND_PAUSE, menuPanelPosition + new Vector2(detailFont.LineSpacing + 8, 0), FontManager.DisplayColor);
+            drawKardzPanels(gameTime, spriteBatch, headerFont, detailFont);
 
             if (_allowInput)
             {
                 Point tileSize = TileManager.Map.ScaledGameTileSize;
-                spriteBatch.Draw(selectedTileTexture, new Rectangle((int)selectedGameTilePosition.X, (int)selectedGameTilePosition.Y, tileSize.X, tileSize.Y), Color.Gold * 0.4f);
+                Color cursorColor = TowerManager.IsBombSelected ? Color.Red : Color.Gold;
+                spriteBatch.Draw(selectedTileTexture, new Rectangle((int)selectedGameTilePosition.X, (int)selectedGameTilePosition.Y, tileSize.X, tileSize.Y), cursorColor * 0.4f);
             }
 
             if (_isCompleting)
                 drawHUDMessage(spriteBatch, headerFont, _completeCaption, getMessageDuration(_completeCaption));
             else if (_drawHerdAlertBanner)
                 drawHerdAlertBanner(spriteBatch);
+        }
+
+        /// <summary>
+        /// The slots with the chosen cards, the selected one on the tower selection panel; the
+        /// energy panel with the energy and the water in the tanks; the DaBomb panel, lit while it
+        /// is selected; and, once something was reclaimed, the reclaim panel rising with the energy
+        /// DaBomb gave back and the coin the collars paid.
+        /// </summary>
+        private static void drawKardzPanels(GameTime gameTime, SpriteBatch spriteBatch, SpriteFont headerFont, SpriteFont detailFont)
+        {
+            for (int i = 0; i < Math.Max(_maxSlots, TowerManager.ChosenCards.Count); i++)
+            {
+                Rectangle slot = getSlotArea(i);
+                bool isSelected = i == TowerManager.SelectedTowerCardIndex && !TowerManager.IsBombSelected;
+                if (isSelected)
+                {
+                    towerSelectionPanelPosition = new Vector2(slot.X - 4, slot.Y - 4);
+                    spriteBatch.Draw(towerSelectionPanel, new Rectangle(slot.X - 4, slot.Y - 4, slot.Width + 8, slot.Height + 8), Color.Gold);
+                }
+                spriteBatch.Draw(slotTexture, slot, _PanelEdgeColor * 0.5f);
+                if (i < TowerManager.ChosenCards.Count)
+                    TowerManager.ChosenCards[i].Draw(spriteBatch, new Vector2(slot.X, slot.Y), chosenCardScale, isSelected, gameTime);
+            }
+
+            spriteBatch.Draw(availableEnergyPanel, availableEnergyArea, _PanelEdgeColor * 0.5f);
+            spriteBatch.DrawString(detailFont, LABEL_ENERGY, availableEnergyTextPosition, FontManager.CaptionColor);
+            spriteBatch.DrawString(headerFont, TowerManager.AvailableEnergyText, availableEnergyTextPosition + new Vector2(0, detailFont.LineSpacing), FontManager.CountColor);
+            spriteBatch.DrawString(detailFont, LABEL_WATER, availableEnergyTextPosition + new Vector2(120, 0), FontManager.CaptionColor);
+            spriteBatch.DrawString(headerFont, TowerManager.AvailableWater + "/" + TowerManager.MaxTankCapacity,
+                availableEnergyTextPosition + new Vector2(120, detailFont.LineSpacing), FontManager.CountColor);
+
+            spriteBatch.Draw(daBombSelectionPanel, daBombSelectionArea, TowerManager.IsBombSelected ? Color.Gold : _PanelEdgeColor * 0.5f);
+            spriteBatch.Draw(xButtonTexture, new Rectangle(daBombSelectionArea.X + 4, daBombSelectionArea.Y + 4, detailFont.LineSpacing, detailFont.LineSpacing), Color.White);
+            spriteBatch.DrawString(detailFont, LEGEND_DABOMB, new Vector2(daBombSelectionArea.X + detailFont.LineSpacing + 12, daBombSelectionArea.Y + 4), FontManager.DisplayColor);
+
+            if (_isReclaimPanelShowing)
+            {
+                float opened = 1f;
+                if (_isReclaimedPanelOpening)
+                    opened = 1f - (float)(_counters[COUNTER_NAME_RECLAIMED_PANEL_SHOW].Remaining.TotalMilliseconds / _reclaimedPanelShowThreshold);
+                reclaimedPanelPosition = reclaimedPanelDefaultPosition - new Vector2(0, _reclaimPanelMoveAmount * opened);
+                spriteBatch.Draw(availableEnergyPanel, new Rectangle((int)reclaimedPanelPosition.X, (int)reclaimedPanelPosition.Y, 120, 90), _PanelEdgeColor * 0.5f);
+                reclaimedEnergyTextPosition = reclaimedPanelPosition + new Vector2(8, 4 + detailFont.LineSpacing);
+                reclaimedCurrencyTextPosition = reclaimedEnergyTextPosition + new Vector2(0, detailFont.LineSpacing);
+                spriteBatch.DrawString(detailFont, LABEL_RECLAIMED, reclaimedPanelPosition + new Vector2(8, 4), FontManager.CaptionColor);
+                spriteBatch.DrawString(detailFont, "+" + TowerManager.ReclaimedAmount + " " + LABEL_ENERGY, reclaimedEnergyTextPosition, FontManager.CountColor);
+                spriteBatch.DrawString(detailFont, "+$" + _reclaimedAmount, reclaimedCurrencyTextPosition, FontManager.CountColor);
+            }
         }
 
         /// <summary>

@@ -326,13 +326,14 @@ namespace MK.Managers
         }
 
         /// <summary>
-        /// Turns off input and marks the HUD complete, then drops the texture references. The
-        /// textures are not disposed here, so whatever loaded them still owns them.
+        /// Turns off input and auto-reclaim and marks the HUD complete, then drops the texture
+        /// references. The textures are not disposed here, so whatever loaded them still owns them.
         /// </summary>
         public static void End()
         {
             _isActive = false;
             _allowInput = false;
+            _autoReclaim = false;
             _isComplete = true;
             _drawTankDestroyMessage = false;
 

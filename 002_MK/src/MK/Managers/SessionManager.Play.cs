@@ -43,7 +43,7 @@ namespace MK.Managers
         /// <summary>
         /// Adds the amount, which may be negative, to the challenge's coin and refreshes the text.
         /// </summary>
-        private static void UpdateGameCurrency(int amount)
+        public static void UpdateGameCurrency(int amount)
         {
             _instance._profile.SessionStatus.CurrentChallenge.GameCoin += amount;
             _gameCurrencyText =
@@ -62,7 +62,8 @@ namespace MK.Managers
         /// <summary>
         /// A frame of the challenge: while it is on, the map, the katz and the towers run and the
         /// challenge checks its objectives; when they end it, it is complete, a win paying the
-        /// water left as coin, and the HUD takes it to its caption.
+        /// water left as coin, the challenge's coin going to the player, and showing the awards,
+        /// and the HUD takes it to its caption.
         /// </summary>
         public static void Update(GameTime gameTime)
         {
@@ -85,6 +86,8 @@ namespace MK.Managers
                     if (hasWon)
                     {
                         UpdateGameCurrency(TowerManager.AvailableWater);
+                        Profile.Player.GameCoin += challenge.GameCoin;
+                        TowerManager.StartShowAward(gameTime);
                     }
                     HudManager.Complete(gameTime, hasWon);
                 }

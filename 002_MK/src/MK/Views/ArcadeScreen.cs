@@ -38,7 +38,7 @@ namespace MK.Views
         protected bool _waitingOnAttackersToLoad;
         protected int _startAttackThreshold;
         protected int _moveWaitThreshold;
-        protected Direction _moveDirection = Direction.UP;
+        protected Direction _moveDirection = Direction.North;
 
         #region Initialization
 

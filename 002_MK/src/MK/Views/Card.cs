@@ -233,9 +233,9 @@ namespace MK.Views
             set { item = value; }
         }
 
-        public ThresholdCounter SpinCounter { get; }
+        public ThresholdCounter SpinCounter { get { return _counters[COUNTER_NAME_SPIN_STOP]; } }
 
-        public ThresholdCounter CoolDownCounter { get; }
+        public ThresholdCounter CoolDownCounter { get { return _counters[COUNTER_NAME_COOLDOWN_WAIT]; } }
 
         protected bool _isNew = true;
         protected int ordinal;
@@ -324,8 +324,21 @@ namespace MK.Views
             }
         }
 
+        /// <summary>
+        /// A card that can be chosen is chosen, and says so to its Selected handlers; one that is
+        /// spinning or cooling down is not.
+        /// </summary>
         public void Choose(GameTime gameTime)
         {
+            if (!canChoose)
+            {
+                return;
+            }
+            isChosen = true;
+            if (Selected != null)
+            {
+                Selected(this, EventArgs.Empty);
+            }
         }
 
         /// <summary>

@@ -137,5 +137,172 @@ namespace MK.Views
         public event EventHandler<EventArgs> Selected;
 
         #endregion Events
+
+        #region Show the kard
+
+        private const int _DescriptionWidth = 520;
+        private Texture2D backgroundTexture;
+        private Texture2D itemTexture;
+
+        /// <summary>
+        /// The kard of the item, over the screen it comes up on.
+        /// </summary>
+        public CardDetailPopup(GameItem gameItem)
+        {
+            this.gameItem = gameItem;
+            IsPopup = true;
+            TransitionOnTime = TimeSpan.FromSeconds(0.2);
+            TransitionOffTime = TimeSpan.FromSeconds(0.2);
+        }
+
+        /// <summary>
+        /// The kard's name, picture and description; what it costs in energy, its durability, and
+        /// how long it takes to recharge.
+        /// </summary>
+        public override void LoadContent()
+        {
+            RALLARIO.Common.Define.Content.BaseItem kard = gameItem.ItemContent;
+            SpriteFont headerFont = FontManager.GetFont(FontManager.HeaderFontIndex);
+            SpriteFont captionFont = FontManager.GetFont(FontManager.CaptionFontIndex);
+            SpriteFont descriptionFont = FontManager.GetFont(FontManager.DescriptionFontIndex);
+            backgroundTexture = ContentCacheManager.GetHudTexture("MenuPanel");
+            heading = kard.Name;
+            description = kard.Description ?? "";
+            specialDescription = kard.SpecialDescription;
+            if (kard.ItemSprite != null)
+            {
+                itemSpriteTextureName = kard.ItemSprite.TextureName;
+                itemTexture = ContentCacheManager.GetTexture(itemSpriteTextureName, true);
+            }
+            energyCostText = TowerManager.GetEnergyCost(kard).ToString();
+            ItemStatisticStatus durability = gameItem.GetStatisticStatus(RALLARIO.Common.Define.Content.ItemStatistic.ItemStatisticType.Durability);
+            durabilityText = durability == null ? "-" : durability.Value.ToString();
+            RALLARIO.Common.Define.Content.ItemAttributeRange recharge = kard.GetItemAttribute(RALLARIO.Common.Define.Content.ItemAttribute.ItemAttributeType.Rechargeable);
+            speedText = (recharge == null ? 0 : recharge.Range.Minimum / 1000f) + "s";
+
+            backgroundPosition = new Vector2(300, 120);
+            headerPosition = backgroundPosition + new Vector2(40, 30);
+            itemSpritePosition = headerPosition + new Vector2(0, headerFont.LineSpacing + 16);
+            descriptionPosition = itemSpritePosition + new Vector2(96, 0);
+            descriptionLines = wrap(descriptionFont, description, _DescriptionWidth - 96);
+            specialDescriptionLines = wrap(descriptionFont, specialDescription ?? "", _DescriptionWidth);
+            costHeaderPosition = itemSpritePosition + new Vector2(0, 120);
+            costHeaderSize = captionFont.MeasureString(HEADER_COST);
+            costPosition = costHeaderPosition + new Vector2(costHeaderSize.X + 12, 0);
+            durabilityHeaderPosition = costHeaderPosition + new Vector2(0, captionFont.LineSpacing + 4);
+            durabilityHeaderSize = captionFont.MeasureString(HEADER_DURABILITY);
+            movementSpeedHeaderPosition = durabilityHeaderPosition + new Vector2(0, captionFont.LineSpacing + 4);
+            movementSpeedHeaderSize = captionFont.MeasureString(HEADER_SPEED);
+            specialDescriptionPosition = movementSpeedHeaderPosition + new Vector2(0, captionFont.LineSpacing + 12);
+            legendPosition = specialDescriptionPosition + new Vector2(0, specialDescriptionLines.Count * descriptionFont.LineSpacing + 20);
+
+            continueButton = new ImageButton();
+            continueButton.ActiveTexture = ContentCacheManager.GetHudTexture("ButtonABlueUp");
+            continueButton.SelectedTexture = continueButton.ActiveTexture;
+            continueButton.InactiveTexture = continueButton.ActiveTexture;
+            continueButton.Font = captionFont;
+            continueButton.Text = btnAText;
+            continueButton.TextOffset = new Vector2(continueButton.ActiveTexture.Width + 8, (continueButton.ActiveTexture.Height - captionFont.LineSpacing) / 2);
+            continueButton.TextColorNotSelected = FontManager.DisplayColor;
+            continueButton.Position = legendPosition;
+            continueButton.IsActive = true;
+            continueButton.Selected += ContinueButtonSelected;
+        }
+
+        private static List<string> wrap(SpriteFont font, string text, int width)
+        {
+            List<string> lines = new List<string>();
+            string line = "";
+            foreach (string word in text.Split(' '))
+            {
+                string candidate = line.Length == 0 ? word : line + " " + word;
+                if (line.Length > 0 && font.MeasureString(candidate).X > width)
+                {
+                    lines.Add(line);
+                    line = word;
+                }
+                else
+                {
+                    line = candidate;
+                }
+            }
+            if (line.Length > 0)
+                lines.Add(line);
+            return lines;
+        }
+
+        public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
+        {
+            base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
+            continueButton.Update(gameTime);
+        }
+
+        /// <summary>
+        /// Ok, or a click on Continue, accepts the kard; Back cancels. Either closes the popup.
+        /// </summary>
+        public override void HandleInput(GameTime gameTime)
+        {
+            if (InputManager.IsActionTriggered(InputManager.Action.Ok))
+            {
+                ContinueButtonSelected(this, EventArgs.Empty);
+                return;
+            }
+            if (InputManager.IsActionTriggered(InputManager.Action.Back))
+            {
+                ExitScreen();
+                if (Cancelled != null)
+                    Cancelled(this, EventArgs.Empty);
+                return;
+            }
+            continueButton.HandleInput(gameTime);
+        }
+
+        void ContinueButtonSelected(object sender, EventArgs e)
+        {
+            ExitScreen();
+            if (Selected != null)
+                Selected(this, EventArgs.Empty);
+            if (Accepted != null)
+                Accepted(this, EventArgs.Empty);
+        }
+
+        public override void Draw(GameTime gameTime)
+        {
+            SpriteBatch spriteBatch = ScreenManager.SpriteBatch;
+            SpriteFont headerFont = FontManager.GetFont(FontManager.HeaderFontIndex);
+            SpriteFont captionFont = FontManager.GetFont(FontManager.CaptionFontIndex);
+            SpriteFont descriptionFont = FontManager.GetFont(FontManager.DescriptionFontIndex);
+            float alpha = TransitionAlpha / 255f;
+
+            ScreenManager.StartSpriteBatch();
+            spriteBatch.Draw(backgroundTexture, new Rectangle(0, 0, (int)ScreenManager.ScreenBaseDimensions.X, (int)ScreenManager.ScreenBaseDimensions.Y), Color.Black * (0.6f * alpha));
+            spriteBatch.Draw(backgroundTexture, new Rectangle((int)backgroundPosition.X, (int)backgroundPosition.Y, _DescriptionWidth + 80,
+                (int)(legendPosition.Y - backgroundPosition.Y) + 80), Color.DarkSlateBlue * alpha);
+            spriteBatch.DrawString(headerFont, heading, headerPosition, FontManager.TitleColor * alpha);
+            if (itemTexture != null)
+                spriteBatch.Draw(itemTexture, new Rectangle((int)itemSpritePosition.X, (int)itemSpritePosition.Y, 80, 80), Color.SteelBlue * alpha);
+            Vector2 position = descriptionPosition;
+            foreach (string line in descriptionLines)
+            {
+                spriteBatch.DrawString(descriptionFont, line, position, FontManager.DescriptionColor * alpha);
+                position.Y += descriptionFont.LineSpacing;
+            }
+            spriteBatch.DrawString(captionFont, HEADER_COST, costHeaderPosition, FontManager.CaptionColor * alpha);
+            spriteBatch.DrawString(captionFont, energyCostText, costPosition, FontManager.CountColor * alpha);
+            spriteBatch.DrawString(captionFont, HEADER_DURABILITY, durabilityHeaderPosition, FontManager.CaptionColor * alpha);
+            spriteBatch.DrawString(captionFont, durabilityText, durabilityHeaderPosition + new Vector2(durabilityHeaderSize.X + 12, 0), FontManager.CountColor * alpha);
+            spriteBatch.DrawString(captionFont, HEADER_SPEED, movementSpeedHeaderPosition, FontManager.CaptionColor * alpha);
+            spriteBatch.DrawString(captionFont, speedText, movementSpeedHeaderPosition + new Vector2(movementSpeedHeaderSize.X + 12, 0), FontManager.CountColor * alpha);
+            position = specialDescriptionPosition;
+            foreach (string line in specialDescriptionLines)
+            {
+                spriteBatch.DrawString(descriptionFont, line, position, FontManager.ModifierColor * alpha);
+                position.Y += descriptionFont.LineSpacing;
+            }
+            continueButton.Draw(spriteBatch, TransitionAlpha);
+            ScreenManager.EndSpriteBatch();
+        }
+
+        #endregion Show the kard
     }
 }

@@ -48,7 +48,7 @@ namespace MK.Views
         }
 
 
-        public ThresholdCounter SpinCounter { get; }
+        public ThresholdCounter SpinCounter { get { return _counters[COUNTER_NAME_SPIN_STOP]; } }
         
         public event EventHandler<EventArgs> SpinStart;
         public event EventHandler<EventArgs> SpinStop;
@@ -57,6 +57,18 @@ namespace MK.Views
         #endregion
 
         #region Public Methods
+
+        /// <summary>
+        /// The spin's end lets the tumbler be chosen and tells the tumbler's own SpinStop handlers.
+        /// </summary>
+        protected override void handleSpinStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            canChoose = true;
+            if (SpinStop != null)
+            {
+                SpinStop(this, EventArgs.Empty);
+            }
+        }
 
         /// <summary>
         /// Unlike Card.StartSpin, a zero or negative delay is not replaced by a default, no

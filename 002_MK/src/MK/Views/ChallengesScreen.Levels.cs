@@ -10,7 +10,8 @@ namespace MK.Views
 {
     /// <summary>
     /// The stages as tabs, a page each, and the grid of their challenges: a free challenge chosen
-    /// is loaded and played, one past the trial's free challenges asks to buy the game.
+    /// is loaded and played (after its kardz are chosen, when they are selected), one past the
+    /// trial's free challenges asks to buy the game.
     /// </summary>
     public partial class ChallengesScreen
     {
@@ -185,13 +186,20 @@ namespace MK.Views
         }
 
         /// <summary>
-        /// The level chosen becomes the session's challenge, and it loads to be played.
+        /// The level chosen becomes the session's challenge: one whose kardz are selected goes to
+        /// the tower select screen first, any other loads to be played.
         /// </summary>
         void LevelEntrySelected(object sender, EventArgs e)
         {
             _isChallengeSelected = true;
             AudioManager.PlayCue("Continue");
             SessionManager.CurrentSession.SelectChallenge(_selectedStageIndex, menuEntries.IndexOf((MenuEntry)sender));
+            if (SessionManager.CurrentSession.CurrentChallenge.ChallengeData.ItemSelectionMethod == Challenge.ItemSelectionMethodOptions.SELECT)
+            {
+                ExitScreen();
+                ScreenManager.AddScreen(new TowerSelectScreen());
+                return;
+            }
             LoadingScreen.Load(ScreenManager, true, new GameplayScreen());
         }
 

@@ -37,6 +37,14 @@ namespace MK.Views
             optionsMenuEntry.Selected += OptionsMenuEntrySelected;
             MenuEntries.Add(optionsMenuEntry);
 
+            MenuEntry miniGamesMenuEntry = new MenuEntry("Mini Games");
+            miniGamesMenuEntry.Selected += MiniGamesMenuEntrySelected;
+            MenuEntries.Add(miniGamesMenuEntry);
+
+            MenuEntry helpMenuEntry = new MenuEntry("Help");
+            helpMenuEntry.Selected += HelpMenuEntrySelected;
+            MenuEntries.Add(helpMenuEntry);
+
             MenuEntry exitMenuEntry = new MenuEntry("Exit");
             exitMenuEntry.Selected += ExitMenuEntrySelected;
             MenuEntries.Add(exitMenuEntry);
@@ -80,6 +88,27 @@ namespace MK.Views
         void OptionsMenuEntrySelected(object sender, EventArgs e)
         {
             ScreenManager.AddScreen(new OptionsScreen());
+        }
+
+        /// <summary>
+        /// The mini games are played in a session of their own, with the profile chosen, if any.
+        /// </summary>
+        void MiniGamesMenuEntrySelected(object sender, EventArgs e)
+        {
+            ProfileState profile = StorageManager.CurrentProfile;
+            ExitScreen();
+            SessionManager.StartNewSession(ScreenManager);
+            if (profile != null)
+            {
+                SessionManager.SetProfile(profile);
+                profile.Resume();
+            }
+            ScreenManager.AddScreen(new MiniGamesScreen());
+        }
+
+        void HelpMenuEntrySelected(object sender, EventArgs e)
+        {
+            ScreenManager.AddScreen(new HelpScreen());
         }
 
         void ExitMenuEntrySelected(object sender, EventArgs e)

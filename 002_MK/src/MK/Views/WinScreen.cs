@@ -57,6 +57,29 @@ namespace MK.Views
         }
         #endregion
 
+        private Texture2D panelTexture;
+
+        public WinScreen()
+        {
+            TransitionOnTime = TimeSpan.FromSeconds(0.5);
+            TransitionOffTime = TimeSpan.FromSeconds(0.5);
+        }
+
+        public override void LoadContent()
+        {
+            panelTexture = ContentCacheManager.GetHudTexture("MenuPanel");
+            panelPosition = new Vector2(340, 140);
+
+            MenuEntry mainMenuEntry = new MenuEntry("Main Menu");
+            mainMenuEntry.Selected += MainMenuEntrySelected;
+            mainMenuEntry.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
+            mainMenuEntry.SelectedTextColor = FontManager.MenuSelectedColor;
+            mainMenuEntry.NotSelectedTextColor = FontManager.MenuNotSelectedColor;
+            mainMenuEntry.Position = panelPosition + new Vector2(40, 360);
+            MenuEntries.Add(mainMenuEntry);
+        }
+
+
         #region Update / Draw
         /// <summary>
         /// Updates the screen.
@@ -82,6 +105,31 @@ namespace MK.Views
             }
 
             base.HandleInput(gameTime);
+        }
+
+        /// <summary>
+        /// The panel with the win, the respect and where to send the brag, over the menu.
+        /// </summary>
+        public override void Draw(GameTime gameTime)
+        {
+            SpriteBatch spriteBatch = ScreenManager.SpriteBatch;
+            SpriteFont headerFont = FontManager.GetFont(FontManager.HeaderFontIndex);
+            SpriteFont captionFont = FontManager.GetFont(FontManager.CaptionFontIndex);
+            float alpha = TransitionAlpha / 255f;
+
+            ScreenManager.StartSpriteBatch();
+            spriteBatch.Draw(panelTexture, new Rectangle((int)panelPosition.X, (int)panelPosition.Y, 600, 440), Color.DarkSlateBlue * alpha);
+            Vector2 position = panelPosition + new Vector2(40, 40);
+            spriteBatch.DrawString(headerFont, _MESSAGE_YOU_WIN, position, FontManager.TitleColor * alpha);
+            position.Y += headerFont.LineSpacing + 16;
+            spriteBatch.DrawString(headerFont, _MESSAGE_RESPECT, position, FontManager.HighlightColor * alpha);
+            position.Y += headerFont.LineSpacing + 40;
+            spriteBatch.DrawString(captionFont, _MESSAGE_CONTACT_US_1, position, FontManager.CaptionColor * alpha);
+            position.Y += captionFont.LineSpacing;
+            spriteBatch.DrawString(captionFont, _MESSAGE_CONTACT_US_2, position, FontManager.CaptionColor * alpha);
+            ScreenManager.EndSpriteBatch();
+
+            base.Draw(gameTime);
         }
         #endregion
     }

@@ -1,0 +1,186 @@
+using System;
+using System.IO;
+using System.Linq;
+using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.Input;
+using RALLARIO.Common.Define.Content;
+using Xunit;
+using MK.Characters;
+using MK.Managers;
+using MK.Storage;
+using MK.Views;
+using CALNELIA.Managers;
+using CALNELIA.Storage;
+using CALNELIA.Views;
+
+namespace MK.Tests
+{
+    /// <summary>
+    /// R&amp;D bought from the tower select screen, the help's two books, and the game won.
+    /// </summary>
+    [Collection("Play")]
+    public class BuildHelpWinTests : IDisposable
+    {
+        private readonly GameFixture fixture;
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "mk-build-" + Guid.NewGuid().ToString("N"));
+        private readonly ProfileState profile;
+
+        public BuildHelpWinTests(GameFixture fixture)
+        {
+            this.fixture = fixture;
+            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, folder);
+            StorageManager.IsNoSaveSelected = false;
+            StorageManager.LoadGameState();
+            SessionManager.StartNewSession(Screens);
+            profile = new ProfileState();
+            profile.SetProfileName("Ida");
+            profile.Player.PlayerName = "Ida";
+            StorageManager.SetCurrentProfile(profile);
+            SessionManager.SetProfile(profile);
+            profile.Resume();
+            TowerManager.ChosenCards.Clear();
+        }
+
+        public void Dispose()
+        {
+            SessionManager.EndGame();
+            foreach (GameScreen screen in Screens.GetScreens())
+                Screens.RemoveScreen(screen);
+            Screens.AddScreen(new MainMenuScreen());
+            StorageManager.SetCurrentProfile(null);
+            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
+            if (Directory.Exists(folder))
+                Directory.Delete(folder, true);
+        }
+
+        private ScreenManager Screens
+        {
+            get { return fixture.Game.ScreenManager; }
+        }
+
+        private GameScreen Top
+        {
+            get { return Screens.GetScreens().Last(screen => !screen.IsExiting); }
+        }
+
+        private void Frame()
+        {
+            GameTime time = fixture.Press();
+            Screens.Update(time);
+            Screens.Draw(time);
+        }
+
+        private void Press(Keys key)
+        {
+            Top.HandleInput(fixture.Press());
+            Top.HandleInput(fixture.Press(key));
+            Frame();
+        }
+
+        /// <summary>
+        /// From the challenges to the first challenge's tower select, Y to the R&amp;D board, X on
+        /// the first idea, A for Yes.
+        /// </summary>
+        private TowerSelectScreen BuyFirstIdea()
+        {
+            Screens.AddScreen(new ChallengesScreen());
+            Press(Keys.Enter);
+            TowerSelectScreen select = Assert.Single(Screens.GetScreens().OfType<TowerSelectScreen>());
+            Press(Keys.Y);
+            BuildScreen build = Assert.IsType<BuildScreen>(Top);
+            Assert.Equal("WindMill", build.AvailableCards.First().Text);
+            Press(Keys.X);
+            Assert.IsType<BlueprintPopup>(Top);
+            Press(Keys.Enter);
+            return select;
+        }
+
+        [Fact]
+        public void AnIdeaBoughtOnTheBoardCostsItsValueInCoinAndJoinsTheKardzOnTowerSelect()
+        {
+            profile.Player.GameCoin = 50;
+            TowerSelectScreen select = BuyFirstIdea();
+
+            Assert.Equal(30, profile.Player.GameCoin);
+            Assert.Contains("WindMill", profile.Player.InventoryContentNames);
+            Assert.Contains(select.AvailableCards, card => card.Text == "WindMill");
+            BuildScreen build = Assert.IsType<BuildScreen>(Top);
+            Assert.DoesNotContain(build.AvailableCards, card => card.Text == "WindMill");
+
+            // The purchase is saved with the profile.
+            ProfileState saved = StorageManager.GetSavedProfiles().Single(p => p.ProfileName == "Ida");
+            Assert.Equal(30, saved.Player.GameCoin);
+            Assert.Contains("WindMill", saved.Player.InventoryContentNames);
+
+            Press(Keys.Escape);
+            Assert.IsType<TowerSelectScreen>(Top);
+        }
+
+        [Fact]
+        public void AnIdeaCostingMoreCoinThanThePlayerHasIsRefused()
+        {
+            profile.Player.GameCoin = 19;
+            TowerSelectScreen select = BuyFirstIdea();
+
+            Assert.Equal(19, profile.Player.GameCoin);
+            Assert.DoesNotContain("WindMill", profile.Player.InventoryContentNames ?? new System.Collections.Generic.List<string>());
+            Assert.DoesNotContain(select.AvailableCards, card => card.Text == "WindMill");
+            Assert.Contains(Assert.IsType<BuildScreen>(Top).AvailableCards, card => card.Text == "WindMill");
+        }
+
+        [Fact]
+        public void HelpFromTheMainMenuListsTheShippedKardzAndKatzOfItsData()
+        {
+            foreach (GameScreen screen in Screens.GetScreens())
+                Screens.RemoveScreen(screen);
+            Screens.AddScreen(new MainMenuScreen());
+            Frame();
+            Press(Keys.Up);
+            Press(Keys.Up);
+            Press(Keys.Enter);
+            HelpScreen help = Assert.IsType<HelpScreen>(Top);
+
+            KatzAndKardz data = fixture.Game.Content.Load<KatzAndKardz>("Content\\Help\\KatzAndKardz");
+            Assert.Equal(data.KardzHelpItems.Select(kard => kard.Name), help.AvailableCards.Select(card => card.Text));
+            foreach (KardzHelp kard in data.KardzHelpItems)
+                Assert.Equal(kard.Name, ContentCacheManager.GetItemContent(kard.Name).Name);
+            Assert.Equal(new[] { "WalkingKatz", "FlyingKatz" }, data.KatzHelpItems.Select(katz => katz.Name));
+            foreach (KatzHelp katz in data.KatzHelpItems)
+                Assert.Equal(katz.Name, fixture.Game.Content.Load<OpponentContent>("Content\\Characters\\" + katz.Name).Name);
+
+            Press(Keys.E);
+            Press(Keys.Right);
+            Press(Keys.Enter);
+            Press(Keys.Escape);
+            Assert.Same(help, Top);
+            Press(Keys.Escape);
+            Assert.True(help.IsExiting);
+        }
+
+        [Fact]
+        public void WinningTheLastChallengeOfTheLastStageWinsTheGameAndBackLeadsToTheMainMenu()
+        {
+            SessionState session = SessionManager.CurrentSession;
+            int lastStage = session.Stages.Count - 1;
+            session.SelectChallenge(lastStage, session.Stages[lastStage].ChallengeStates.Count - 1);
+            SessionManager.LoadChallenge();
+            SessionManager.StartChallenge();
+            for (int time = 0; time < 300000 && !HudManager.IsCompleting; time += 16)
+            {
+                GameTime gameTime = new GameTime(TimeSpan.FromMilliseconds(time), TimeSpan.FromMilliseconds(16));
+                SessionManager.Update(gameTime);
+                foreach (GameCharacter katz in CharacterManager.Characters.Where(katz => !katz.IsDestroyed))
+                    katz.Damage(gameTime, -1000);
+            }
+            Assert.True(HudManager.HasWon);
+            Assert.True(session.IsGameWon);
+
+            Screens.AddScreen(new CardsScreen(true));
+            for (int i = 0; i < 10 && !(Top is WinScreen); i++)
+                Press(Keys.Enter);
+            Assert.IsType<WinScreen>(Top);
+            Press(Keys.Escape);
+            Assert.IsType<MainMenuScreen>(Assert.Single(Screens.GetScreens()));
+        }
+    }
+}
