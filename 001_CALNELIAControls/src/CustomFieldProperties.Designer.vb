@@ -1,6 +1,6 @@
 Namespace CALNELIA.Controls
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class CustomNumericFieldProperties
+Partial Class CustomFieldProperties
     Inherits CALNELIA.Interfaces.FormBase
 
     'Form overrides dispose to clean up the component list.
@@ -140,7 +140,7 @@ Partial Class CustomNumericFieldProperties
         Me.btnCancel.Text = "&Cancel"
         Me.btnCancel.UseVisualStyleBackColor = True
         '
-        'CustomNumericFieldProperties
+        'CustomFieldProperties
         '
         Me.AcceptButton = Me.btnOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -159,9 +159,7 @@ Partial Class CustomNumericFieldProperties
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
-        Me.Name = "CustomNumericFieldProperties"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "Numeric Field Properties"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
