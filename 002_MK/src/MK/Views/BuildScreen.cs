@@ -408,25 +408,5 @@ namespace MK.Views
             ScreenManager.EndSpriteBatch();
         }
 
-        private static List<string> wrap(SpriteFont font, string text, int width)
-        {
-            List<string> lines = new List<string>();
-            string line = "";
-            foreach (string word in text.Split(' '))
-            {
-                string candidate = line.Length == 0 ? word : line + " " + word;
-                if (line.Length > 0 && font.MeasureString(candidate).X > width)
-                {
-                    lines.Add(line);
-                    line = word;
-                }
-                else
-                {
-                    line = candidate;
-                }
-            }
-            lines.Add(line);
-            return lines;
-        }
     }
 }

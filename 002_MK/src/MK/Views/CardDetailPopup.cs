@@ -209,27 +209,6 @@ namespace MK.Views
             continueButton.Selected += ContinueButtonSelected;
         }
 
-        private static List<string> wrap(SpriteFont font, string text, int width)
-        {
-            List<string> lines = new List<string>();
-            string line = "";
-            foreach (string word in text.Split(' '))
-            {
-                string candidate = line.Length == 0 ? word : line + " " + word;
-                if (line.Length > 0 && font.MeasureString(candidate).X > width)
-                {
-                    lines.Add(line);
-                    line = word;
-                }
-                else
-                {
-                    line = candidate;
-                }
-            }
-            if (line.Length > 0)
-                lines.Add(line);
-            return lines;
-        }
 
         public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
         {

@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.Graphics;
 
 using MK.Managers;
 
@@ -59,6 +61,31 @@ namespace MK.Views
             }
 
             return true;
+        }
+
+        /// <summary>
+        /// Breaks the text at spaces into lines no wider than width in the font given.
+        /// </summary>
+        protected static List<string> wrap(SpriteFont font, string text, int width)
+        {
+            List<string> lines = new List<string>();
+            string line = "";
+            foreach (string word in text.Split(' '))
+            {
+                string candidate = line.Length == 0 ? word : line + " " + word;
+                if (line.Length > 0 && font.MeasureString(candidate).X > width)
+                {
+                    lines.Add(line);
+                    line = word;
+                }
+                else
+                {
+                    line = candidate;
+                }
+            }
+            if (line.Length > 0)
+                lines.Add(line);
+            return lines;
         }
 
         /// <summary>
