@@ -111,7 +111,7 @@ namespace MK.Tests
 
             Assert.NotNull(Screens["GameplayScreen"]);
             Assert.DoesNotContain(challenges, Screens.GetScreens());
-            Assert.Equal("HoldOut", Current.ChallengeData.Name);
+            Assert.Equal("T.1", Current.ChallengeData.Name);
             Assert.Equal("Backyard", TileManager.Map.MapData.Name);
         }
 

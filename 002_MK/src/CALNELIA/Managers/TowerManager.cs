@@ -1013,20 +1013,21 @@ namespace CALNELIA.Managers
         }
 
         /// <summary>
-        /// DaBomb goes off on the tower on the tile, one that may be reclaimed; it is picked up
-        /// when the bomb has done.
+        /// DaBomb goes off on the item on the tile, one that may be reclaimed (a shield or a
+        /// Reclaimable only when it says so); it is picked up when the bomb has done.
         /// </summary>
         private static void dropDaBomb(GameTime gameTime, Point gameTile)
         {
             if (!IsDaBombAvailable || _isDaBombDropped)
                 return;
-            Tower tower = GetTowerAt(gameTile) as Tower;
-            Reclaimable reclaimable = tower as Reclaimable;
-            if (tower == null || (reclaimable != null && !reclaimable.CanReclaim))
+            GameItem item = GetTowerAt(gameTile);
+            Reclaimable reclaimable = item as Reclaimable;
+            Shield shield = item as Shield;
+            if (item == null || (reclaimable != null && !reclaimable.CanReclaim) || (shield != null && !shield.CanReclaim))
                 return;
 
-            _daBombed = tower;
-            daBombedId = tower.Id;
+            _daBombed = item as Tower;
+            daBombedId = item.Id;
             place(_daBomb, gameTile);
             _daBomb.StartReclaim(gameTime);
             _isDaBombDropped = true;

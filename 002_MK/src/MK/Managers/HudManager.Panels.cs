@@ -182,6 +182,7 @@ namespace MK.Managers
                 return;
 
             _counters.Update(gameTime);
+            AssistManager.Update(gameTime);
 
             if (_autoReclaim)
             {
@@ -232,12 +233,12 @@ namespace MK.Managers
                 return;
             }
 
-            if (InputManager.IsActionTriggered(InputManager.Action.PreviousTower))
+            if (InputManager.IsActionTriggered(InputManager.Action.PreviousTower) && AssistManager.HUDAllowTowerSelect)
                 TowerManager.SelectTowerCard(gameTime, TowerManager.SelectedTowerCardIndex - 1);
-            if (InputManager.IsActionTriggered(InputManager.Action.NextTower))
+            if (InputManager.IsActionTriggered(InputManager.Action.NextTower) && AssistManager.HUDAllowTowerSelect)
                 TowerManager.SelectTowerCard(gameTime, TowerManager.SelectedTowerCardIndex + 1);
-            bool isBombToggled = InputManager.IsActionTriggered(InputManager.Action.DaBomb);
-            if (InputManager.WasLMouseClicked)
+            bool isBombToggled = InputManager.IsActionTriggered(InputManager.Action.DaBomb) && AssistManager.HUDAllowBombSelect;
+            if (InputManager.WasLMouseClicked && AssistManager.HUDAllowTowerSelect)
             {
                 for (int i = 0; i < TowerManager.ChosenCards.Count; i++)
                 {
@@ -247,6 +248,9 @@ namespace MK.Managers
                         TowerManager.SelectTowerCard(gameTime, i);
                     }
                 }
+            }
+            if (InputManager.WasLMouseClicked && AssistManager.HUDAllowBombSelect)
+            {
                 if (InputManager.WasLMouseClicked && daBombSelectionArea.Contains(InputManager.MouseAtLMouseClicked))
                 {
                     InputManager.TakeLMouseClicked();
@@ -272,9 +276,12 @@ namespace MK.Managers
                 InputManager.TakeLMouseClicked();
                 tile = TileManager.GetGameTile(InputManager.MouseAtLMouseClicked - TileManager.MapOriginPosition);
             }
-            selectTile(tile);
+            if (AssistManager.HUDAllowTileSelect)
+                selectTile(tile);
 
-            if (InputManager.IsActionTriggered(InputManager.Action.UseItem))
+            Rectangle dropArea = AssistManager.HUDRequireTowerDropArea;
+            if (InputManager.IsActionTriggered(InputManager.Action.UseItem) && AssistManager.HUDAllowTowerDrop
+                && (dropArea.IsEmpty || dropArea.Contains(_selectedGameTilePoint)))
                 useTile(gameTime);
         }
 
@@ -356,6 +363,16 @@ namespace MK.Managers
                 drawHUDMessage(spriteBatch, headerFont, _completeCaption, getMessageDuration(_completeCaption));
             else if (_drawHerdAlertBanner)
                 drawHerdAlertBanner(spriteBatch);
+            else
+                AssistManager.Draw(gameTime, spriteBatch);
+        }
+
+        /// <summary>
+        /// The DaBomb panel, where the assists point.
+        /// </summary>
+        internal static Rectangle DaBombSelectionArea
+        {
+            get { return daBombSelectionArea; }
         }
 
         /// <summary>
