@@ -355,5 +355,50 @@ namespace MK.Tests
             Run(null, 40016, 45000);
             Assert.Equal(40 + pumped, TowerManager.AvailableEnergy);
         }
+
+        /// <summary>
+        /// Enter on the HUD, as the game play screen hands it the input.
+        /// </summary>
+        private void UseItem()
+        {
+            HudManager.HandleInput(fixture.Press());
+            HudManager.HandleInput(fixture.Press(Keys.Enter));
+        }
+
+        [Fact]
+        public void AWindMillPumpsOnlyWhileTheWindCapturedAndDroppedOnItLasts()
+        {
+            GameTime gameTime = Start(0);
+            Point puddle = new Point(3, 2);
+            Build(gameTime, "WindMill", puddle);
+            Build(gameTime, "Tank", new Point(2, 2));
+            SourceTap mill = Assert.IsType<SourceTap>(TowerManager.GetTowerAt(puddle));
+            Assert.True(mill.NeedsWind);
+            gameTime = Run(null, 16, 4500);
+            Assert.Equal(0, TowerManager.AvailableWater);
+
+            // A wind blows in from the far end of a lane; the cursor on its tile captures it.
+            Wind wind = Assert.Single(TowerManager.ActiveWind);
+            Vector2 blown = wind.Position;
+            gameTime = Run(null, 4516, 5000);
+            Assert.True(wind.Position.X < blown.X);
+            HudManager.SetSelectedGameTilePoint(wind.GameTile);
+            UseItem();
+            Assert.Same(wind, TowerManager.CapturedWind);
+            Assert.Empty(TowerManager.ActiveWind);
+
+            // Dropped anywhere but on a wind mill it stays captured; on the mill it turns it.
+            HudManager.SetSelectedGameTilePoint(new Point(5, 5));
+            UseItem();
+            Assert.Same(wind, TowerManager.CapturedWind);
+            HudManager.SetSelectedGameTilePoint(puddle);
+            UseItem();
+            Assert.Null(TowerManager.CapturedWind);
+            Assert.True(wind.IsDropped);
+            int lasts = wind.GetStatisticStatus(ItemStatistic.ItemStatisticType.Durability).CurrentValue;
+            Run(null, 5016, 5016 + 1000 * (lasts + 2));
+            Assert.Equal(3 * lasts, TowerManager.AvailableWater);
+            Assert.DoesNotContain(wind, TowerManager.ActiveWind);
+        }
     }
 }

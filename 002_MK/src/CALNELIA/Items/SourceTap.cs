@@ -51,6 +51,15 @@ namespace CALNELIA.Items
 		#endregion
 
 		#region Init and Term
+		/// <summary>
+		/// A tap that is not automated, a wind mill, needs wind to pump.
+		/// </summary>
+		public override void Init()
+		{
+			base.Init();
+			this._needsWind = !this.isAutomated;
+		}
+
 		public override void Term()
 		{
 			base.Term();

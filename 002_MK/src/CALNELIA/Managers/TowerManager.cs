@@ -692,6 +692,21 @@ namespace CALNELIA.Managers
         {
             // Replaces any previously captured wind. The wind is not added to ActiveWind here.
             _capturedWind = wind;
+            _capturedWindId = wind.Id;
+            wind.Capture(gameTime);
+            _activeWind.Remove(wind);
+        }
+
+        /// <summary>
+        /// The captured wind is dropped on a wind mill, which pumps while the wind lasts.
+        /// </summary>
+        public static void DropWind(GameTime gameTime, SourceTap tap)
+        {
+            if (_capturedWind == null || !tap.NeedsWind)
+                return;
+            _capturedWind.Drop(gameTime, tap.GameTile);
+            _activeWind.Add(_capturedWind);
+            _capturedWind = null;
         }
 
         /// <summary>
@@ -760,10 +775,17 @@ namespace CALNELIA.Managers
         private const string _CARD_TEXTURE_NAME = "Cards\\Kard";
         private const string _DABOMB_CONTENT_NAME = "DaBomb";
         private const string _PROJECTILE_CONTENT_NAME = "WaterBall";
+        private const string _WIND_CONTENT_NAME = "Wind";
+
+        /// <summary>
+        /// Milliseconds between two winds, while a wind mill needs one.
+        /// </summary>
+        private const int _WIND_WAIT_TIME = 4000;
 
         static ThresholdCounters _counters = new ThresholdCounters();
         static string COUNTER_NAME_CYCLE_WAIT = "CYCLE_WAIT";
         static string COUNTER_NAME_DABOMB_WAIT = "DABOMB_WAIT";
+        static string COUNTER_NAME_WIND_WAIT = "WIND_WAIT";
 
         /// <summary>
         /// The energy a kard costs to construct: its Powerable attribute.
@@ -835,6 +857,8 @@ namespace CALNELIA.Managers
                     return new Shooter(item);
                 case BaseItem.ItemType.Block:
                     return new LaneBlock(item);
+                case BaseItem.ItemType.Wind:
+                    return new Wind(item);
                 default:
                     return null;
             }
@@ -1034,6 +1058,27 @@ namespace CALNELIA.Managers
             _counters.Start(COUNTER_NAME_DABOMB_WAIT, gameTime, _DABOMB_WAIT_TIME);
         }
 
+        /// <summary>
+        /// While a wind mill needs wind and none flies or is captured, a wind blows in from the
+        /// far end of a lane and glides across it.
+        /// </summary>
+        private static void handleWindWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            GameTime gameTime = gameModificationArgs.Value;
+            bool isWindNeeded = _activeTaps.Exists(delegate(SourceTap tap) { return tap.NeedsWind; });
+            if (isWindNeeded && _capturedWind == null && !_activeWind.Exists(delegate(Wind wind) { return !wind.IsDropped; }))
+            {
+                Point dimensions = TileManager.Map.MapData.MapDimensions;
+                int lane = random.Next(dimensions.Y);
+                Wind wind = (Wind)createItem(ContentCacheManager.GetItemContent(_WIND_CONTENT_NAME));
+                wind.Init();
+                place(wind, new Point(dimensions.X - 1, lane));
+                wind.StartGlide(gameTime, TileManager.GetPosition(new Point(0, lane)));
+                _activeWind.Add(wind);
+            }
+            _counters.Start(COUNTER_NAME_WIND_WAIT, gameTime, _WIND_WAIT_TIME);
+        }
+
         private static void handleDaBombWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
         {
             Pickup(gameModificationArgs.Value, daBombedId);
@@ -1072,7 +1117,8 @@ namespace CALNELIA.Managers
         {
             foreach (SourceTap tap in _activeTaps)
             {
-                if (tap.IsStarting)
+                Wind wind = _activeWind.Find(delegate(Wind item) { return item.IsDropped && item.GameTile == tap.GameTile; });
+                if (tap.IsStarting || (tap.NeedsWind && wind == null))
                     continue;
                 TowerSource source = getSourceAt(tap.GameTile);
                 int amount = Math.Min(getStatisticValue(tap, ItemStatistic.ItemStatisticType.Energy),
@@ -1082,6 +1128,8 @@ namespace CALNELIA.Managers
                 source.GetStatisticStatus(ItemStatistic.ItemStatisticType.Energy).UpdateStatisticsValue(source.EnergyLevel - amount);
                 _availableWater += amount;
                 updateAvailableEnergy(amount);
+                if (wind != null)
+                    wind.Damage(gameTime, 1);
             }
         }
 
@@ -1327,7 +1375,9 @@ namespace CALNELIA.Managers
             _counters = new ThresholdCounters();
             _counters.Add(COUNTER_NAME_CYCLE_WAIT, handleCycleWaitStop);
             _counters.Add(COUNTER_NAME_DABOMB_WAIT, handleDaBombWaitStop);
+            _counters.Add(COUNTER_NAME_WIND_WAIT, handleWindWaitStop);
             _counters.Start(COUNTER_NAME_CYCLE_WAIT, null, _CYCLE_TIME);
+            _counters.Start(COUNTER_NAME_WIND_WAIT, null, _WIND_WAIT_TIME);
         }
 
         /// <summary>
@@ -1397,7 +1447,7 @@ namespace CALNELIA.Managers
             foreach (T item in items.ToArray())
             {
                 item.Update(gameTime);
-                if (item.CanTerm)
+                if (item.CanTerm || item.IsDestroyed)
                 {
                     item.Term();
                     items.Remove(item);
@@ -1422,6 +1472,11 @@ namespace CALNELIA.Managers
             foreach (Wind wind in _activeWind)
             {
                 wind.Draw(gameTime, spriteBatch);
+            }
+            if (_capturedWind != null)
+            {
+                _capturedWind.SetPosition(TileManager.GetPosition(HudManager.SelectedGameTilePoint));
+                _capturedWind.Draw(gameTime, spriteBatch);
             }
             foreach (Projectile projectile in _activeProjectiles)
             {

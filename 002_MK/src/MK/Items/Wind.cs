@@ -38,6 +38,7 @@ namespace MK.Items
             : base(baseItem)
         {
             _glideSpeed = 5;
+            movePositionThreshold = _MOVE_TIME;
             _originalGameTile = Point.Zero;
             _glideToPosition = Vector2.Zero;
         }
@@ -65,6 +66,66 @@ namespace MK.Items
         static string COUNTER_NAME_CAPTURE_WAIT = "CAPTURE_WAIT";
         protected static string COUNTER_NAME_MOVE_WAIT = "MOVE_WAIT";
         protected int movePositionThreshold;
+
+        /// <summary>
+        /// Milliseconds between two of the wind's glide steps.
+        /// </summary>
+        private const int _MOVE_TIME = 50;
+
+        public bool IsCaptured
+        {
+            get { return _isCaptured; }
+        }
+
+        public bool IsDropped
+        {
+            get { return _isDropped; }
+        }
+
+        /// <summary>
+        /// The wind glides toward the position, _glideSpeed pixels a step.
+        /// </summary>
+        public void StartGlide(GameTime gameTime, Vector2 position)
+        {
+            _isGliding = true;
+            _glideToPosition = position;
+            _counters.Start(COUNTER_NAME_MOVE_WAIT, gameTime, movePositionThreshold);
+        }
+
+        /// <summary>
+        /// A step of the glide while the wind is not captured; wind that got where it glides to
+        /// has flown by and is done.
+        /// </summary>
+        public override void handleMoveWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
+        {
+            if (!_isGliding || _isCaptured)
+                return;
+            Vector2 toGo = _glideToPosition - _position;
+            if (toGo.Length() <= _glideSpeed)
+            {
+                _position = _glideToPosition;
+                _isGliding = false;
+                _canTerm = true;
+                return;
+            }
+            _position += Vector2.Normalize(toGo) * _glideSpeed;
+            Point tileSize = TileManager.Map.ScaledGameTileSize;
+            _gameTile = TileManager.GetGameTile(_position + new Vector2(tileSize.X / 2, tileSize.Y / 2));
+            _counters.Start(COUNTER_NAME_MOVE_WAIT, gameModificationArgs.Value, movePositionThreshold);
+        }
+
+        /// <summary>
+        /// The captured wind dropped on a tile, a wind mill's, where it turns the mill while its
+        /// Durability lasts.
+        /// </summary>
+        public void Drop(GameTime gameTime, Point gameTile)
+        {
+            _isCaptured = false;
+            _isGliding = false;
+            _isDropped = true;
+            SetGameTile(gameTile);
+            SetPosition(TileManager.GetPosition(gameTile));
+        }
 
         /// <summary>
         /// Use the wind aka "Capture" wind in Game world as user grabs

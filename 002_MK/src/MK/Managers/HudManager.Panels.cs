@@ -219,7 +219,8 @@ namespace MK.Managers
         /// Moves the cursor over the map with the cursor actions or a click on a tile; the main
         /// menu action pauses. The previous and next tower actions, or a click on a slot, select
         /// a card; the DaBomb action, or a click on its panel, selects DaBomb or lets it go. Using
-        /// the item claims the collar on the cursor's tile, or else drops DaBomb or the selected
+        /// the item claims the collar on the cursor's tile, drops the captured wind on a wind
+        /// mill there or captures the wind flying there, or else drops DaBomb or the selected
         /// card's kard there.
         /// </summary>
         public static void HandleInput(GameTime gameTime)
@@ -288,9 +289,17 @@ namespace MK.Managers
         private static void useTile(GameTime gameTime)
         {
             ClaimItem collar = CharacterManager.ActiveClaims.Find(delegate(ClaimItem claim) { return claim.GameTile == _selectedGameTilePoint; });
+            Wind wind = TowerManager.ActiveWind.Find(delegate(Wind item) { return !item.IsDropped && item.GameTile == _selectedGameTilePoint; });
+            SourceTap mill = TowerManager.GetTowerAt(_selectedGameTilePoint) as SourceTap;
             Card card = TowerManager.SelectedTowerCard;
             if (collar != null)
                 CharacterManager.Claim(gameTime, collar);
+            else if (TowerManager.CapturedWind != null && mill != null && mill.NeedsWind)
+                TowerManager.DropWind(gameTime, mill);
+            else if (wind != null && TowerManager.CapturedWind == null)
+                TowerManager.CaptureWind(gameTime, wind);
+            else if (AssistManager.HUDRequireCaptureWind || AssistManager.HUDRequireDropWind)
+                return;
             else if (TowerManager.IsBombSelected && TowerManager.IsDaBombAvailable)
                 TowerManager.Construct(gameTime, TowerManager.DaBomb.ItemContent);
             else if (card != null && card.Item is BaseItem)
