@@ -138,5 +138,68 @@ namespace MK.Tests
             Assert.Null(AssistManager.CurrentMessage);
             Assert.True(AssistManager.HUDAllowTowerSelect && AssistManager.HUDAllowBombSelect && AssistManager.HUDAllowTileSelect);
         }
+            /// <summary>
+        /// Moves the HUD's cursor with the arrow keys, as a player does.
+        /// </summary>
+        private void MoveTo(Point tile)
+        {
+            for (int i = 0; i < 40 && HudManager.SelectedGameTilePoint != tile; i++)
+            {
+                Point at = HudManager.SelectedGameTilePoint;
+                Press(at.X < tile.X ? Keys.Right : at.X > tile.X ? Keys.Left : at.Y < tile.Y ? Keys.Down : Keys.Up);
+            }
+        }
+
+        [Fact]
+        public void TheFirstTutorialHoldsTheKatzWhileTheWindMillGoesOnThePuddleAndTheWindCapturedOnTheMill()
+        {
+            GameOptionsManager.Options.SetAssistsOn(true);
+            SessionManager.CurrentSession.SelectChallenge(0, 1);
+            Screens.AddScreen(new GameplayScreen());
+            Frame();
+            Assert.Equal("1.1", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
+            Assert.Equal("WindMill", TowerManager.SelectedTowerCard.Text);
+
+            // The wind mill must go on the puddle: another kard is not selected, another tile not taken.
+            WaitForMessage("Drop the Wind Mill");
+            Assert.Equal(AssistManager.AssistStateOptions.PAUSE, AssistManager.CharacterAssistState);
+            Point puddle = new Point(3, 2);
+            Assert.Equal(new Rectangle(3, 2, 1, 1), AssistManager.HUDRequireTowerDropArea);
+            Press(Keys.E);
+            Assert.Equal("WindMill", TowerManager.SelectedTowerCard.Text);
+            MoveTo(new Point(3, 4));
+            Press(Keys.Enter);
+            Assert.Equal(1, TowerManager.ActiveTowers.Count);
+            MoveTo(puddle);
+            Press(Keys.Enter);
+            Assert.Equal(2, TowerManager.ActiveTowers.Count);
+
+            // A wind that flies by uncaptured asks again; the next one is captured on its tile.
+            WaitForMessage("Good!  Now capture the wind");
+            Assert.True(AssistManager.HUDRequireCaptureWind);
+            RunUntil(() => TowerManager.ActiveWind.Count > 0, 6000);
+            WaitForMessage("If you miss the wind");
+            RunUntil(() => TowerManager.ActiveWind.Count > 0, 6000);
+            global::MK.Items.Wind wind = TowerManager.ActiveWind[0];
+            Point ahead = new Point(wind.GameTile.X - 4, wind.GameTile.Y);
+            MoveTo(ahead);
+            RunUntil(() => wind.GameTile == ahead, 5000);
+            Press(Keys.Enter);
+            Assert.NotNull(TowerManager.CapturedWind);
+
+            // The wind goes only on the mill; then the katz come on again.
+            WaitForMessage("Drop the wind on the Wind Mill");
+            Assert.True(AssistManager.HUDRequireDropWind);
+            MoveTo(new Point(4, 2));
+            Press(Keys.Enter);
+            Assert.NotNull(TowerManager.CapturedWind);
+            MoveTo(puddle);
+            Press(Keys.Enter);
+            Assert.Null(TowerManager.CapturedWind);
+            WaitForMessage("The Water Tank generates");
+            Assert.Equal(AssistManager.AssistStateOptions.NONE, AssistManager.CharacterAssistState);
+            RunUntil(() => TowerManager.AvailableWater > 0, 3000);
+            Assert.True(TowerManager.AvailableWater > 0);
+        }
     }
 }

@@ -37,6 +37,8 @@ namespace MK.Tests
         {
             this.fixture = fixture;
             SessionManager.StartNewSession(Screens);
+            // The tutorials' assists hold the HUD and the katz; these tests play without them.
+            GameOptionsManager.Options.SetAssistsOn(false);
         }
 
         /// <summary>

@@ -43,6 +43,8 @@ namespace MK.Tests
             SessionManager.SetProfile(profile);
             profile.Resume();
             TowerManager.ChosenCards.Clear();
+            // The tutorials' assists hold the HUD and the katz; these tests play without them.
+            GameOptionsManager.Options.SetAssistsOn(false);
         }
 
         public void Dispose()

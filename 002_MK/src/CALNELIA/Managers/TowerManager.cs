@@ -1060,7 +1060,7 @@ namespace CALNELIA.Managers
 
         /// <summary>
         /// While a wind mill needs wind and none flies or is captured, a wind blows in from the
-        /// far end of a lane and glides across it.
+        /// far end of a lane (between the map's border rows) and glides across it.
         /// </summary>
         private static void handleWindWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
         {
@@ -1069,7 +1069,7 @@ namespace CALNELIA.Managers
             if (isWindNeeded && _capturedWind == null && !_activeWind.Exists(delegate(Wind wind) { return !wind.IsDropped; }))
             {
                 Point dimensions = TileManager.Map.MapData.MapDimensions;
-                int lane = random.Next(dimensions.Y);
+                int lane = random.Next(1, dimensions.Y - 1);
                 Wind wind = (Wind)createItem(ContentCacheManager.GetItemContent(_WIND_CONTENT_NAME));
                 wind.Init();
                 place(wind, new Point(dimensions.X - 1, lane));
@@ -1281,8 +1281,9 @@ namespace CALNELIA.Managers
 
         /// <summary>
         /// Readies the manager for a challenge: nothing is built or flies, and no water or energy
-        /// is held. The challenge's map items lie on the map, its cards are dealt (chosen on the
-        /// tower select screen, tumblers, or else its starting kardz) and its awards are ready.
+        /// is held. The challenge's map items lie on the map (a tank among them stands built from
+        /// the start), its cards are dealt (chosen on the tower select screen, tumblers, or else
+        /// its starting kardz) and its awards are ready.
         /// </summary>
         public static void LoadContent()
         {
@@ -1302,12 +1303,19 @@ namespace CALNELIA.Managers
             {
                 if (mapItem.MapContentName != TileManager.Map.MapData.Name)
                     continue;
-                TowerSource source = createItem(ContentCacheManager.GetItemContent(mapItem.ContentName)) as TowerSource;
+                GameItem item = createItem(ContentCacheManager.GetItemContent(mapItem.ContentName));
+                TowerSource source = item as TowerSource;
                 if (source != null)
                 {
                     source.Init();
                     place(source, mapItem.MapPosition);
                     _activeTowerSources.Add(source);
+                }
+                else if (item is SourceContainer)
+                {
+                    item.Init();
+                    place(item, mapItem.MapPosition);
+                    addTower(null, item);
                 }
             }
 

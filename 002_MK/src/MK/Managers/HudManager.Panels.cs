@@ -306,7 +306,7 @@ namespace MK.Managers
                 TowerManager.Construct(gameTime, (BaseItem)card.Item);
         }
 
-        private static Rectangle getSlotArea(int index)
+        internal static Rectangle getSlotArea(int index)
         {
             Vector2 position = _nextSlotPosition + _towerCardOffset * index;
             return new Rectangle((int)position.X, (int)position.Y, (int)(Card.Size.X * chosenCardScale), (int)(Card.Size.Y * chosenCardScale));

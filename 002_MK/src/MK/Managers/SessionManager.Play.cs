@@ -60,10 +60,10 @@ namespace MK.Managers
         }
 
         /// <summary>
-        /// A frame of the challenge: while it is on, the map, the katz and the towers run and the
-        /// challenge checks its objectives; when they end it, it is complete, a win paying the
-        /// water left as coin, the challenge's coin going to the player, and showing the awards,
-        /// and the HUD takes it to its caption.
+        /// A frame of the challenge: while it is on, the map, the katz (unless an assist holds
+        /// them) and the towers run and the challenge checks its objectives; when they end it, it
+        /// is complete, a win paying the water left as coin, the challenge's coin going to the
+        /// player, and showing the awards, and the HUD takes it to its caption.
         /// </summary>
         public static void Update(GameTime gameTime)
         {
@@ -72,7 +72,8 @@ namespace MK.Managers
             {
                 MapManager.Update(gameTime);
                 TileManager.Update(gameTime);
-                CharacterManager.Update(gameTime);
+                if (AssistManager.CharacterAssistState != AssistManager.AssistStateOptions.PAUSE)
+                    CharacterManager.Update(gameTime);
                 TowerManager.Update(gameTime);
 
                 ChallengeState challenge = CurrentSession.CurrentChallenge;
