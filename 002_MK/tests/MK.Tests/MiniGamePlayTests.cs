@@ -92,7 +92,7 @@ namespace MK.Tests
             for (int frame = 0; frame < 200 && Screens["GameplayScreen"] == null; frame++)
                 Frame();
             MemoryGameScreen memory = Assert.IsType<MemoryGameScreen>(Screens["GameplayScreen"]);
-            Assert.Equal("Memory", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
+            Assert.Equal("M.1", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
 
             // One wrong guess turns both kardz back; then each pair is matched.
             int other = memory.CardNames.ToList().FindIndex(name => name != memory.CardNames[0]);
@@ -120,6 +120,27 @@ namespace MK.Tests
             Assert.DoesNotContain(memory, Screens.GetScreens());
             Assert.IsType<MiniGamesScreen>(Screens.GetScreens().Last());
             Assert.False(SessionManager.IsActive);
+        }
+
+        [Fact]
+        public void TheMemoryTutorialGoesOnWhenAKardIsTurnedUpAndNamesTheWrongGuessesAllowed()
+        {
+            GameOptionsManager.Options.SetAssistsOn(true);
+            MemoryGameScreen memory = Play<MemoryGameScreen>(1);
+            Frame();
+            Assert.Equal("Match all Kardz to win the level.", AssistManager.CurrentMessage);
+            for (int t = 0; t < 15000 && !AssistManager.CurrentMessage.StartsWith("Select a Kard"); t += 16)
+                Frame();
+            // "You only have 7 wrong guesses": the game allows as many.
+            Assert.Equal(7, memory.MaxGuesses);
+            for (int t = 0; t < 3000; t += 16)
+                Frame();
+            Assert.Equal("Select a Kard to turn it over", AssistManager.CurrentMessage);
+
+            Press(memory, Keys.Enter);
+            Frame();
+            Assert.True(memory.HiddenTowers[0].IsShown);
+            Assert.StartsWith("Match two Kardz", AssistManager.CurrentMessage);
         }
 
         [Fact]

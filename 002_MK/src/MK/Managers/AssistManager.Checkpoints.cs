@@ -29,6 +29,7 @@ namespace MK.Managers
         private const string _EVENT_KARD_DROPPED = "KardDropped";
         private const string _EVENT_WIND_CAPTURED = "WindCaptured";
         private const string _EVENT_WIND_DROPPED = "WindDropped";
+        private const string _EVENT_KARD_TURNED = "KardTurned";
         private const string _AREA_SOURCE = "Source";
         private const string _AREA_MILL = "Mill";
         private const string _AREA_DROPPED = "Dropped";
@@ -111,6 +112,12 @@ namespace MK.Managers
                     addInfo(level, _ASSIST_MESSAGE_LEVEL_1_3_STEP_0);
                     addInfo(level, _ASSIST_MESSAGE_LEVEL_1_3_STEP_1);
                     addEvent(level, _ASSIST_MESSAGE_LEVEL_1_3_STEP_2, AssistStateOptions.WAIT_ON_USER_INPUT, _EVENT_DABOMB_DROPPED, null, null);
+                    break;
+                case "M.1":
+                    addInfo(level, _ASSIST_MESSAGE_LEVEL_M_1_STEP_0);
+                    addInfo(level, _ASSIST_MESSAGE_LEVEL_M_1_STEP_1);
+                    addEvent(level, _ASSIST_MESSAGE_LEVEL_M_1_STEP_2, AssistStateOptions.WAIT_ON_USER_INPUT, _EVENT_KARD_TURNED, null, null);
+                    addInfo(level, _ASSIST_MESSAGE_LEVEL_M_1_STEP_3);
                     break;
                 case "T.1":
                     addInfo(level, _ASSIST_MESSAGE_LEVEL_T_1_STEP_0);
@@ -321,6 +328,10 @@ namespace MK.Managers
                         break;
                     case _EVENT_WIND_DROPPED:
                         isDone = TowerManager.CapturedWind == null;
+                        break;
+                    case _EVENT_KARD_TURNED:
+                        MemoryGameScreen memory = SessionManager.GamePlayScreen as MemoryGameScreen;
+                        isDone = memory != null && memory.HiddenTowers.Exists(delegate(HiddenTower card) { return card.IsShown; });
                         break;
                     case _EVENT_DABOMB_SELECTED:
                         isDone = TowerManager.IsBombSelected;

@@ -173,7 +173,7 @@ namespace MK.Views
         {
             switch (challenge.Name)
             {
-                case "Memory":
+                case "M.1":
                     return new MemoryGameScreen();
                 case "Splash":
                     return new SplashGameScreen();
