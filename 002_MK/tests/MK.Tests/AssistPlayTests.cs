@@ -169,7 +169,7 @@ namespace MK.Tests
             Assert.Equal("WindMill", TowerManager.SelectedTowerCard.Text);
             MoveTo(new Point(3, 4));
             Press(Keys.Enter);
-            Assert.Equal(1, TowerManager.ActiveTowers.Count);
+            Assert.Single(TowerManager.ActiveTowers);
             MoveTo(puddle);
             Press(Keys.Enter);
             Assert.Equal(2, TowerManager.ActiveTowers.Count);
