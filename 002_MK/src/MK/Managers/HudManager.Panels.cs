@@ -250,13 +250,10 @@ namespace MK.Managers
                     }
                 }
             }
-            if (InputManager.WasLMouseClicked && AssistManager.HUDAllowBombSelect)
+            if (InputManager.WasLMouseClicked && AssistManager.HUDAllowBombSelect && daBombSelectionArea.Contains(InputManager.MouseAtLMouseClicked))
             {
-                if (InputManager.WasLMouseClicked && daBombSelectionArea.Contains(InputManager.MouseAtLMouseClicked))
-                {
-                    InputManager.TakeLMouseClicked();
-                    isBombToggled = true;
-                }
+                InputManager.TakeLMouseClicked();
+                isBombToggled = true;
             }
             if (isBombToggled && TowerManager.IsBombSelected)
                 TowerManager.DeSelectBomb(gameTime);
