@@ -56,15 +56,7 @@ namespace MK.Managers
             _isComplete = false;
             _isWaitingOnMessage = false;
             _isWaitingOnUser = false;
-
-            _HUDAllowBombSelect = true;
-            _HUDAllowTowerSelect = true;
-            _HUDAllowTileSelect = true;
-            _HUDAllowTowerDrop = true;
-            _HUDRequireTowerSelectIndex = -1;
-            _HUDRequireCaptureWind = false;
-            _HUDRequireDropWind = false;
-            _HUDRequireTowerDropArea = Rectangle.Empty;
+            freeHUD();
 
             _messagePanel = ContentCacheManager.GetHudTexture("AssistPanel");
             _upArrowAssistSprite = new AnimatingSpriteContent();
@@ -362,10 +354,21 @@ namespace MK.Managers
             _isWaitingOnUser = false;
             _HUDAssistState = AssistStateOptions.NONE;
             setCharacterAssistState(gameTime, AssistStateOptions.NONE);
+            freeHUD();
+        }
+
+        /// <summary>
+        /// The HUD lets the player select and drop anything, anywhere.
+        /// </summary>
+        private static void freeHUD()
+        {
             _HUDAllowBombSelect = true;
             _HUDAllowTowerSelect = true;
             _HUDAllowTileSelect = true;
             _HUDAllowTowerDrop = true;
+            _HUDRequireTowerSelectIndex = -1;
+            _HUDRequireCaptureWind = false;
+            _HUDRequireDropWind = false;
             _HUDRequireTowerDropArea = Rectangle.Empty;
         }
 
