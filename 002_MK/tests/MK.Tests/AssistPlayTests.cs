@@ -26,29 +26,12 @@ namespace MK.Tests
         public AssistPlayTests(GameFixture fixture)
         {
             this.fixture = fixture;
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, folder);
-            StorageManager.IsNoSaveSelected = false;
-            StorageManager.LoadGameState();
-            SessionManager.StartNewSession(Screens);
-            ProfileState profile = new ProfileState();
-            profile.SetProfileName("Ann");
-            profile.Player.PlayerName = "Ann";
-            StorageManager.SetCurrentProfile(profile);
-            SessionManager.SetProfile(profile);
-            profile.Resume();
-            TowerManager.ChosenCards.Clear();
+            fixture.PlayAs("Ann", folder);
         }
 
         public void Dispose()
         {
-            SessionManager.EndGame();
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
-            StorageManager.SetCurrentProfile(null);
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
-            if (Directory.Exists(folder))
-                Directory.Delete(folder, true);
+            fixture.EndPlay(folder);
         }
 
         private ScreenManager Screens

@@ -28,29 +28,12 @@ namespace MK.Tests
         public BuildHelpWinTests(GameFixture fixture)
         {
             this.fixture = fixture;
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, folder);
-            StorageManager.IsNoSaveSelected = false;
-            StorageManager.LoadGameState();
-            SessionManager.StartNewSession(Screens);
-            profile = new ProfileState();
-            profile.SetProfileName("Ida");
-            profile.Player.PlayerName = "Ida";
-            StorageManager.SetCurrentProfile(profile);
-            SessionManager.SetProfile(profile);
-            profile.Resume();
-            TowerManager.ChosenCards.Clear();
+            profile = fixture.PlayAs("Ida", folder);
         }
 
         public void Dispose()
         {
-            SessionManager.EndGame();
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
-            StorageManager.SetCurrentProfile(null);
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
-            if (Directory.Exists(folder))
-                Directory.Delete(folder, true);
+            fixture.EndPlay(folder);
         }
 
         private ScreenManager Screens

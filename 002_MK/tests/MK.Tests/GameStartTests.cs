@@ -1,11 +1,15 @@
 using System;
+using System.IO;
 using System.Linq;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Input;
 using Xunit;
 using MK.Managers;
 using MK.Views;
+using MK.Storage;
 using CALNELIA.Views;
+using CALNELIA.Storage;
+using CALNELIA.Managers;
 
 namespace MK.Tests
 {
@@ -37,6 +41,41 @@ namespace MK.Tests
             GameTime gameTime = new GameTime(time, TimeSpan.FromMilliseconds(16));
             InputManager.Update(gameTime, Matrix.Identity, new KeyboardState(keys), new MouseState(), new GamePadState[4]);
             return gameTime;
+        }
+
+        /// <summary>
+        /// A new session played by a new profile of that name, saving to the folder.
+        /// </summary>
+        public ProfileState PlayAs(string name, string folder)
+        {
+            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, folder);
+            StorageManager.IsNoSaveSelected = false;
+            StorageManager.LoadGameState();
+            SessionManager.StartNewSession(Game.ScreenManager);
+            ProfileState profile = new ProfileState();
+            profile.SetProfileName(name);
+            profile.Player.PlayerName = name;
+            StorageManager.SetCurrentProfile(profile);
+            SessionManager.SetProfile(profile);
+            profile.Resume();
+            TowerManager.ChosenCards.Clear();
+            return profile;
+        }
+
+        /// <summary>
+        /// Ends what PlayAs began: the game, the screens (the main menu alone again), the profile
+        /// and the save folder.
+        /// </summary>
+        public void EndPlay(string folder)
+        {
+            SessionManager.EndGame();
+            foreach (GameScreen screen in Game.ScreenManager.GetScreens())
+                Game.ScreenManager.RemoveScreen(screen);
+            Game.ScreenManager.AddScreen(new MainMenuScreen());
+            StorageManager.SetCurrentProfile(null);
+            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
+            if (Directory.Exists(folder))
+                Directory.Delete(folder, true);
         }
 
         public void Dispose()

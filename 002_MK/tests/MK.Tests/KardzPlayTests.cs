@@ -32,30 +32,14 @@ namespace MK.Tests
         public KardzPlayTests(GameFixture fixture)
         {
             this.fixture = fixture;
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, folder);
-            StorageManager.IsNoSaveSelected = false;
-            StorageManager.LoadGameState();
-            SessionManager.StartNewSession(Screens);
-            ProfileState profile = new ProfileState();
-            profile.SetProfileName("Kim");
-            profile.Player.PlayerName = "Kim";
-            StorageManager.SetCurrentProfile(profile);
-            SessionManager.SetProfile(profile);
-            profile.Resume();
-            TowerManager.ChosenCards.Clear();
+            fixture.PlayAs("Kim", folder);
             // The tutorials' assists hold the HUD and the katz; these tests play without them.
             GameOptionsManager.Options.SetAssistsOn(false);
         }
 
         public void Dispose()
         {
-            SessionManager.EndGame();
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
-            StorageManager.SetCurrentProfile(null);
-            Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
-            Directory.Delete(folder, true);
+            fixture.EndPlay(folder);
         }
 
         private ScreenManager Screens
