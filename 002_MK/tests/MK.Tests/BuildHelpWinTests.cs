@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Linq;
 using Microsoft.Xna.Framework;
+using Microsoft.Xna.Framework.GamerServices;
 using Microsoft.Xna.Framework.Input;
 using RALLARIO.Common.Define.Content;
 using Xunit;
@@ -141,29 +142,49 @@ namespace MK.Tests
         }
 
         [Fact]
-        public void WinningTheLastChallengeOfTheLastStageWinsTheGameAndBackLeadsToTheMainMenu()
+        public void TheChallengesHoldNoMiniGamesAndWinningTheirLastOneWinsTheGameWithAllItsCoin()
         {
-            SessionState session = SessionManager.CurrentSession;
-            int lastStage = session.Stages.Count - 1;
-            session.SelectChallenge(lastStage, session.Stages[lastStage].ChallengeStates.Count - 1);
-            SessionManager.LoadChallenge();
-            SessionManager.StartChallenge();
-            for (int time = 0; time < 300000 && !HudManager.IsCompleting; time += 16)
+            GameOptionsManager.Options.SetAssistsOn(false);
+            Guide.SimulateTrialMode = false;
+            try
             {
-                GameTime gameTime = new GameTime(TimeSpan.FromMilliseconds(time), TimeSpan.FromMilliseconds(16));
-                SessionManager.Update(gameTime);
-                foreach (GameCharacter katz in CharacterManager.Characters.Where(katz => !katz.IsDestroyed))
-                    katz.Damage(gameTime, -1000);
-            }
-            Assert.True(HudManager.HasWon);
-            Assert.True(session.IsGameWon);
+                SessionState session = SessionManager.CurrentSession;
+                Screens.AddScreen(new ChallengesScreen());
+                Frame();
+                foreach (Keys key in new[] { Keys.E, Keys.Right, Keys.Right, Keys.Right, Keys.Right, Keys.Enter })
+                    Press(key);
+                Assert.Equal(0, session.CurrentStageIndex);
+                Assert.Equal(session.Stages[0].ChallengeStates.Count - 1, session.Stages[0].CurrentChallengeIndex);
+                Assert.IsType<TowerSelectScreen>(Top);
 
-            Screens.AddScreen(new CardsScreen(true));
-            for (int i = 0; i < 10 && !(Top is WinScreen); i++)
-                Press(Keys.Enter);
-            Assert.IsType<WinScreen>(Top);
-            Press(Keys.Escape);
-            Assert.IsType<MainMenuScreen>(Assert.Single(Screens.GetScreens()));
+                SessionManager.LoadChallenge();
+                SessionManager.StartChallenge();
+                for (int time = 0; time < 300000 && !HudManager.IsCompleting; time += 16)
+                {
+                    GameTime gameTime = new GameTime(TimeSpan.FromMilliseconds(time), TimeSpan.FromMilliseconds(16));
+                    SessionManager.Update(gameTime);
+                    foreach (GameCharacter katz in CharacterManager.Characters.Where(katz => !katz.IsDestroyed))
+                        katz.Damage(gameTime, -1000);
+                }
+                Assert.True(HudManager.HasWon);
+                Assert.True(session.IsGameWon);
+                // The collars left on the map are claimed at the end, and their coin is the player's too.
+                Assert.Empty(CharacterManager.ActiveClaims);
+                Assert.True(HudManager.ReclaimedAmount > 0);
+                Assert.Equal(session.CurrentChallenge.GameCoin, profile.Player.GameCoin);
+
+                Screens.AddScreen(new CardsScreen(true));
+                for (int i = 0; i < 10 && !(Top is WinScreen); i++)
+                    Press(Keys.Enter);
+                Assert.IsType<WinScreen>(Top);
+                Assert.Equal(profile.Player.GameCoin, StorageManager.GetSavedProfiles().Single(p => p.ProfileName == "Ida").Player.GameCoin);
+                Press(Keys.Escape);
+                Assert.IsType<MainMenuScreen>(Assert.Single(Screens.GetScreens()));
+            }
+            finally
+            {
+                Guide.SimulateTrialMode = true;
+            }
         }
     }
 }

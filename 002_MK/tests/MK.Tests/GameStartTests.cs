@@ -117,6 +117,28 @@ namespace MK.Tests
             Assert.True(fixture.HasExited);
         }
 
+        [Fact]
+        public void BackOnProfilesReturnsToTheMainMenu()
+        {
+            ScreenManager screens = fixture.Game.ScreenManager;
+            foreach (GameScreen screen in screens.GetScreens())
+                screens.RemoveScreen(screen);
+            MainMenuScreen mainMenu = new MainMenuScreen();
+            screens.AddScreen(mainMenu);
+            mainMenu.HandleInput(fixture.Press());
+            mainMenu.HandleInput(fixture.Press(Keys.Down));
+            mainMenu.HandleInput(fixture.Press(Keys.Enter));
+            ProfilesScreen profiles = Assert.IsType<ProfilesScreen>(screens.GetScreens().Last());
+
+            profiles.HandleInput(fixture.Press(Keys.Escape));
+            for (int frame = 0; frame < 100; frame++)
+                screens.Update(fixture.Press());
+            Assert.Same(mainMenu, Assert.Single(screens.GetScreens()));
+            Assert.True(mainMenu.IsActive);
+            screens.RemoveScreen(mainMenu);
+            screens.AddScreen(new MainMenuScreen());
+        }
+
         private class ThreeEntryMenu : MenuScreen
         {
             public string Chosen;

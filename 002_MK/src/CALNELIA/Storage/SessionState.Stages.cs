@@ -53,14 +53,15 @@ namespace CALNELIA.Storage
         }
 
         /// <summary>
-        /// The game is won when the challenge in play, the last of the last stage, is won.
+        /// The game is won when the challenge in play, the last of the last stage of challenges,
+        /// is won.
         /// </summary>
         public bool IsGameWon
         {
             get
             {
                 StageState stage = _stages[_currentStageIndex];
-                return _currentStageIndex == _stages.Count - 1
+                return _currentStageIndex == _stages.FindLastIndex(s => s.IsChallengeStage)
                     && stage.CurrentChallengeIndex == stage.ChallengeStates.Count - 1
                     && CurrentChallenge.Status == ChallengeState.ChallengeStatusOption.ObjectiveComplete;
             }

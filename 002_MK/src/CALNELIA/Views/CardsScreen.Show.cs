@@ -10,7 +10,7 @@ namespace CALNELIA.Views
 	/// <summary>
 	/// The player's kardz. Shown after a won challenge, the kardz it awards that the player did not
 	/// own join the profile and come up one by one, each on its card detail popup; then the
-	/// profile is saved, and Ok goes on to the challenges.
+	/// profile is saved through the saving screen, and Ok goes on to the challenges.
 	/// </summary>
 	public partial class CardsScreen
 	{
@@ -85,7 +85,7 @@ namespace CALNELIA.Views
 			else
 			{
 				autoShow = false;
-				HandleSaveProfile();
+				ScreenManager.AddScreen(new SavingScreen(true, HandleSaveProfile));
 			}
 		}
 

@@ -56,7 +56,8 @@ namespace CALNELIA.Views
 
         /// <summary>
         /// Draws the entry: its texture (the selected, locked or inactive one where set), then
-        /// its text, and the description under the selected entry.
+        /// its text (greyed when locked or inactive, in the focus's tint still), and the
+        /// description under the selected entry.
         /// </summary>
         public virtual void Draw(MenuScreen screen, bool isSelected, GameTime gameTime)
         {
@@ -78,7 +79,7 @@ namespace CALNELIA.Views
             {
                 Color color = isSelected ? selectedTextColor : notSelectedTextColor;
                 if (!isActive || isLocked)
-                    color = Color.Gray;
+                    color = Color.Lerp(color, Color.Gray, 0.6f);
                 spriteBatch.DrawString(Font, text, getTextPosition(texture), color * (screen.TransitionAlpha / 255f));
             }
 

@@ -169,7 +169,7 @@ namespace CALNELIA.Views
                 }
                 else
                 {
-                    HandleRestart();
+                    HandleRestart(ConfirmRestartMessageBoxAccepted);
                 }
             }            
         }

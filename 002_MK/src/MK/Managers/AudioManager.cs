@@ -31,6 +31,15 @@ namespace MK.Managers
 			}
 			soundEffect.Play();
 		}
+
+		/// <summary>
+		/// Plays the song of the given cue name as music, over and over, at the music volume.
+		/// </summary>
+		public static void PlayMusic(string cueName)
+		{
+			MediaPlayer.IsRepeating = true;
+			MediaPlayer.Play(instance.Game.Content.Load<Song>(_Audio_Prefix + cueName));
+		}
 		/// <summary>
 		/// Audio settings hooks; load and save read and write nothing, so the stream is left
 		/// untouched.

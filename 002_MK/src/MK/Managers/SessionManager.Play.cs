@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
 using MK.Storage;
@@ -50,20 +51,30 @@ namespace MK.Managers
                 _instance._profile.SessionStatus.CurrentChallenge.GameCoin.ToString();
         }
 
+        /// <summary>
+        /// The music of the theme chosen in the options, or the challenge's own where none is.
+        /// </summary>
         private static void PlayChallengeMusic()
         {
             string cueName = CurrentSession.CurrentChallenge.ChallengeData.MusicCueName;
+            ThemeContent theme = (ScreenManager.Game.Content.Load<GameConfiguration>("Content\\GameConfiguration").Themes ?? new List<ThemeContent>())
+                .Find(t => t.Name == GameOptionsManager.Options.GetMusicThemeName());
+            if (theme != null)
+            {
+                cueName = theme.CueName;
+            }
             if (!String.IsNullOrEmpty(cueName))
             {
-                AudioManager.PlayCue(cueName);
+                AudioManager.PlayMusic(cueName);
             }
         }
 
         /// <summary>
         /// A frame of the challenge: while it is on, the map, the katz (unless an assist holds
         /// them) and the towers run and the challenge checks its objectives; when they end it, it
-        /// is complete, a win paying the water left as coin, the challenge's coin going to the
-        /// player, and showing the awards, and the HUD takes it to its caption.
+        /// is complete, a win paying the water left as coin and showing the awards, the HUD takes
+        /// it to its caption, and a win's coin, the collars claimed then included, goes to the
+        /// player.
         /// </summary>
         public static void Update(GameTime gameTime)
         {
@@ -87,10 +98,14 @@ namespace MK.Managers
                     if (hasWon)
                     {
                         UpdateGameCurrency(TowerManager.AvailableWater);
-                        Profile.Player.GameCoin += challenge.GameCoin;
                         TowerManager.StartShowAward(gameTime);
                     }
                     HudManager.Complete(gameTime, hasWon);
+                    // The HUD claims the collars left on the map into the challenge's coin first.
+                    HudManager.Update(gameTime);
+                    if (hasWon)
+                        Profile.Player.GameCoin += challenge.GameCoin;
+                    return;
                 }
             }
             HudManager.Update(gameTime);

@@ -7,6 +7,7 @@ using Microsoft.Xna.Framework.Content;
 using Microsoft.Xna.Framework.GamerServices;
 using Microsoft.Xna.Framework.Graphics;
 using Microsoft.Xna.Framework.Input;
+using Microsoft.Xna.Framework.Media;
 using MK;
 using MK.Storage;
 using MK.Common;
@@ -298,8 +299,8 @@ namespace MK.Managers
         }
 
         /// <summary>
-        /// Works when no instance exists: only the state reset needs one. Gameplay content is
-        /// flushed after every manager has ended.
+        /// Works when no instance exists: only the state reset needs one. The music stops, and
+        /// gameplay content is flushed after every manager has ended.
         /// </summary>
         public static void EndGame()
         {
@@ -313,6 +314,7 @@ namespace MK.Managers
             MapManager.End();
             TileManager.Reset();
             AssistManager.End();
+            MediaPlayer.Stop();
 
             // Release temporary content, but don't touch the catalog content
             // because we'll probably still need it.

@@ -43,5 +43,13 @@ namespace MK.Storage
 			_previousChallengeIndex = _currentChallengeIndex;
 			_currentChallengeIndex = challengeIndex;
 		}
+
+		/// <summary>
+		/// A stage of challenges, played on the challenges screen; the others hold mini games.
+		/// </summary>
+		public bool IsChallengeStage
+		{
+			get { return _challengeStates.Exists(c => c.ChallengeData.Intent != Challenge.ChallengeIntent.MiniGame); }
+		}
 	}
 }

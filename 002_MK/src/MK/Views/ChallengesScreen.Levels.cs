@@ -44,7 +44,24 @@ namespace MK.Views
             buildButton = new ImageButton();
 
             StageState stage = SessionManager.CurrentSession.Stages[SessionManager.CurrentSession.CurrentStageIndex];
-            selectStage(SessionManager.CurrentSession.CurrentStageIndex, stage.CurrentChallengeIndex);
+            if (stage.IsChallengeStage)
+                selectStage(SessionManager.CurrentSession.CurrentStageIndex, stage.CurrentChallengeIndex);
+            else
+                selectStage(nextChallengeStage(0, 1), 0);
+        }
+
+        /// <summary>
+        /// The first stage of challenges from the index on, in the direction given; -1 when none
+        /// is. The stages of mini games are played from the mini games screen.
+        /// </summary>
+        private int nextChallengeStage(int stageIndex, int direction)
+        {
+            for (int i = stageIndex; i >= 0 && i < SessionManager.CurrentSession.Stages.Count; i += direction)
+            {
+                if (SessionManager.CurrentSession.Stages[i].IsChallengeStage)
+                    return i;
+            }
+            return -1;
         }
 
         private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
@@ -98,8 +115,8 @@ namespace MK.Views
             selectedEntry = Math.Min(challengeIndex, menuEntries.Count - 1);
             _displayPurchaseMessage = false;
 
-            canPageLeft = stageIndex > 0;
-            canPageRight = stageIndex < SessionManager.CurrentSession.Stages.Count - 1;
+            canPageLeft = nextChallengeStage(stageIndex - 1, -1) >= 0;
+            canPageRight = nextChallengeStage(stageIndex + 1, 1) >= 0;
             pageLeftButton.IsActive = canPageLeft;
             pageRightButton.IsActive = canPageRight;
         }
@@ -212,7 +229,7 @@ namespace MK.Views
         {
             if (canPageLeft)
             {
-                selectStage(_selectedStageIndex - 1, 0);
+                selectStage(nextChallengeStage(_selectedStageIndex - 1, -1), 0);
             }
         }
 
@@ -220,24 +237,12 @@ namespace MK.Views
         {
             if (canPageRight)
             {
-                selectStage(_selectedStageIndex + 1, 0);
+                selectStage(nextChallengeStage(_selectedStageIndex + 1, 1), 0);
             }
         }
 
         /// <summary>
-        /// Without a save, leaving the challenges asks whether to start the session over.
-        /// </summary>
-        private void HandleRestart()
-        {
-            _isConfirmingRestart = true;
-            MessagePopup confirm = new MessagePopup("Start over? Without a save your progress is lost.");
-            confirm.Accepted += ConfirmRestartMessageBoxAccepted;
-            confirm.Cancelled += (s, a) => _isConfirmingRestart = false;
-            ScreenManager.AddScreen(confirm);
-        }
-
-        /// <summary>
-        /// The title, the stage tabs, the purchase message and the legend; the levels and the
+        /// The title, the tabs of the stages of challenges, the purchase message and the legend; the levels and the
         /// description of the selected one over them.
         /// </summary>
         public override void Draw(GameTime gameTime)
@@ -251,6 +256,8 @@ namespace MK.Views
             spriteBatch.DrawString(headerFont, TITLE + ": " + _selectedStage.StageDisplayname, titlePosition, FontManager.TitleColor * alpha);
             for (int i = 0; i < SessionManager.CurrentSession.Stages.Count; i++)
             {
+                if (!SessionManager.CurrentSession.Stages[i].IsChallengeStage)
+                    continue;
                 Color color = i == _selectedStageIndex ? FontManager.MenuSelectedColor : FontManager.MenuNotSelectedColor;
                 spriteBatch.DrawString(captionFont, SessionManager.CurrentSession.Stages[i].StageDisplayname,
                     menuHolderPosition + new Vector2(0, i * captionFont.LineSpacing * 2), color * alpha);

@@ -138,7 +138,7 @@ namespace MK.Views
             }
             else
             {
-                HandleRestart();                
+                HandleRestart(ConfirmRestartMessageBoxAccepted);                
             }
         }
 

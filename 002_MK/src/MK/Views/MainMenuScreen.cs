@@ -62,17 +62,17 @@ namespace MK.Views
 
         /// <summary>
         /// With a profile chosen already, play goes on with it; otherwise a profile is chosen
-        /// first.
+        /// first, over the menu, which Back on the profiles returns to.
         /// </summary>
         void PlayMenuEntrySelected(object sender, EventArgs e)
         {
             ProfileState profile = StorageManager.CurrentProfile;
-            ExitScreen();
             if (profile == null)
             {
                 ScreenManager.AddScreen(new ProfilesScreen());
                 return;
             }
+            ExitScreen();
             SessionManager.StartNewSession(ScreenManager);
             SessionManager.SetProfile(profile);
             profile.Resume();
@@ -81,7 +81,6 @@ namespace MK.Views
 
         void ProfilesMenuEntrySelected(object sender, EventArgs e)
         {
-            ExitScreen();
             ScreenManager.AddScreen(new ProfilesScreen());
         }
 

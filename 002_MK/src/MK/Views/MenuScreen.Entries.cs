@@ -103,18 +103,12 @@ namespace MK.Views
         }
 
         /// <summary>
-        /// Asks whether to start over; on Yes the session is reset, a new one started, and the
-        /// main menu shown.
+        /// Asks whether to start over; on Yes the screen's own handler resets the session.
         /// </summary>
-        protected void HandleRestart()
+        protected void HandleRestart(EventHandler<EventArgs> accepted)
         {
             MessagePopup confirm = new MessagePopup(_MESSAGE_RESTART);
-            confirm.Accepted += (sender, args) =>
-            {
-                SessionManager.CurrentSession.ResetSession();
-                SessionManager.StartNewSession(ScreenManager);
-                ReturnToMainMenu();
-            };
+            confirm.Accepted += accepted;
             ScreenManager.AddScreen(confirm);
         }
 

@@ -6,7 +6,7 @@ using MK.Managers;
 namespace MK.Views
 {
     /// <summary>
-    /// The pause screen's entries: resume, the volumes, and the main menu.
+    /// The pause screen's entries: resume, the volumes, full screen, and the main menu.
     /// </summary>
     public partial class PauseScreen
     {
@@ -15,6 +15,7 @@ namespace MK.Views
 
         private MenuEntry musicVolumeEntry;
         private MenuEntry soundFXVolumeEntry;
+        private MenuEntry fullScreenEntry;
         private Texture2D backgroundTexture;
 
         /// <summary>
@@ -40,11 +41,13 @@ namespace MK.Views
             musicVolumeEntry.Selected += MusicVolumeEntrySelected;
             soundFXVolumeEntry = new MenuEntry("");
             soundFXVolumeEntry.Selected += SourceFXVolumeEntrySelected;
+            fullScreenEntry = new MenuEntry("");
+            fullScreenEntry.Selected += FullscreenEntrySelected;
             MenuEntry mainMenuEntry = new MenuEntry("Main Menu");
             mainMenuEntry.Selected += MainMenuEntrySelected;
 
             Vector2 position = _menuPosition;
-            foreach (MenuEntry entry in new MenuEntry[] { returnEntry, musicVolumeEntry, soundFXVolumeEntry, mainMenuEntry })
+            foreach (MenuEntry entry in new MenuEntry[] { returnEntry, musicVolumeEntry, soundFXVolumeEntry, fullScreenEntry, mainMenuEntry })
             {
                 entry.Font = FontManager.GetFont(FontManager.HeaderFontIndex);
                 entry.SelectedTextColor = FontManager.MenuSelectedColor;
@@ -62,6 +65,7 @@ namespace MK.Views
                 + (int)Math.Round(GameOptionsManager.Options.MusicLevel * 100) + (_isMusicSelected ? "% >" : "%");
             soundFXVolumeEntry.Text = (_isSoundFXSelected ? "< Effects Volume: " : "Effects Volume: ")
                 + (int)Math.Round(GameOptionsManager.Options.SoundEffectsLevel * 100) + (_isSoundFXSelected ? "% >" : "%");
+            fullScreenEntry.Text = "Full Screen: " + (GameOptionsManager.Options.IsFullScreen ? "On" : "Off");
         }
 
         /// <summary>
@@ -116,7 +120,7 @@ namespace MK.Views
 
         /// <summary>
         /// Without a save the session is given up (it cannot be kept); otherwise the game ends,
-        /// the profile is saved, and the main menu comes once it is.
+        /// the profile is saved on the saving screen, and the main menu comes once it is.
         /// </summary>
         private void MainMenuEntrySelected(object sender, EventArgs e)
         {
@@ -130,10 +134,13 @@ namespace MK.Views
 
             SessionManager.EndGame();
             _isWaitingForSave = true;
-            if (!StorageManager.SaveProfile(SessionManager.Profile, ShowMainMenu))
+            ScreenManager.AddScreen(new SavingScreen(true, () =>
             {
-                ShowMainMenu(null);
-            }
+                if (!StorageManager.SaveProfile(SessionManager.Profile, ShowMainMenu))
+                {
+                    ShowMainMenu(null);
+                }
+            }));
         }
 
         /// <summary>

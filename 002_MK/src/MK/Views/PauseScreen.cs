@@ -79,6 +79,8 @@ namespace MK.Views
 
         private void FullscreenEntrySelected(object sender, EventArgs e)
         {
+            ToggleFullScreen();
+            updateEntryTexts();
         }
 
         private void HandleHelpScreenContinue(object sender, EventArgs e)
@@ -121,8 +123,15 @@ namespace MK.Views
         #endregion
 
         #region Adjustments
+        /// <summary>
+        /// Switches full screen as the options screen does, and keeps the option.
+        /// </summary>
         protected void ToggleFullScreen()
         {
+            bool isFullScreen = !GameOptionsManager.Options.IsFullScreen;
+            GameOptionsManager.Options.SetFullScreen(isFullScreen);
+            ((global::MK.MK)ScreenManager.Game).ResetFullScreen(isFullScreen);
+            GameOptionsManager.SaveOptions();
         }
 
         /// <summary>
