@@ -25,6 +25,7 @@ namespace CALNELIA.Managers
     /// </summary>
     public partial class CharacterManager
     {
+        #region private fields
         private static string _Characters_Prefix = "Content\\Characters\\";
 
         private static event GroupActivatedHandler OnGroupActivated;
@@ -43,12 +44,16 @@ namespace CALNELIA.Managers
         /// </summary>
         private const int _ATTACK_TIME = 1000;
         private static string COUNTER_NAME_ATTACK_WAIT = "ATTACK_WAIT";
+        #endregion
 
+        #region Construction
         static CharacterManager()
         {
             _counters = new ThresholdCounters();
         }
+        #endregion
 
+        #region Properties
         /// <summary>
         /// The katz on the map, the same list as CurrentCharacters.
         /// </summary>
@@ -58,7 +63,9 @@ namespace CALNELIA.Managers
         /// Set once a katz has walked its lane all the way into the home base.
         /// </summary>
         public static bool IsOverrun { get { return _isOverrun; } }
+        #endregion
 
+        #region Groups
         /// <summary>
         /// Makes the group the current one: the katz it brings are drawn from its characters,
         /// one at a time at random, each adding its weight, until the weight drawn from its
@@ -124,7 +131,9 @@ namespace CALNELIA.Managers
             if (_content != null)
                 _content.Unload();
         }
+        #endregion
 
+        #region Start, Pause and Continue
         /// <summary>
         /// The katz start spawning: the first one waits the group's spawn delay.
         /// </summary>
@@ -147,7 +156,9 @@ namespace CALNELIA.Managers
         {
             _counters.Continue(gameTime);
         }
+        #endregion
 
+        #region Update
         /// <summary>
         /// Times the next spawn, takes the next group once the current one has spawned and gone,
         /// and moves the katz: one that stands at a tower stays there, a disapurred one is removed,
@@ -203,7 +214,9 @@ namespace CALNELIA.Managers
             currentCharacters.Remove(character);
             character.Term();
         }
+        #endregion
 
+        #region Attacks
         /// <summary>
         /// The tower a walking katz attacks: the one on the tile it walks to next, when the katz
         /// has come to the line the controller gives for that tower, at most a tile from it, and
@@ -240,7 +253,9 @@ namespace CALNELIA.Managers
             }
             _counters.Start(COUNTER_NAME_ATTACK_WAIT, gameTime, _ATTACK_TIME);
         }
+        #endregion
 
+        #region Collars
         /// <summary>
         /// A katz that disapurrs drops the items it carries, its collar, on its tile.
         /// </summary>
@@ -270,7 +285,9 @@ namespace CALNELIA.Managers
             SessionManager.UpdateGameCurrency(value);
             HudManager.SetReclaimedAmount(HudManager.ReclaimedAmount + value);
         }
+        #endregion
 
+        #region Spawning
         /// <summary>
         /// Spawns the next katz of the group at a spawn point that takes it, with the path of its
         /// lane to the home base: walking ones over the open tiles, flying ones straight.
@@ -304,7 +321,9 @@ namespace CALNELIA.Managers
             if (OnCharacterSpawned != null)
                 OnCharacterSpawned(character);
         }
+        #endregion
 
+        #region Draw
         /// <summary>
         /// Draws the collars and the katz on the map, in map space.
         /// </summary>
@@ -315,5 +334,6 @@ namespace CALNELIA.Managers
             foreach (GameCharacter character in currentCharacters)
                 character.Draw(gameTime, spriteBatch);
         }
+        #endregion
     }
 }

@@ -15,6 +15,7 @@ namespace CALNELIA.Views
     /// </summary>
     public partial class TowerSelectScreen
     {
+        #region Fields
         private const string _KardzHeaderText = "Kardz";
         private const string _KatzHeaderText = "Katz";
         private const string _KatzCardTextureName = "Cards\\Katz";
@@ -28,7 +29,9 @@ namespace CALNELIA.Views
         private Texture2D selectionTexture;
         private Texture2D xButtonTexture;
         private Texture2D bumperTexture;
+        #endregion
 
+        #region Initialization
         public TowerSelectScreen()
         {
             TransitionOnTime = TimeSpan.FromSeconds(0.5);
@@ -77,7 +80,9 @@ namespace CALNELIA.Views
             button.Selected += selected;
             return button;
         }
+        #endregion
 
+        #region Kardz
         /// <summary>
         /// Rows leave room under each card for how many times it is chosen.
         /// </summary>
@@ -240,14 +245,18 @@ namespace CALNELIA.Views
             selectedAvailableCard = -1;
             chosenCards[selectedChosenCard].OnFocus();
         }
+        #endregion
 
+        #region Update
         public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
         {
             base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
             continueButton.Update(gameTime);
             menuButton.Update(gameTime);
         }
+        #endregion
 
+        #region Handle Input
         /// <summary>
         /// B goes back, A plays, Y opens the R&amp;D screen. The cursor
         /// moves over the kardz offered, LB and RB along the chosen ones, and X (or a click on a
@@ -333,7 +342,9 @@ namespace CALNELIA.Views
             continueButton.HandleInput(gameTime);
             menuButton.HandleInput(gameTime);
         }
+        #endregion
 
+        #region Draw
         /// <summary>
         /// The kardz offered, with how many times each is chosen of how many it may be; the katz;
         /// the kard in focus described; the chosen kardz in their slots; the legend.
@@ -409,6 +420,6 @@ namespace CALNELIA.Views
             }
             card.Draw(spriteBatch, scale, isSelected || card.IsChosen, gameTime);
         }
-
+        #endregion
     }
 }

@@ -40,7 +40,8 @@ namespace MK.Views
             menuButton = createLegendButton("ButtonBBlueUp", btnBText, menuButtonPosition, MenuButtonSelected);
             pageLeftButton = createLegendButton("ButtonLBBlueUp", btnLBText, legendPosition + new Vector2(560, 0), PageLeftButtonSelected);
             pageRightButton = createLegendButton("ButtonRBBlueUp", btnRBText, legendPosition + new Vector2(840, 0), PageRightButtonSelected);
-            // The R&D screen is not reached from here yet.
+            // The R&D button is updated with the others but has no place in this legend: the R&D
+            // board opens from the tower select screen.
             buildButton = new ImageButton();
 
             StageState stage = SessionManager.CurrentSession.Stages[SessionManager.CurrentSession.CurrentStageIndex];

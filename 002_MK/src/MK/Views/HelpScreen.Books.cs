@@ -15,6 +15,7 @@ namespace MK.Views
     /// </summary>
     public partial class HelpScreen
     {
+        #region Fields
         private const string _HelpContentName = "Content\\Help\\KatzAndKardz";
 
         private Texture2D fadeTexture;
@@ -24,7 +25,9 @@ namespace MK.Views
         private Texture2D itemBackground;
         private Texture2D towerSelectionPanel;
         private AnimatingSpriteContent itemSprite;
+        #endregion
 
+        #region Initialization
         public HelpScreen()
         {
             TransitionOnTime = TimeSpan.FromSeconds(0.5);
@@ -109,7 +112,9 @@ namespace MK.Views
             card.Position = origin + new Vector2(index % columns * (Card.Size.X * availableCardScale + 6), index / columns * (Card.Size.Y * availableCardScale + 6));
             return card;
         }
+        #endregion
 
+        #region Books and Cards
         void OpenKatz()
         {
             // If the Katz book is already open there is nothing to do; the Kardz book or a closed
@@ -166,7 +171,9 @@ namespace MK.Views
             AudioManager.PlayCue("GoBack");
             OnContinue(string.Empty);
         }
+        #endregion
 
+        #region Update
         public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
         {
             base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
@@ -175,7 +182,9 @@ namespace MK.Views
             continueButton.Update(gameTime);
             menuButton.Update(gameTime);
         }
+        #endregion
 
+        #region Handle Input
         /// <summary>
         /// LB and RB open the books, the cursor moves over the open book's cards, A (or a click
         /// on a card) shows the card, B puts it away or goes back.
@@ -245,7 +254,9 @@ namespace MK.Views
             continueButton.HandleInput(gameTime);
             menuButton.HandleInput(gameTime);
         }
+        #endregion
 
+        #region Draw
         /// <summary>
         /// The open book and its cards, the card in focus marked; the card shown, large, with its
         /// sprite and its details under the prompts; the legend.
@@ -323,5 +334,6 @@ namespace MK.Views
             string words = option.ToString().Replace('_', ' ').ToLowerInvariant();
             return char.ToUpperInvariant(words[0]) + words.Substring(1);
         }
+        #endregion
     }
 }

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.GamerServices;
 using MK.Common;
@@ -35,7 +36,7 @@ namespace MK.Views
         /// <summary>
         /// The index in the stage of each entry's challenge.
         /// </summary>
-        private System.Collections.Generic.List<int> challengeIndexes = new System.Collections.Generic.List<int>();
+        private List<int> challengeIndexes = new List<int>();
 
         public MiniGamesScreen()
         {
