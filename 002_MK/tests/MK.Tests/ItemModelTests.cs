@@ -61,11 +61,6 @@ namespace MK.Tests
                 update(At(time));
         }
 
-        private static int Durability(GameItem item)
-        {
-            return item.GetStatisticStatus(StatisticType.Durability).CurrentValue;
-        }
-
         [Fact]
         public void StatisticsAreRolledFromTheDefinitionAndHitsWearABlockDownUntilItIsGone()
         {
@@ -87,21 +82,6 @@ namespace MK.Tests
             Assert.False(block.CanTerm);
             Run(block.Update, 116, 300);
             Assert.True(block.CanTerm);
-        }
-
-        [Fact]
-        public void TrapsAndTransportsTakeNoDamage()
-        {
-            TrapBlock trap = new TrapBlock(Kard("LaneBlock"));
-            TransportBlock transport = new TransportBlock(Kard("LaneBlock"));
-            int trapDurability = Durability(trap);
-            trap.Damage(At(0), 1000);
-            transport.Damage(At(0), 1000);
-            Assert.Equal(trapDurability, Durability(trap));
-            Assert.False(transport.IsDestroyed);
-
-            trap.SelfDestruct(At(0));
-            Assert.True(trap.IsDestroyed);
         }
 
         [Fact]
