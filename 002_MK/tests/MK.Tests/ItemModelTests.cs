@@ -9,11 +9,8 @@ using Xunit;
 using MK.Characters;
 using MK.Items;
 using MK.Managers;
-using MK.World;
-using CALNELIA.Characters;
 using CALNELIA.Items;
 using StatisticType = RALLARIO.Common.Define.Content.ItemStatistic.ItemStatisticType;
-using KatzStatisticType = RALLARIO.Common.Define.Content.CharacterStatistic.CharacterStatisticType;
 
 namespace MK.Tests
 {
@@ -100,38 +97,6 @@ namespace MK.Tests
             hit.Init();
             hit.Damage(At(0), 1);
             Assert.False(hit.IsStarting);
-        }
-
-        [Fact]
-        public void AKatzIsHurtSleepsWithoutMovingWakesAndWalksOn()
-        {
-            GameCharacter katz = Katz("WalkingKatz");
-            Assert.False(katz.IsFlying);
-            Assert.True(Katz("FlyingKatz").IsFlying);
-
-            CharacterStatisticStatus durability = katz.GetCharacterStatisticStatus(KatzStatisticType.Durability);
-            katz.Damage(At(0), -3);
-            Assert.Equal(durability.Value - 3, durability.RemainingValue);
-
-            katz.SetPath(new Queue<GameMarker>(new[] { new GameMarker(new Vector2(400, 0)) }));
-            katz.StartSleep(At(0), 500);
-            Run(katz.Update, 0, 496);
-            Assert.True(katz.IsSleeping);
-            Assert.Equal(Vector2.Zero, katz.Position);
-
-            Run(katz.Update, 512, 1504);
-            Assert.False(katz.IsSleeping);
-            Assert.InRange(katz.Position.X, 38f, 42f);
-            Assert.True(katz.IsMoving);
-
-            katz.StartSleep(At(2000), 10000);
-            katz.StopSleep(At(2000));
-            Assert.False(katz.IsSleeping);
-
-            katz.Damage(At(2000), -durability.RemainingValue);
-            Assert.True(katz.IsDestroyed);
-            Run(katz.Update, 2016, 2200);
-            Assert.True(katz.CanTerm);
         }
 
         [Fact]

@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Graphics;
-using MK.Common;
 using MK.Managers;
 using MK.World;
 using RALLARIO.Common.Define.Content;
@@ -18,17 +17,12 @@ namespace MK.Characters
     {
         #region Fields
 
-        private static string COUNTER_NAME_SLEEP_WAIT = "SLEEP_WAIT";
-
-        protected ThresholdCounters _counters = new ThresholdCounters();
-
         protected CharacterContent characterContent;
         protected List<CharacterStatisticStatus> statistics = new List<CharacterStatisticStatus>();
         protected Queue<GameMarker> path = new Queue<GameMarker>();
 
         protected AnimatingSpriteContent idleSprite;
         protected AnimatingSpriteContent walkSprite;
-        protected AnimatingSpriteContent sleepSprite;
         protected AnimatingSpriteContent destroySprite;
         protected AnimatingSpriteContent drawSprite;
 
@@ -59,7 +53,6 @@ namespace MK.Characters
             CharacterStatisticStatus speed = GetCharacterStatisticStatus(CharacterStatistic.CharacterStatisticType.Speed);
             if (speed != null)
                 SetSpeed(speed.Value);
-            _counters.Add(COUNTER_NAME_SLEEP_WAIT, handleSleepWaitStop);
         }
 
         /// <summary>
@@ -69,7 +62,6 @@ namespace MK.Characters
         {
             idleSprite = copySprite(characterContent.IdleSprite);
             walkSprite = copySprite(characterContent.WalkSprite);
-            sleepSprite = copySprite(characterContent.SleepSprite);
             destroySprite = copySprite(characterContent.DestroySprite);
             drawSprite = walkSprite;
         }
@@ -85,10 +77,8 @@ namespace MK.Characters
 
         public void Term()
         {
-            _counters.Term(null);
             idleSprite = null;
             walkSprite = null;
-            sleepSprite = null;
             destroySprite = null;
             drawSprite = null;
         }
@@ -177,30 +167,13 @@ namespace MK.Characters
         }
 
         /// <summary>
-        /// Puts the katz to sleep for the given milliseconds: it stands still until it wakes.
-        /// </summary>
-        public void StartSleep(GameTime gameTime, int duration)
-        {
-            _isSleeping = true;
-            if (sleepSprite != null)
-                drawSprite = sleepSprite;
-            _counters.Start(COUNTER_NAME_SLEEP_WAIT, gameTime, duration);
-        }
-
-        /// <summary>
         /// Wakes the katz; it walks on.
         /// </summary>
         public void StopSleep(GameTime gameTime)
         {
-            _counters.Stop(COUNTER_NAME_SLEEP_WAIT);
             _isSleeping = false;
             if (!IsDestroyed)
                 drawSprite = walkSprite;
-        }
-
-        public void handleSleepWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
-        {
-            StopSleep(gameModificationArgs.Value);
         }
 
         #endregion
@@ -208,13 +181,11 @@ namespace MK.Characters
         #region Update and Draw
 
         /// <summary>
-        /// Counts the sleep down, moves the katz toward the next marker of its path (a marker
-        /// reached is left behind) unless it sleeps or has disapurred, and animates it.
+        /// Moves the katz toward the next marker of its path (a marker reached is left behind)
+        /// unless it sleeps or has disapurred, and animates it.
         /// </summary>
         public void Update(GameTime gameTime)
         {
-            _counters.Update(gameTime);
-
             if (IsDestroyed)
             {
                 _canTerm = drawSprite == null || drawSprite.IsPlaybackComplete;
