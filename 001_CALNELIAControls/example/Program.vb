@@ -4,8 +4,8 @@ Imports CALNELIA.Lib.Display
 
 ''' <summary>
 ''' Hosts the controls the way a form designer does: a display form holding one of each control,
-''' loaded from its display object, and a toolbox that adds new elements. Double-click an element
-''' to edit its properties; drag it to move it.
+''' loaded from its display object, and a toolbox that adds new elements and colours the display.
+''' Double-click an element to edit its properties; drag it to move it.
 ''' </summary>
 Module Program
     Sub Main()
@@ -25,6 +25,7 @@ Public Class DisplayForm
         .SmallImageList = New ImageList}
     Private ReadOnly mDescription As New TextBox With {.Dock = DockStyle.Bottom, .Height = 120,
         .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical}
+    Private WithEvents mBackColor As New CustomColorListControl With {.Dock = DockStyle.Bottom}
     Private mShowButtonMessage As Boolean = True
     Private mNewElements As Integer
 
@@ -90,6 +91,8 @@ Public Class DisplayForm
         mTools.Columns.Add("Tool", 190)
         mToolbox.Controls.Add(mTools)
         mToolbox.Controls.Add(mDescription)
+        mToolbox.Controls.Add(New Label With {.Text = "Display colour", .Dock = DockStyle.Bottom, .Height = 18})
+        mToolbox.Controls.Add(mBackColor)
     End Sub
 
     Protected Overrides Sub OnShown(ByVal e As EventArgs)
@@ -175,6 +178,10 @@ Public Class DisplayForm
                 element.Refresh()
             End If
         Next
+    End Sub
+
+    Private Sub mBackColor_ColorChanged() Handles mBackColor.ColorChanged
+        BackColor = Color.FromName(mBackColor.ColorName)
     End Sub
 
     Private Sub mTools_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mTools.SelectedIndexChanged
