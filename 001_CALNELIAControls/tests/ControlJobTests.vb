@@ -135,6 +135,23 @@ Public Class ControlJobTests
         Assert.Equal("12.5", field.Text)
     End Sub
 
+    <Fact>
+    Public Sub ColorListSelectsByNameAndTellsTheChoice()
+        Dim colors As New CustomColorListControl
+        Dim list As ComboBox = Find(Of ComboBox)(colors, "cbxColorSelect")
+        Dim swatch As Panel = Find(Of Panel)(colors, "pnlDisplayColor")
+
+        colors.ColorName = "DimGray"
+        Assert.Equal("Dim Gray", list.SelectedItem)
+        Assert.Equal(Color.DimGray, swatch.BackColor)
+
+        Dim told As New List(Of String)
+        AddHandler colors.ColorChanged, Sub() told.Add(colors.ColorName)
+        list.SelectedItem = "Light Sea Green"
+        Assert.Equal({"LightSeaGreen"}, told)
+        Assert.Equal(Color.LightSeaGreen, swatch.BackColor)
+    End Sub
+
     Private Shared Function Field(ByVal element As Control, ByVal CustomObject As ControlBaseWithLabel, ByVal column As String, ByVal name As String) As Control
         CustomObject.DataSource = column
         CustomObject.LabelText = name
