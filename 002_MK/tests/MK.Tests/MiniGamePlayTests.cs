@@ -161,15 +161,34 @@ namespace MK.Tests
             Assert.False(memory.HasWon);
         }
 
+        /// <summary>
+        /// Selects the kard's slot with E, moves the cursor to the tile with the arrows and drops
+        /// the kard there with Enter, once its slot has cooled down and its energy is there.
+        /// </summary>
+        private void Drop(GameScreen screen, string kard, Point tile)
+        {
+            for (int i = 0; i < 4 && TowerManager.SelectedTowerCard.Text != kard; i++)
+                Press(screen, Keys.E);
+            while (HudManager.SelectedGameTilePoint != tile)
+            {
+                Point at = HudManager.SelectedGameTilePoint;
+                Press(screen, at.X < tile.X ? Keys.Right : at.X > tile.X ? Keys.Left : at.Y < tile.Y ? Keys.Down : Keys.Up);
+            }
+            for (int time = 0; time < 10000 && TowerManager.GetTowerAt(tile) == null; time += 16)
+            {
+                Press(screen, Keys.Enter);
+                Frame();
+            }
+        }
+
         [Fact]
-        public void ArcadeIsWonWhenEveryKatzDisapurrsAndLostWhenOneOverrunsTheHomeBase()
+        public void ArcadeIsWonByItsPistolsFacingTheKatzAndLostWhenOneOverrunsTheHomeBase()
         {
             ArcadeScreen arcade = Play<ArcadeScreen>(0);
-            PlayToPrompt(arcade, 120000, time =>
-            {
-                foreach (GameCharacter katz in CharacterManager.Characters.Where(katz => !katz.IsDestroyed))
-                    katz.Damage(time, -100);
-            });
+            Drop(arcade, "WaterPump", new Point(3, 2));
+            for (int lane = 1; lane <= 5; lane++)
+                Drop(arcade, "WaterPistol", new Point(4, lane));
+            PlayToPrompt(arcade, 120000, time => { });
             Assert.True(IsPromptUp(arcade));
             Assert.True(arcade.HasWon);
             arcade.ExitScreen();
