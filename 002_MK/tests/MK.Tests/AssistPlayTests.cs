@@ -121,6 +121,25 @@ namespace MK.Tests
             Assert.Null(AssistManager.CurrentMessage);
             Assert.True(AssistManager.HUDAllowTowerSelect && AssistManager.HUDAllowBombSelect && AssistManager.HUDAllowTileSelect);
         }
+
+        [Fact]
+        public void ATimedStepGoesOnAfterItsWaitThoughUpdatesOutnumberDraws()
+        {
+            GameOptionsManager.Options.SetAssistsOn(true);
+            SessionManager.CurrentSession.SelectChallenge(0, 1);
+            Screens.AddScreen(new GameplayScreen());
+            // Its first step has ten words of 150 ms: 1500 ms; three updates run to a draw, as
+            // under a slow renderer.
+            for (int time = 0; time < 1600; time += 48)
+            {
+                if (time == 1392)
+                    Assert.StartsWith("First you need a Wind Mill", AssistManager.CurrentMessage);
+                for (int update = 0; update < 3; update++)
+                    Screens.Update(fixture.Press());
+                Screens.Draw(new GameTime());
+            }
+            Assert.StartsWith("Drop the Wind Mill", AssistManager.CurrentMessage);
+        }
             /// <summary>
         /// Moves the HUD's cursor with the arrow keys, as a player does.
         /// </summary>

@@ -39,7 +39,6 @@ namespace MK.Managers
         private static Texture2D _messagePanel;
         private static int _towerCountAtStep;
         private static Point _droppedTowerTile;
-        private static bool _isMessageDrawn;
         private static Wind _flyingWind;
 
         /// <summary>
@@ -142,7 +141,7 @@ namespace MK.Managers
         {
             AssistCheckPoint checkPoint = newCheckPoint(level, message, AssistStateOptions.INFO);
             checkPoint.CompletionTrigger = CheckPointStateTriggerOptions.TIMED;
-            checkPoint.CompletionTimedTrigger.Duration = System.Math.Max(1000, message.Split(' ').Length * _messageWaitPerWord * 2);
+            checkPoint.CompletionTimedTrigger.Duration = System.Math.Max(1000, message.Split(' ').Length * _messageWaitPerWord);
             _checkPoints.Add(checkPoint);
         }
 
@@ -286,11 +285,10 @@ namespace MK.Managers
             if (checkPoint.CompletionTrigger == CheckPointStateTriggerOptions.TIMED)
             {
                 // The message's wait counts while it shows; a banner over it starts the wait again.
-                if (!_isMessageDrawn)
+                if (HudManager.IsWaitingOnBanner)
                     _counters.Stop(COUNTER_NAME_MESSAGE_WAIT);
                 else if (_isWaitingOnMessage && !_counters.IsCounting(COUNTER_NAME_MESSAGE_WAIT))
                     _counters.Start(COUNTER_NAME_MESSAGE_WAIT, gameTime, checkPoint.CompletionTimedTrigger.Duration);
-                _isMessageDrawn = false;
                 _counters.Update(gameTime);
                 isDone = !_isWaitingOnMessage;
             }
@@ -385,7 +383,6 @@ namespace MK.Managers
             SpriteFont font = FontManager.GetFont(FontManager.DescriptionFontIndex);
             Vector2 size = font.MeasureString(message);
             _legendPosition = new Vector2(640 - size.X / 2, 150);
-            _isMessageDrawn = true;
             spriteBatch.Draw(_messagePanel, new Rectangle((int)_legendPosition.X - 16, (int)_legendPosition.Y - 8, (int)size.X + 32, (int)size.Y + 16), Color.Black * 0.7f);
             spriteBatch.DrawString(font, message, _legendPosition, FontManager.HighlightColor);
 
