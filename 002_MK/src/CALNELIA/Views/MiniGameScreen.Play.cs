@@ -12,6 +12,7 @@ namespace CALNELIA.Views
     {
         private Rectangle mapArea;
         private Texture2D aButtonTexture;
+        private Texture2D panelTexture;
 
         /// <summary>
         /// Set when the game ends: whether it was won.
@@ -41,6 +42,7 @@ namespace CALNELIA.Views
             SessionManager.StartChallenge();
             mapArea = HudManager.MapArea;
             aButtonTexture = ContentCacheManager.GetHudTexture("ButtonABlueUp");
+            panelTexture = ContentCacheManager.GetHudTexture("MenuPanel");
         }
 
         /// <summary>
@@ -71,7 +73,8 @@ namespace CALNELIA.Views
         }
 
         /// <summary>
-        /// The caption of the end in the middle of the map, "Press (A) to Continue" under it.
+        /// The caption of the end on a panel in the middle of the map, as the HUD draws its
+        /// messages, "Press (A) to Continue" under it.
         /// </summary>
         protected void DrawEndGamePrompt(string press, string toContinue)
         {
@@ -84,6 +87,7 @@ namespace CALNELIA.Views
             Vector2 pressPosition = new Vector2(mapArea.Center.X - pressWidth / 2, position.Y + 2 * font.LineSpacing);
             Vector2 buttonPosition = pressPosition + new Vector2(font.MeasureString(press).X, 0);
             ScreenManager.StartSpriteBatch();
+            spriteBatch.Draw(panelTexture, new Rectangle((int)position.X - 24, (int)position.Y - 12, (int)size.X + 48, (int)size.Y + 24), Color.Black * 0.7f);
             spriteBatch.DrawString(font, caption, position, FontManager.HighlightColor);
             spriteBatch.DrawString(font, press, pressPosition, FontManager.HighlightColor);
             spriteBatch.Draw(aButtonTexture, new Rectangle((int)buttonPosition.X, (int)buttonPosition.Y, font.LineSpacing, font.LineSpacing), Color.White);

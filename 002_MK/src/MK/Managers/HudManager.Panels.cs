@@ -321,7 +321,8 @@ namespace MK.Managers
 
         /// <summary>
         /// Draws the panels with the challenge, its points, coin, energy and time, the cursor on
-        /// the map, and over the map the HERD alert or the caption of the end.
+        /// the map, and over the map the HERD alert or the caption of the end (a mini game draws
+        /// its own).
         /// </summary>
         public static void Draw(GameTime gameTime, SpriteBatch spriteBatch)
         {
@@ -366,7 +367,10 @@ namespace MK.Managers
             }
 
             if (_isCompleting)
-                drawHUDMessage(spriteBatch, headerFont, _completeCaption, getMessageDuration(_completeCaption));
+            {
+                if (!(SessionManager.GamePlayScreen is MiniGameScreen))
+                    drawHUDMessage(spriteBatch, headerFont, _completeCaption, getMessageDuration(_completeCaption));
+            }
             else if (_drawHerdAlertBanner)
                 drawHerdAlertBanner(spriteBatch);
             else
