@@ -16,6 +16,7 @@ namespace MK.Managers
     /// </summary>
     public partial class AssistManager
     {
+        #region Fields
         private static AnimatingSpriteContent _upArrowAssistSprite;
         private static AnimatingSpriteContent _dnArrowAssistSprite;
         /// <summary>
@@ -40,7 +41,9 @@ namespace MK.Managers
         private static int _towerCountAtStep;
         private static Point _droppedTowerTile;
         private static Wind _flyingWind;
+        #endregion
 
+        #region Load and Start
         /// <summary>
         /// Readies a challenge's assists: no checkpoints and no messages yet, and the HUD lets
         /// the player select and drop anything.
@@ -128,7 +131,9 @@ namespace MK.Managers
             _assistsOn = true;
             startStep(0, SessionManager.CurrentTime);
         }
+        #endregion
 
+        #region Properties
         /// <summary>
         /// The message of the step at hand, or null when none shows.
         /// </summary>
@@ -136,7 +141,9 @@ namespace MK.Managers
         {
             get { return _isActive && !_isComplete ? _assistMessageLines[_assistStep] : null; }
         }
+        #endregion
 
+        #region Checkpoints
         private static void addInfo(string level, string message)
         {
             AssistCheckPoint checkPoint = newCheckPoint(level, message, AssistStateOptions.INFO);
@@ -193,7 +200,9 @@ namespace MK.Managers
             _assistMessageLines.Add(message);
             return checkPoint;
         }
+        #endregion
 
+        #region Steps
         /// <summary>
         /// The step begins. A restricted or guiding step lets the HUD do only what it asks: its
         /// kard selected, DaBomb, or the wind, dropped on the tiles it names; a timed step waits
@@ -264,7 +273,9 @@ namespace MK.Managers
             }
             return tile.X < 0 ? Rectangle.Empty : new Rectangle(tile.X, tile.Y, 1, 1);
         }
+        #endregion
 
+        #region Update
         private static void handleMessageWaitStop(GameModificationEventArgs<GameTime, object> gameModificationArgs)
         {
             _isWaitingOnMessage = false;
@@ -369,7 +380,9 @@ namespace MK.Managers
             _HUDRequireDropWind = false;
             _HUDRequireTowerDropArea = Rectangle.Empty;
         }
+        #endregion
 
+        #region Draw
         /// <summary>
         /// The message of the step above the map; the up arrow points at what the step asks to
         /// use, the down arrow at the tile the drop must go to.
@@ -422,5 +435,6 @@ namespace MK.Managers
                 return;
             sprite.Draw(spriteBatch, position, Color.Gold, (float)_ARROW_SIZE / sprite.Texture.Width, SpriteEffects.None);
         }
+        #endregion
     }
 }

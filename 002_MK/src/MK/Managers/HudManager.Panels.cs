@@ -11,6 +11,7 @@ namespace MK.Managers
     /// </summary>
     public partial class HudManager
     {
+        #region Local "final" constants
         private const String LEGEND_PAUSE = "Pause";
         private const String LEGEND_DABOMB = "DaBomb";
         private const String LABEL_ENERGY = "Energy";
@@ -23,7 +24,9 @@ namespace MK.Managers
         private static readonly Color _PanelColor = Color.SaddleBrown;
         private static readonly Color _PanelEdgeColor = Color.Peru;
         private static readonly Color _MessagePanelColor = Color.Black * 0.7f;
+        #endregion
 
+        #region Local member variables
         private static Point _selectedGameTilePoint;
         private static Rectangle _viewOffset;
         private static Rectangle mapArea;
@@ -53,7 +56,9 @@ namespace MK.Managers
         /// </summary>
         private static string _hudMessage;
         private static string _completeCaption;
+        #endregion
 
+        #region Load and Start
         /// <summary>
         /// Loads the panels and lays the HUD out around the map area of the current map.
         /// </summary>
@@ -128,7 +133,9 @@ namespace MK.Managers
             CharacterManager.UnsubscribeGroupActivated(handleGroupActivated);
             CharacterManager.SubscribeGroupActivated(handleGroupActivated);
         }
+        #endregion
 
+        #region Events and Messages
         private static void handleGroupActivated()
         {
             _herdAlertBannerIndex = random.Next(BANNER_HERD_ALERT.Length);
@@ -170,7 +177,9 @@ namespace MK.Managers
         {
             return message.Split(' ').Length * _messageWaitPerWord;
         }
+        #endregion
 
+        #region Update
         /// <summary>
         /// Counts the HUD's waits; once the challenge is completing, the input stops and its
         /// caption comes up: survived, or water conserved (the water left is the reward) when won;
@@ -214,7 +223,9 @@ namespace MK.Managers
                 waitOnMessage(_completeCaption, getMessageDuration(_completeCaption), gameTime);
             }
         }
+        #endregion
 
+        #region Handle Input
         /// <summary>
         /// Moves the cursor over the map with the cursor actions or a click on a tile; the main
         /// menu action pauses. The previous and next tower actions, or a click on a slot, select
@@ -318,7 +329,9 @@ namespace MK.Managers
             _selectedGameTilePoint = new Point(MathHelper.Clamp(tile.X, 0, dimensions.X - 1), MathHelper.Clamp(tile.Y, 0, dimensions.Y - 1));
             selectedGameTilePosition = TileManager.MapOriginPosition + TileManager.GetPosition(_selectedGameTilePoint);
         }
+        #endregion
 
+        #region Draw
         /// <summary>
         /// Draws the panels with the challenge, its points, coin, energy and time, the cursor on
         /// the map, and over the map the HERD alert or the caption of the end (a mini game draws
@@ -447,5 +460,6 @@ namespace MK.Managers
             spriteBatch.Draw(menuPanel, new Rectangle((int)position.X - 24, (int)position.Y - 12, (int)size.X + 48, (int)size.Y + 24), _MessagePanelColor);
             spriteBatch.DrawString(font, message, position, FontManager.HighlightColor);
         }
+        #endregion
     }
 }
