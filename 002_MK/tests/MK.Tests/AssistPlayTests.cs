@@ -39,17 +39,10 @@ namespace MK.Tests
             get { return fixture.Game.ScreenManager; }
         }
 
-        private void Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-        }
-
         private void RunUntil(Func<bool> done, int milliseconds)
         {
             for (int time = 0; time < milliseconds && !done(); time += 16)
-                Frame();
+                fixture.Frame();
         }
 
         private void Press(Keys key)
@@ -57,7 +50,7 @@ namespace MK.Tests
             GameScreen top = Screens.GetScreens().Last();
             top.HandleInput(fixture.Press());
             top.HandleInput(fixture.Press(key));
-            Frame();
+            fixture.Frame();
         }
 
         private void WaitForMessage(string start)
@@ -72,7 +65,7 @@ namespace MK.Tests
             GameOptionsManager.Options.SetAssistsOn(true);
             SessionManager.CurrentSession.SelectChallenge(0, 3);
             Screens.AddScreen(new GameplayScreen());
-            Frame();
+            fixture.Frame();
             Assert.Equal("T.1", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
             Assert.StartsWith("The guys from R&D", AssistManager.CurrentMessage);
 
@@ -103,7 +96,7 @@ namespace MK.Tests
             Assert.True(TowerManager.IsBombSelected);
 
             // DaBomb must go on the kard placed: it cannot be let go, nor dropped elsewhere.
-            Frame();
+            fixture.Frame();
             Assert.Equal(new Rectangle(kard.X, kard.Y, 1, 1), AssistManager.HUDRequireTowerDropArea);
             Press(Keys.X);
             Assert.True(TowerManager.IsBombSelected);
@@ -114,7 +107,7 @@ namespace MK.Tests
             Press(kard.Y > 0 ? Keys.Down : Keys.Up);
             Assert.Equal(kard, HudManager.SelectedGameTilePoint);
             Press(Keys.Enter);
-            Frame();
+            fixture.Frame();
 
             Assert.True(TowerManager.IsDaBombDropped);
             Assert.True(AssistManager.IsComplete);
@@ -158,7 +151,7 @@ namespace MK.Tests
             GameOptionsManager.Options.SetAssistsOn(true);
             SessionManager.CurrentSession.SelectChallenge(0, 1);
             Screens.AddScreen(new GameplayScreen());
-            Frame();
+            fixture.Frame();
             Assert.Equal("1.1", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
             Assert.Equal("WindMill", TowerManager.SelectedTowerCard.Text);
 

@@ -47,18 +47,11 @@ namespace MK.Tests
             get { return Screens.GetScreens().Last(screen => !screen.IsExiting); }
         }
 
-        private void Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-        }
-
         private void Press(Keys key)
         {
             Top.HandleInput(fixture.Press());
             Top.HandleInput(fixture.Press(key));
-            Frame();
+            fixture.Frame();
         }
 
         /// <summary>
@@ -118,7 +111,7 @@ namespace MK.Tests
             foreach (GameScreen screen in Screens.GetScreens())
                 Screens.RemoveScreen(screen);
             Screens.AddScreen(new MainMenuScreen());
-            Frame();
+            fixture.Frame();
             Press(Keys.Up);
             Press(Keys.Up);
             Press(Keys.Enter);
@@ -150,7 +143,7 @@ namespace MK.Tests
             {
                 SessionState session = SessionManager.CurrentSession;
                 Screens.AddScreen(new ChallengesScreen());
-                Frame();
+                fixture.Frame();
                 foreach (Keys key in new[] { Keys.E, Keys.Right, Keys.Right, Keys.Right, Keys.Right, Keys.Enter })
                     Press(key);
                 Assert.Equal(0, session.CurrentStageIndex);

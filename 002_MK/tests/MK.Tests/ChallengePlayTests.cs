@@ -57,21 +57,10 @@ namespace MK.Tests
             get { return fixture.Game.ScreenManager; }
         }
 
-        /// <summary>
-        /// One frame of the game: the screen manager updates and draws its screens.
-        /// </summary>
-        private GameTime Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-            return time;
-        }
-
         private void RunFor(int milliseconds)
         {
             for (int time = 0; time < milliseconds; time += 16)
-                Frame();
+                fixture.Frame();
         }
 
         private void Press(GameScreen screen, Keys key)
@@ -109,7 +98,7 @@ namespace MK.Tests
             Press(challenges, Keys.Enter);
             Assert.NotNull(Screens["LoadingScreen"]);
             for (int frame = 0; frame < 200 && Screens["GameplayScreen"] == null; frame++)
-                Frame();
+                fixture.Frame();
 
             Assert.NotNull(Screens["GameplayScreen"]);
             Assert.DoesNotContain(challenges, Screens.GetScreens());
@@ -122,9 +111,9 @@ namespace MK.Tests
         {
             GameplayScreen gameplay = Play(0);
             for (int time = 0; time < 10000 && CharacterManager.Characters.Count < 2; time += 16)
-                Frame();
+                fixture.Frame();
             // The wait for the third katz begins: 2.5 to 3.5 seconds.
-            Frame();
+            fixture.Frame();
             GameCharacter katz = CharacterManager.Characters.First();
             Vector2 position = katz.Position;
             TimeSpan timer = Current.ChallengeTimer;
@@ -138,7 +127,7 @@ namespace MK.Tests
             Assert.Equal(2, CharacterManager.Characters.Count);
 
             Press(pause, Keys.Escape);
-            Frame();
+            fixture.Frame();
             Assert.Equal(2, CharacterManager.Characters.Count);
             RunFor(500);
             Assert.Null(Screens["PauseScreen"]);
@@ -151,7 +140,7 @@ namespace MK.Tests
         {
             GameplayScreen gameplay = Play(0);
             for (int time = 0; time < 60000 && !HudManager.IsCompleting; time += 16)
-                Frame();
+                fixture.Frame();
 
             Assert.Equal(Status.ObjectiveFailed, Current.Status);
             Assert.True(CharacterManager.IsOverrun);

@@ -44,6 +44,17 @@ namespace MK.Tests
         }
 
         /// <summary>
+        /// One frame of the game: the screen manager updates and draws its screens.
+        /// </summary>
+        public GameTime Frame()
+        {
+            GameTime gameTime = Press();
+            Game.ScreenManager.Update(gameTime);
+            Game.ScreenManager.Draw(gameTime);
+            return gameTime;
+        }
+
+        /// <summary>
         /// A new session played by a new profile of that name, saving to the folder.
         /// </summary>
         public ProfileState PlayAs(string name, string folder)

@@ -47,18 +47,10 @@ namespace MK.Tests
             get { return fixture.Game.ScreenManager; }
         }
 
-        private GameTime Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-            return time;
-        }
-
         private void RunUntil(Func<bool> done, int milliseconds)
         {
             for (int time = 0; time < milliseconds && !done(); time += 16)
-                Frame();
+                fixture.Frame();
         }
 
         private void Press(Keys key)
@@ -145,7 +137,7 @@ namespace MK.Tests
             foreach (string kard in kardz)
                 TowerManager.ChosenCards.Add(TowerManager.CreateCard(Kard(kard)));
             Screens.AddScreen(new GameplayScreen());
-            Frame();
+            fixture.Frame();
         }
 
         [Fact]
@@ -218,13 +210,13 @@ namespace MK.Tests
             Play(1);
             for (int time = 0; time < 120000 && !HudManager.IsCompleting; time += 16)
             {
-                GameTime gameTime = Frame();
+                GameTime gameTime = fixture.Frame();
                 foreach (GameCharacter katz in CharacterManager.Characters.Where(katz => !katz.IsDestroyed))
                     katz.Damage(gameTime, -100);
             }
             Assert.True(HudManager.HasWon);
             RunUntil(() => !HudManager.IsWaitingOnMessage, 10000);
-            Frame();
+            fixture.Frame();
             Press(Keys.Enter);
             RunUntil(() => Screens.GetScreens().Last() is CardDetailPopup, 1000);
             Assert.Single(Screens.GetScreens().OfType<CardsScreen>());

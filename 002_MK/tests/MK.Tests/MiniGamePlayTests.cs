@@ -40,14 +40,6 @@ namespace MK.Tests
             get { return fixture.Game.ScreenManager; }
         }
 
-        private GameTime Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-            return time;
-        }
-
         private void Press(GameScreen screen, Keys key)
         {
             screen.HandleInput(fixture.Press());
@@ -68,9 +60,9 @@ namespace MK.Tests
         private void PlayToPrompt(MiniGameScreen game, int milliseconds, Action<GameTime> eachFrame)
         {
             for (int time = 0; time < milliseconds && SessionManager.GameState != SessionManager.GameStateOption.Complete; time += 16)
-                eachFrame(Frame());
+                eachFrame(fixture.Frame());
             for (int time = 0; time < 15000 && !IsPromptUp(game); time += 16)
-                Frame();
+                fixture.Frame();
         }
 
         private static bool IsPromptUp(MiniGameScreen game)
@@ -85,23 +77,23 @@ namespace MK.Tests
             GameScreen mainMenu = Screens["MainMenuScreen"];
             foreach (Keys key in new[] { Keys.Down, Keys.Down, Keys.Down, Keys.Enter })
                 Press(mainMenu, key);
-            Frame();
+            fixture.Frame();
             MiniGamesScreen miniGames = Screens.GetScreens().OfType<MiniGamesScreen>().Single();
             Press(miniGames, Keys.Right);
             Press(miniGames, Keys.Enter);
             for (int frame = 0; frame < 200 && Screens["GameplayScreen"] == null; frame++)
-                Frame();
+                fixture.Frame();
             MemoryGameScreen memory = Assert.IsType<MemoryGameScreen>(Screens["GameplayScreen"]);
             Assert.Equal("M.1", SessionManager.CurrentSession.CurrentChallenge.ChallengeData.Name);
 
             // One wrong guess turns both kardz back; then each pair is matched.
             int other = memory.CardNames.ToList().FindIndex(name => name != memory.CardNames[0]);
-            GameTime time = Frame();
+            GameTime time = fixture.Frame();
             memory.SelectCard(time, 0);
             memory.SelectCard(time, other);
             Assert.Equal(1, memory.WrongGuesses);
             for (int t = 0; t < 1500; t += 16)
-                Frame();
+                fixture.Frame();
             Assert.False(memory.HiddenTowers[0].IsShown);
             for (int i = 0; i < memory.CardNames.Count; i++)
             {
@@ -116,7 +108,7 @@ namespace MK.Tests
             Assert.Equal("You Win! You matched all the Kardz!", memory.CAPTION_LEVEL_SURVIVED);
 
             Press(memory, Keys.Enter);
-            Frame();
+            fixture.Frame();
             Assert.DoesNotContain(memory, Screens.GetScreens());
             Assert.IsType<MiniGamesScreen>(Screens.GetScreens().Last());
             Assert.False(SessionManager.IsActive);
@@ -127,18 +119,18 @@ namespace MK.Tests
         {
             GameOptionsManager.Options.SetAssistsOn(true);
             MemoryGameScreen memory = Play<MemoryGameScreen>(1);
-            Frame();
+            fixture.Frame();
             Assert.Equal("Match all Kardz to win the level.", AssistManager.CurrentMessage);
             for (int t = 0; t < 15000 && !AssistManager.CurrentMessage.StartsWith("Select a Kard"); t += 16)
-                Frame();
+                fixture.Frame();
             // "You only have 7 wrong guesses": the game allows as many.
             Assert.Equal(7, memory.MaxGuesses);
             for (int t = 0; t < 3000; t += 16)
-                Frame();
+                fixture.Frame();
             Assert.Equal("Select a Kard to turn it over", AssistManager.CurrentMessage);
 
             Press(memory, Keys.Enter);
-            Frame();
+            fixture.Frame();
             Assert.True(memory.HiddenTowers[0].IsShown);
             Assert.StartsWith("Match two Kardz", AssistManager.CurrentMessage);
         }
@@ -150,11 +142,11 @@ namespace MK.Tests
             int other = memory.CardNames.ToList().FindIndex(name => name != memory.CardNames[0]);
             for (int guess = 0; guess <= memory.MaxGuesses; guess++)
             {
-                GameTime time = Frame();
+                GameTime time = fixture.Frame();
                 memory.SelectCard(time, 0);
                 memory.SelectCard(time, other);
                 for (int t = 0; t < 1100; t += 16)
-                    Frame();
+                    fixture.Frame();
             }
             PlayToPrompt(memory, 0, t => { });
             Assert.True(IsPromptUp(memory));
@@ -177,7 +169,7 @@ namespace MK.Tests
             for (int time = 0; time < 10000 && TowerManager.GetTowerAt(tile) == null; time += 16)
             {
                 Press(screen, Keys.Enter);
-                Frame();
+                fixture.Frame();
             }
         }
 
@@ -219,7 +211,7 @@ namespace MK.Tests
 
             SessionManager.StartNewSession(Screens);
             splash = Play<SplashGameScreen>(2);
-            GameTime missTime = Frame();
+            GameTime missTime = fixture.Frame();
             for (int miss = 0; miss < 4; miss++)
                 splash.Splash(missTime, new Point(0, 0));
             PlayToPrompt(splash, 0, t => { });

@@ -40,13 +40,6 @@ namespace MK.Tests
             get { return fixture.Game.ScreenManager; }
         }
 
-        private void Frame()
-        {
-            GameTime time = fixture.Press();
-            Screens.Update(time);
-            Screens.Draw(time);
-        }
-
         private void Press(GameScreen screen, params Keys[] keys)
         {
             foreach (Keys key in keys)
@@ -82,7 +75,7 @@ namespace MK.Tests
             bool isFullScreen = GameOptionsManager.Options.IsFullScreen;
             GameplayScreen gameplay = new GameplayScreen();
             Screens.AddScreen(gameplay);
-            Frame();
+            fixture.Frame();
             Press(gameplay, Keys.Escape);
             GameScreen pause = Screens["PauseScreen"];
 
@@ -97,7 +90,7 @@ namespace MK.Tests
             Press(pause, Keys.Down, Keys.Enter);
             Assert.IsType<SavingScreen>(Screens.GetScreens().Last());
             for (int frame = 0; frame < 5; frame++)
-                Frame();
+                fixture.Frame();
             Assert.IsType<MainMenuScreen>(Assert.Single(Screens.GetScreens()));
             Assert.Contains(StorageManager.GetSavedProfiles(), profile => profile.ProfileName == "Pat");
         }
