@@ -64,22 +64,6 @@ namespace CALNELIA.Views
             chosenCards = new List<Card>();
             LoadCards();
         }
-
-        private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
-        {
-            ImageButton button = new ImageButton();
-            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
-            button.SelectedTexture = button.ActiveTexture;
-            button.InactiveTexture = button.ActiveTexture;
-            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
-            button.Text = text;
-            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
-            button.TextColorNotSelected = FontManager.DisplayColor;
-            button.Position = position;
-            button.IsActive = true;
-            button.Selected += selected;
-            return button;
-        }
         #endregion
 
         #region Kardz
@@ -291,16 +275,7 @@ namespace CALNELIA.Views
 
             if (availableCards.Count > 0)
             {
-                int column = hasFocusAvailableCard % NUMBER_OF_CARD_COLUMNS;
-                int focus = hasFocusAvailableCard;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                    focus--;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NUMBER_OF_CARD_COLUMNS - 1 && focus + 1 < availableCards.Count)
-                    focus++;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && focus >= NUMBER_OF_CARD_COLUMNS)
-                    focus -= NUMBER_OF_CARD_COLUMNS;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && focus + NUMBER_OF_CARD_COLUMNS < availableCards.Count)
-                    focus += NUMBER_OF_CARD_COLUMNS;
+                int focus = moveInGrid(hasFocusAvailableCard, NUMBER_OF_CARD_COLUMNS, availableCards.Count);
                 if (focus != hasFocusAvailableCard || (selectedAvailableCard < 0 && selectedChosenCard < 0))
                     focusAvailableCard(focus);
             }

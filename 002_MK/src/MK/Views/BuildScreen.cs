@@ -189,22 +189,6 @@ namespace MK.Views
             loadCards();
         }
 
-        private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
-        {
-            ImageButton button = new ImageButton();
-            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
-            button.SelectedTexture = button.ActiveTexture;
-            button.InactiveTexture = button.ActiveTexture;
-            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
-            button.Text = text;
-            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
-            button.TextColorNotSelected = FontManager.DisplayColor;
-            button.Position = position;
-            button.IsActive = true;
-            button.Selected += selected;
-            return button;
-        }
-
         /// <summary>
         /// The ideas: the kardz the challenge can build that the player does not own yet, at most
         /// a grid full. With none left, the R &amp; D guys say to come back later.
@@ -312,16 +296,7 @@ namespace MK.Views
 
             if (availableCards.Count > 0)
             {
-                int column = hasFocusAvailableCard % NumberOfColumns;
-                int focus = hasFocusAvailableCard;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                    focus--;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NumberOfColumns - 1 && focus + 1 < availableCards.Count)
-                    focus++;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && focus >= NumberOfColumns)
-                    focus -= NumberOfColumns;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && focus + NumberOfColumns < availableCards.Count)
-                    focus += NumberOfColumns;
+                int focus = moveInGrid(hasFocusAvailableCard, NumberOfColumns, availableCards.Count);
                 if (focus != hasFocusAvailableCard)
                 {
                     hasFocusAvailableCard = focus;

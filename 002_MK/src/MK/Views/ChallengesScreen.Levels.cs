@@ -65,22 +65,6 @@ namespace MK.Views
             return -1;
         }
 
-        private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
-        {
-            ImageButton button = new ImageButton();
-            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
-            button.SelectedTexture = button.ActiveTexture;
-            button.InactiveTexture = button.ActiveTexture;
-            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
-            button.Text = text;
-            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
-            button.TextColorNotSelected = FontManager.DisplayColor;
-            button.Position = position;
-            button.IsActive = true;
-            button.Selected += selected;
-            return button;
-        }
-
         /// <summary>
         /// The challenges of the stage fill the grid, a level each, row after row; in the trial
         /// those past the free ones are locked.
@@ -168,15 +152,9 @@ namespace MK.Views
                 PageRightButtonSelected(this, EventArgs.Empty);
             }
 
-            int column = selectedEntry % NUMBER_OF_COLUMNS;
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                selectLevel(selectedEntry - 1);
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NUMBER_OF_COLUMNS - 1 && selectedEntry + 1 < menuEntries.Count)
-                selectLevel(selectedEntry + 1);
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && selectedEntry >= NUMBER_OF_COLUMNS)
-                selectLevel(selectedEntry - NUMBER_OF_COLUMNS);
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && selectedEntry + NUMBER_OF_COLUMNS < menuEntries.Count)
-                selectLevel(selectedEntry + NUMBER_OF_COLUMNS);
+            int level = moveInGrid(selectedEntry, NUMBER_OF_COLUMNS, menuEntries.Count);
+            if (level != selectedEntry)
+                selectLevel(level);
 
             if (InputManager.WasLMouseClicked)
             {

@@ -64,6 +64,43 @@ namespace MK.Views
         }
 
         /// <summary>
+        /// A button of the legend: its picture, the text beside it, and what choosing it does.
+        /// </summary>
+        protected static ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
+        {
+            ImageButton button = new ImageButton();
+            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
+            button.SelectedTexture = button.ActiveTexture;
+            button.InactiveTexture = button.ActiveTexture;
+            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
+            button.Text = text;
+            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
+            button.TextColorNotSelected = FontManager.DisplayColor;
+            button.Position = position;
+            button.IsActive = true;
+            button.Selected += selected;
+            return button;
+        }
+
+        /// <summary>
+        /// The cell the cursor actions move to from the index, in a grid of count cells, columns
+        /// a row: left and right within the row, up and down a row, never off the grid.
+        /// </summary>
+        protected static int moveInGrid(int index, int columns, int count)
+        {
+            int column = index % columns;
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
+                index--;
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < columns - 1 && index + 1 < count)
+                index++;
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && index >= columns)
+                index -= columns;
+            if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && index + columns < count)
+                index += columns;
+            return index;
+        }
+
+        /// <summary>
         /// Breaks the text at spaces into lines no wider than width in the font given.
         /// </summary>
         protected static List<string> wrap(SpriteFont font, string text, int width)

@@ -85,22 +85,6 @@ namespace MK.Views
             OpenKatz();
         }
 
-        private ImageButton createLegendButton(string textureName, string text, Vector2 position, EventHandler<EventArgs> selected)
-        {
-            ImageButton button = new ImageButton();
-            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
-            button.SelectedTexture = button.ActiveTexture;
-            button.InactiveTexture = button.ActiveTexture;
-            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
-            button.Text = text;
-            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
-            button.TextColorNotSelected = FontManager.DisplayColor;
-            button.Position = position;
-            button.IsActive = true;
-            button.Selected += selected;
-            return button;
-        }
-
         private Card createHelpCard(string name, string textureName, object help, Vector2 origin, int index, int columns)
         {
             Card card = new Card(name, "");
@@ -211,16 +195,7 @@ namespace MK.Views
             int columns = isKatzOpen ? NumberOfKatzColumns : NumberOfCardColumns;
             if (cards.Count > 0)
             {
-                int focus = Math.Max(0, selectedAvailableCard);
-                int column = focus % columns;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                    focus--;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < columns - 1 && focus + 1 < cards.Count)
-                    focus++;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && focus >= columns)
-                    focus -= columns;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && focus + columns < cards.Count)
-                    focus += columns;
+                int focus = moveInGrid(Math.Max(0, selectedAvailableCard), columns, cards.Count);
                 if (focus != selectedAvailableCard)
                 {
                     selectedAvailableCard = focus;

@@ -90,15 +90,7 @@ namespace MK.Views
                 return;
             if (areCardsLoaded && !_counters.IsCounting(COUNTER_NAME_SHOW_WAIT))
             {
-                int column = hasFocusAvailableCard % NUMBER_OF_COLUMNS;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                    hasFocusAvailableCard--;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NUMBER_OF_COLUMNS - 1 && hasFocusAvailableCard + 1 < _hiddenTowers.Count)
-                    hasFocusAvailableCard++;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && hasFocusAvailableCard >= NUMBER_OF_COLUMNS)
-                    hasFocusAvailableCard -= NUMBER_OF_COLUMNS;
-                if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && hasFocusAvailableCard + NUMBER_OF_COLUMNS < _hiddenTowers.Count)
-                    hasFocusAvailableCard += NUMBER_OF_COLUMNS;
+                hasFocusAvailableCard = moveInGrid(hasFocusAvailableCard, NUMBER_OF_COLUMNS, _hiddenTowers.Count);
                 if (InputManager.IsActionTriggered(InputManager.Action.Ok))
                 {
                     SelectCard(gameTime, hasFocusAvailableCard);

@@ -52,24 +52,10 @@ namespace MK.Views
             backgroundPosition = new Vector2(340, 150);
             pageSelectedPosition = new Vector2(340, 560);
             blobSelections = new int[NumberOfBlobs];
-            pageLeftButton = createPageButton("ButtonLBBlueUp", "Previous Page", new Vector2(660, 630));
-            pageRightButton = createPageButton("ButtonRBBlueUp", "Next Page", new Vector2(940, 630));
+            pageLeftButton = createLegendButton("ButtonLBBlueUp", "Previous Page", new Vector2(660, 630), null);
+            pageRightButton = createLegendButton("ButtonRBBlueUp", "Next Page", new Vector2(940, 630), null);
             _selectedStageIndex = -1;
             selectStage(nextStageWithMiniGames(0, 1));
-        }
-
-        private ImageButton createPageButton(string textureName, string text, Vector2 position)
-        {
-            ImageButton button = new ImageButton();
-            button.ActiveTexture = ContentCacheManager.GetHudTexture(textureName);
-            button.SelectedTexture = button.ActiveTexture;
-            button.InactiveTexture = button.ActiveTexture;
-            button.Font = FontManager.GetFont(FontManager.CaptionFontIndex);
-            button.Text = text;
-            button.TextOffset = new Vector2(button.ActiveTexture.Width + 8, (button.ActiveTexture.Height - button.Font.LineSpacing) / 2);
-            button.TextColorNotSelected = FontManager.DisplayColor;
-            button.Position = position;
-            return button;
         }
 
         /// <summary>
@@ -145,15 +131,7 @@ namespace MK.Views
                 selectStage(nextStageWithMiniGames(_selectedStageIndex + 1, 1));
             if (menuEntries.Count == 0)
                 return;
-            int column = selectedEntry % NumberOfColumns;
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorLeft) && column > 0)
-                selectedEntry--;
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorRight) && column < NumberOfColumns - 1 && selectedEntry + 1 < menuEntries.Count)
-                selectedEntry++;
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorUp) && selectedEntry >= NumberOfColumns)
-                selectedEntry -= NumberOfColumns;
-            if (InputManager.IsActionTriggered(InputManager.Action.CursorDown) && selectedEntry + NumberOfColumns < menuEntries.Count)
-                selectedEntry += NumberOfColumns;
+            selectedEntry = moveInGrid(selectedEntry, NumberOfColumns, menuEntries.Count);
             hasFocusEntry = selectedEntry;
             if (InputManager.IsActionTriggered(InputManager.Action.Ok))
                 menuEntries[selectedEntry].OnSelectEntry();
