@@ -68,6 +68,20 @@ namespace CALNELIA.Storage
         }
 
         /// <summary>
+        /// The first stage from the index on, in the direction given, that matches; -1 when none
+        /// does.
+        /// </summary>
+        public int FindStage(int stageIndex, int direction, System.Predicate<StageState> match)
+        {
+            for (int i = stageIndex; i >= 0 && i < _stages.Count; i += direction)
+            {
+                if (match(_stages[i]))
+                    return i;
+            }
+            return -1;
+        }
+
+        /// <summary>
         /// Makes a challenge of a stage the one in play.
         /// </summary>
         public void SelectChallenge(int stageIndex, int challengeIndex)

@@ -57,12 +57,7 @@ namespace MK.Views
         /// </summary>
         private int nextChallengeStage(int stageIndex, int direction)
         {
-            for (int i = stageIndex; i >= 0 && i < SessionManager.CurrentSession.Stages.Count; i += direction)
-            {
-                if (SessionManager.CurrentSession.Stages[i].IsChallengeStage)
-                    return i;
-            }
-            return -1;
+            return SessionManager.CurrentSession.FindStage(stageIndex, direction, stage => stage.IsChallengeStage);
         }
 
         /// <summary>

@@ -64,15 +64,8 @@ namespace MK.Views
         /// </summary>
         private int nextStageWithMiniGames(int stageIndex, int direction)
         {
-            for (int i = stageIndex; i >= 0 && i < SessionManager.CurrentSession.Stages.Count; i += direction)
-            {
-                foreach (ChallengeState challenge in SessionManager.CurrentSession.Stages[i].ChallengeStates)
-                {
-                    if (challenge.ChallengeData.Intent == Challenge.ChallengeIntent.MiniGame)
-                        return i;
-                }
-            }
-            return -1;
+            return SessionManager.CurrentSession.FindStage(stageIndex, direction,
+                stage => stage.ChallengeStates.Exists(challenge => challenge.ChallengeData.Intent == Challenge.ChallengeIntent.MiniGame));
         }
 
         /// <summary>
