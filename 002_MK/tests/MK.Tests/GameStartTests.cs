@@ -37,9 +37,28 @@ namespace MK.Tests
         /// </summary>
         public GameTime Press(params Keys[] keys)
         {
+            return Input(new KeyboardState(keys), new MouseState());
+        }
+
+        /// <summary>
+        /// A left click at that point: one frame with the button down there, one with it up.
+        /// </summary>
+        public GameTime Click(GameScreen screen, Point at)
+        {
+            GameTime gameTime = null;
+            foreach (ButtonState left in new[] { ButtonState.Pressed, ButtonState.Released })
+            {
+                gameTime = Input(new KeyboardState(), new MouseState(at.X, at.Y, 0, left, ButtonState.Released, ButtonState.Released, ButtonState.Released, ButtonState.Released));
+                screen.HandleInput(gameTime);
+            }
+            return gameTime;
+        }
+
+        private GameTime Input(KeyboardState keyboard, MouseState mouse)
+        {
             time += TimeSpan.FromMilliseconds(16);
             GameTime gameTime = new GameTime(time, TimeSpan.FromMilliseconds(16));
-            InputManager.Update(gameTime, Matrix.Identity, new KeyboardState(keys), new MouseState(), new GamePadState[4]);
+            InputManager.Update(gameTime, Matrix.Identity, keyboard, mouse, new GamePadState[4]);
             return gameTime;
         }
 

@@ -127,6 +127,32 @@ namespace MK.Tests
                 TowerManager.ChosenCards.Select(card => card.Text));
         }
 
+        [Fact]
+        public void TheChoosersMainMenuButtonWarnsOverTheMainMenuOnlyWithoutASave()
+        {
+            foreach (bool isNoSaveSelected in new[] { true, false })
+            {
+                StorageManager.IsNoSaveSelected = isNoSaveSelected;
+                foreach (GameScreen screen in Screens.GetScreens())
+                    Screens.RemoveScreen(screen);
+                Screens.AddScreen(new ChallengesScreen());
+                Press(Keys.Enter);
+                TowerSelectScreen select = Assert.Single(Screens.GetScreens().OfType<TowerSelectScreen>());
+                fixture.Click(select, new Point(990, 590));
+                RunUntil(() => !Screens.GetScreens().Contains(select), 1000);
+
+                MainMenuScreen menu = Assert.Single(Screens.GetScreens().OfType<MainMenuScreen>());
+                if (isNoSaveSelected)
+                {
+                    MessagePopup warning = Assert.IsType<MessagePopup>(Screens.GetScreens().Last());
+                    Press(Keys.Enter);
+                    RunUntil(() => !Screens.GetScreens().Contains(warning), 1000);
+                    Assert.True(menu.IsActive);
+                }
+                Assert.Same(menu, Screens.GetScreens().Last());
+            }
+        }
+
         /// <summary>
         /// The challenge on the game play screen with these kardz in its slots, as the tower select
         /// screen hands them over.

@@ -13,9 +13,12 @@ namespace MK.Views
         private static readonly Vector2 _menuPosition = new Vector2(560, 300);
 
         /// <summary>
-        /// Set by a screen that returns here leaving choices unsaved.
+        /// Set by a screen that returns here leaving choices unsaved: without a save, the menu
+        /// warns once, over itself, that the progress is not kept.
         /// </summary>
         public bool ShowWarningMessage { get; set; }
+
+        private const string _WarningMessage = "You are playing without a save: your progress is not kept.";
 
         public MainMenuScreen()
         {
@@ -57,6 +60,17 @@ namespace MK.Views
                 entry.NotSelectedTextColor = FontManager.MenuNotSelectedColor;
                 entry.Position = position;
                 position.Y += entry.GetHeight(this);
+            }
+        }
+
+        public override void Update(GameTime gameTime, bool otherScreenHasFocus, bool coveredByOtherScreen)
+        {
+            base.Update(gameTime, otherScreenHasFocus, coveredByOtherScreen);
+            if (ShowWarningMessage)
+            {
+                ShowWarningMessage = false;
+                if (StorageManager.IsNoSaveSelected)
+                    ScreenManager.AddScreen(new MessagePopup(_WarningMessage, MessagePopup.ButtonOptions.OK));
             }
         }
 
