@@ -108,9 +108,7 @@ namespace MK.Tests
         [Fact]
         public void HelpFromTheMainMenuListsTheShippedKardzAndKatzOfItsData()
         {
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
+            fixture.ShowAlone(new MainMenuScreen());
             fixture.Frame();
             Press(Keys.Up);
             Press(Keys.Up);

@@ -47,9 +47,7 @@ namespace MK.Tests
         public void Dispose()
         {
             SessionManager.EndGame();
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
+            fixture.ShowAlone(new MainMenuScreen());
         }
 
         private ScreenManager Screens

@@ -99,13 +99,21 @@ namespace MK.Tests
         public void EndPlay(string folder)
         {
             SessionManager.EndGame();
-            foreach (GameScreen screen in Game.ScreenManager.GetScreens())
-                Game.ScreenManager.RemoveScreen(screen);
-            Game.ScreenManager.AddScreen(new MainMenuScreen());
+            ShowAlone(new MainMenuScreen());
             StorageManager.SetCurrentProfile(null);
             Environment.SetEnvironmentVariable(StorageManager.SaveFolderVariable, null);
             if (Directory.Exists(folder))
                 Directory.Delete(folder, true);
+        }
+
+        /// <summary>
+        /// Removes every screen and shows this one alone.
+        /// </summary>
+        public void ShowAlone(GameScreen screen)
+        {
+            foreach (GameScreen shown in Game.ScreenManager.GetScreens())
+                Game.ScreenManager.RemoveScreen(shown);
+            Game.ScreenManager.AddScreen(screen);
         }
 
         public void Dispose()
@@ -151,10 +159,8 @@ namespace MK.Tests
         public void BackOnProfilesReturnsToTheMainMenu()
         {
             ScreenManager screens = fixture.Game.ScreenManager;
-            foreach (GameScreen screen in screens.GetScreens())
-                screens.RemoveScreen(screen);
             MainMenuScreen mainMenu = new MainMenuScreen();
-            screens.AddScreen(mainMenu);
+            fixture.ShowAlone(mainMenu);
             mainMenu.HandleInput(fixture.Press());
             mainMenu.HandleInput(fixture.Press(Keys.Down));
             mainMenu.HandleInput(fixture.Press(Keys.Enter));
@@ -165,8 +171,7 @@ namespace MK.Tests
                 screens.Update(fixture.Press());
             Assert.Same(mainMenu, Assert.Single(screens.GetScreens()));
             Assert.True(mainMenu.IsActive);
-            screens.RemoveScreen(mainMenu);
-            screens.AddScreen(new MainMenuScreen());
+            fixture.ShowAlone(new MainMenuScreen());
         }
 
         private class ThreeEntryMenu : MenuScreen

@@ -133,9 +133,7 @@ namespace MK.Tests
             foreach (bool isNoSaveSelected in new[] { true, false })
             {
                 StorageManager.IsNoSaveSelected = isNoSaveSelected;
-                foreach (GameScreen screen in Screens.GetScreens())
-                    Screens.RemoveScreen(screen);
-                Screens.AddScreen(new ChallengesScreen());
+                fixture.ShowAlone(new ChallengesScreen());
                 Press(Keys.Enter);
                 TowerSelectScreen select = Assert.Single(Screens.GetScreens().OfType<TowerSelectScreen>());
                 fixture.Click(select, new Point(990, 590));

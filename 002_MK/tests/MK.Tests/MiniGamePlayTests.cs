@@ -30,9 +30,7 @@ namespace MK.Tests
         public void Dispose()
         {
             SessionManager.EndSession();
-            foreach (GameScreen screen in Screens.GetScreens())
-                Screens.RemoveScreen(screen);
-            Screens.AddScreen(new MainMenuScreen());
+            fixture.ShowAlone(new MainMenuScreen());
         }
 
         private ScreenManager Screens
