@@ -1,3 +1,7 @@
+using System;
+using System.Collections.Generic;
+using System.Reflection;
+using System.Runtime.Serialization;
 using System.Xml.Serialization;
 using System.IO;
 using System.Xml;
@@ -100,6 +104,7 @@ namespace CALNELIA {
         /// </summary>
         public static T BinaryDeSerialize<T>(System.IO.Stream s) {
             System.Runtime.Serialization.Formatters.Binary.BinaryFormatter bf = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+            bf.Binder = new TypeBinder(typeof(T));
             object o = bf.Deserialize(s);
             return (T)o;
         }//
@@ -110,16 +115,44 @@ namespace CALNELIA {
         public static T BinaryDeSerialize<T>(string filename) {
             FileInfo fi = new FileInfo(filename);
             if (fi.Exists) {
-                FileStream fs = fi.OpenRead();
-                System.Runtime.Serialization.Formatters.Binary.BinaryFormatter bf = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
-                object o = bf.Deserialize(fs);
-                fs.Close();
-                fs.Dispose();
-                return (T)o;
+                using (FileStream fs = fi.OpenRead()) {
+                    System.Runtime.Serialization.Formatters.Binary.BinaryFormatter bf = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                    bf.Binder = new TypeBinder(typeof(T));
+                    object o = bf.Deserialize(fs);
+                    fs.Close();
+                    fs.Dispose();
+                    return (T)o;
+                }
             } else {
                 return default(T);
             }
         }//end BinaryDeSerializa
 
+        /// <summary>
+        /// 二进制反序列化只认可要求的类型及其字段能持有的类型
+        /// </summary>
+        private class TypeBinder : SerializationBinder {
+            private List<Type> _Types = new List<Type>();
+
+            public TypeBinder(Type t) {
+                _Add(t);
+            }
+
+            private void _Add(Type t) {
+                if (t == null || _Types.Contains(t)) return;
+                _Types.Add(t);
+                _Add(t.BaseType);
+                _Add(t.GetElementType());
+                foreach (Type a in t.GetGenericArguments()) _Add(a);
+                foreach (FieldInfo f in t.GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic))
+                    if (!f.IsNotSerialized) _Add(f.FieldType);
+            }
+
+            public override Type BindToType(string assemblyName, string typeName) {
+                Type t = _Types.Find(x => x.FullName == typeName);
+                if (t == null) throw new SerializationException(typeName);
+                return t;
+            }
+        }
     }
 }
