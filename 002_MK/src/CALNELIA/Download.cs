@@ -76,6 +76,9 @@ namespace CALNELIA {
 
         private MemoryStream _memoryStream;
 
+        //已跟随的刷新跳转层数,互相跳转的页面最多跟随50层
+        private int _Refreshes;
+
         /// <summary>
         /// 结果对象
         /// </summary>
@@ -221,7 +224,7 @@ namespace CALNELIA {
                 if (RelativeUrl == null) return BaseUrl;
                 if (RelativeUrl.Length == 0) return BaseUrl;
 
-                if (RelativeUrl.ToLower().IndexOf(@"http://") != -1) return RelativeUrl;
+                if (RelativeUrl.ToLower().IndexOf(@"http://") != -1 || RelativeUrl.ToLower().IndexOf(@"https://") != -1) return RelativeUrl;
 
                 if (RelativeUrl[0] == '/') {
                     Uri _u = new Uri(BaseUrl);
@@ -285,9 +288,11 @@ namespace CALNELIA {
                     jumpUrl = jumpUrl.Replace('\\', '/');
                     //生成绝对地址
                     jumpUrl = new ConvertURI(_URI.ToString(), jumpUrl).ToString();
-                    if (jumpUrl.ToLower() != _URI.ToString().ToLower()) {
+                    if (jumpUrl.ToLower() != _URI.ToString().ToLower() && _Refreshes < 50) {
                         _URI = new Uri(jumpUrl);
+                        _Refreshes++;
                         Get();
+                        _Refreshes--;
                     }
                 }
             }//判断刷新结束

@@ -233,7 +233,7 @@ namespace CALNELIA.WebPumper {
                             string href = Regex.Match(m.Value, hrefReg, RegexOptions.IgnoreCase).Value.Trim();
 
                             if (href.Length > 0) {
-                                if (href.IndexOf(@"http://") < 0) {
+                                if (href.IndexOf(@"http://") < 0 && href.IndexOf(@"https://") < 0) {
                                     if (href[0] == '/') href = baseUrl + href;
                                     else href = currentUrl + href;
                                 }
