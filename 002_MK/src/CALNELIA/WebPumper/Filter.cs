@@ -161,7 +161,7 @@ namespace CALNELIA.WebPumper {
                         switch (_ResultType) {
                             case ResultTypes.Single:
                                 var m1 = re.Match(input);
-                                if (m1 != null) {
+                                if (m1.Success) {
                                     _Result.Add(m1.Value);
                                 }
                                 break;
@@ -175,7 +175,7 @@ namespace CALNELIA.WebPumper {
                         break;
                 } //end switch
 
-            } catch { }
+            } catch { _Result.Clear(); throw; }
         }//end function
 
         /// <summary>
