@@ -6,6 +6,7 @@ using System.IO.Compression;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Runtime.Serialization;
 using System.Text;
 using System.Threading;
 using CALNELIA;
@@ -31,9 +32,11 @@ namespace CALNELIA.Utilities.Tests {
             _pages["/long.html"] = "<html><body>" + filler + "</body></html>";
             _pages["/short.html"] = "short";
             _pages["/refresh.html"] = "<html><head><meta http-equiv=\"refresh\" content=\"0; url=short.html\"></head><body>" + filler + "</body></html>";
+            _pages["/ping.html"] = "<meta http-equiv=\"refresh\" content=\"0; url=pong.html\">ping";
+            _pages["/pong.html"] = "<meta http-equiv=\"refresh\" content=\"0; url=ping.html\">pong";
             _pages["/list/index.html"] = "<html><head><title>Index</title></head><body>\n<div id=\"nav\"><a href=\"/home.html\">Home</a></div>\n"
                 + "<ul id=\"list\">\n<li><a href=\"a.html\" title=\"First\">Story <b>A</b></a></li>\n<li><a href=\"" + Root + "list/b.html\">Story B</a></li>\n</ul>\n"
-                + "<div id=\"pager\"><a href=\"index_3.html\">3</a></div>\n</body></html>";
+                + "<div id=\"pager\"><a href=\"index_3.html\">3</a><a href=\"https://127.0.0.1:1/list/index_4.html\">4</a></div>\n</body></html>";
             _pages["/list/index_2.html"] = "<html><body><a href=\"c.html\">Story C</a></body></html>";
             _pages["/list/index_3.html"] = "<html><body><a href=\"/list/d.html\">Story D</a></body></html>";
             _listener.Prefixes.Add(Root);
@@ -135,6 +138,10 @@ namespace CALNELIA.Utilities.Tests {
             PagePart fromStream = Serialize.BinaryDeSerialize<PagePart>(Serialize.BinaryStream(part));
             Assert.Equal("Hello", fromFile.GetResult(Html));
             Assert.Equal("Hello", fromStream.GetResult(Html));
+            string other = Path.Combine(_dir, "site.bin");
+            Serialize.BinarySave(other, new WebSite { Name = "Local" });
+            Assert.Throws<SerializationException>(() => Serialize.BinaryDeSerialize<PagePart>(other));
+            Assert.Throws<SerializationException>(() => Serialize.BinaryDeSerialize<PagePart>(Serialize.BinaryStream(new WebSite())));
         }
 
         [Fact]
@@ -181,6 +188,7 @@ namespace CALNELIA.Utilities.Tests {
             Assert.Equal("http://127.0.0.1/list/a.html", new Download.ConvertURI(page, "a.html").ToString());
             Assert.Equal("http://127.0.0.1/b.html", new Download.ConvertURI(page, "/b.html").ToString());
             Assert.Equal("http://127.0.0.1:81/c.html", new Download.ConvertURI(page, "http://127.0.0.1:81/c.html").ToString());
+            Assert.Equal("https://127.0.0.1/c.html", new Download.ConvertURI(page, "https://127.0.0.1/c.html").ToString());
             Assert.Equal(page, new Download.ConvertURI(page, "").ToString());
         }
 
@@ -233,6 +241,10 @@ namespace CALNELIA.Utilities.Tests {
                 Assert.Equal(_site.Root + "short.html", d.URI.ToString());
                 Assert.Equal("short", d.ResultText);
             }
+            using (var d = new Download(_site.Root + "ping.html")) {
+                d.Get();
+                Assert.EndsWith(Path.GetFileNameWithoutExtension(d.URI.AbsolutePath), d.ResultText);
+            }
         }
 
         // Slips mended
@@ -272,7 +284,7 @@ namespace CALNELIA.Utilities.Tests {
             var index = new IndexPage { Url = _site.Root + "list/index.html", SubIndexFormat = _site.Root + "list/index_{0}.html", SubIndexStartNumber = 2, SubIndexMaxCount = 1 };
             index.SubIndexFilters.Add(new Filter(@"<div id=""pager"">[\s\S]*?</div>"));
             index.GetIndex();
-            Assert.Equal(new[] { _site.Root + "list/index_2.html", _site.Root + "list/index_3.html" }, index.SubIndex);
+            Assert.Equal(new[] { _site.Root + "list/index_2.html", _site.Root + "list/index_3.html", "https://127.0.0.1:1/list/index_4.html" }, index.SubIndex);
             Assert.Contains(index.Index, h => h.Href == _site.Root + "list/c.html");
             Assert.Contains(index.Index, h => h.Href == _site.Root + "list/d.html");
             index.SubIndexStartNumber = 3;
