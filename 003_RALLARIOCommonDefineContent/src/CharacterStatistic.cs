@@ -163,7 +163,7 @@ namespace RALLARIO.Common.Define.Content
 			{
 				result = (CharacterStatistic)value1.Clone();
 			}
-			else
+			else if (value2 != null)
 			{
 				result = (CharacterStatistic)value2.Clone();
 			}

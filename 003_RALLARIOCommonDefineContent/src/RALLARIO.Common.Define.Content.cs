@@ -315,12 +315,10 @@ namespace RALLARIO.Common.Define.Content {
                 if (entry == null) {
                     entry = new ContentEntry<T>();
                 }
-               try {
-                   // The compiled format holds ContentName and then Count as an Int32. Reading
-                   // them in another order would misalign the stream.
-                   entry.ContentName= input.ReadString ();
-                   entry.Count=input.ReadInt32();
-               } catch (Exception ex){ex.ToString();}
+                // The compiled format holds ContentName and then Count as an Int32. Reading
+                // them in another order would misalign the stream.
+                entry.ContentName= input.ReadString ();
+                entry.Count=input.ReadInt32();
                 return entry;
             }
         }
@@ -366,7 +364,7 @@ namespace RALLARIO.Common.Define.Content {
 
         public override int GetHashCode ()
         {
-            return base.GetHashCode ();
+            return HashCode.Combine (Content, mapPosition, Direction);
         }
 
 

@@ -51,7 +51,7 @@ namespace RALLARIO.Common.Define.Content
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return System.HashCode.Combine(direction, coordinate);
         }
     }
 }
