@@ -448,10 +448,12 @@ namespace RALLARIO.Common.Define.Content
                 {
                     int index = description.IndexOf(' ', 0);
                     int searchIndex = previousIndex;
+                    int lineLimit = (lineIndex == 0 ? 0 : previousIndex + 1) + maximumCharactersPerLine;
 
-                    // Moves forward over spaces while their index is below the limit.
-                    // previousIndex ends on the last such space, and that space becomes the break.
-                    while (searchIndex >= 0 && searchIndex < maximumCharactersPerLine)
+                    // Moves forward over spaces while their index is below the limit of the line,
+                    // which starts one past the last break. previousIndex ends on the last such
+                    // space, and that space becomes the break.
+                    while (searchIndex >= 0 && searchIndex < lineLimit)
                     {
                         previousIndex = searchIndex;
                         searchIndex = description.IndexOf(' ', previousIndex + 1);

@@ -471,6 +471,21 @@ namespace RALLARIO.Common.Define.Content
             newChallenge.objectiveMessage = objectiveMessage;
             newChallenge.startingEnergy = startingEnergy;
 
+            newChallenge.intent = intent;
+            newChallenge.hasAssists = hasAssists;
+            newChallenge.failureMessage = failureMessage;
+            newChallenge.musicCueName = musicCueName;
+            newChallenge.characterCards.AddRange(characterCards);
+            newChallenge.itemsExcluded = itemsExcluded;
+            newChallenge.challengeCharacterRequirements.AddRange(challengeCharacterRequirements);
+            newChallenge.nonInteractiveContent.AddRange(nonInteractiveContent);
+            newChallenge.itemSelectionMethod = itemSelectionMethod;
+            newChallenge.slotsAvailableForInventory = slotsAvailableForInventory;
+            newChallenge.buildableItems.AddRange(buildableItems);
+            newChallenge.timeBonusRequirement = timeBonusRequirement;
+            newChallenge.timeRewardEntries.AddRange(timeRewardEntries);
+            newChallenge.tips.AddRange(tips);
+
             return newChallenge;
         }
     }

@@ -234,6 +234,7 @@ namespace RALLARIO.Common.Define.Content
             attr.AttributeType = AttributeType;
             attr.Value = Value;
             attr.CurrentValue = CurrentValue;
+            attr.Data = Data;
             return attr;
         }
     }

@@ -269,13 +269,21 @@ namespace RALLARIO.Common.Define.Content
 		#region Operators
 
 		/// <summary>
-		/// The result carries only the shifted ModifyRange; statistic type, trigger, frequency,
-		/// duration and restrictions all fall back to defaults.
+		/// The result is value1 with ModifyRange shifted by value2.Value; its other ranges and
+		/// restrictions are the same objects as value1's.
 		/// </summary>
 		public static ItemStatisticModifier Add(ItemStatisticModifier value1, ItemStatistic value2)
 		{
 			ItemStatisticModifier stat = new ItemStatisticModifier();
+			stat.statisticType = value1.statisticType;
+			stat.trigger = value1.trigger;
 			stat.ModifyRange = value1.ModifyRange + value2.Value;
+			stat.Duration = value1.Duration;
+			stat.Frequency = value1.Frequency;
+			stat.Distance = value1.Distance;
+			stat.AppliedCountRange = value1.AppliedCountRange;
+			stat.AffectLifetime = value1.AffectLifetime;
+			stat.Restrictions = value1.Restrictions;
 			return stat;
 		}
 
@@ -378,12 +386,16 @@ namespace RALLARIO.Common.Define.Content
 		#region Operators
 
 		/// <summary>
-		/// Only ModifyRange is carried over; statistic type and trigger of the result are None.
+		/// The result is value1 with ModifyRange shifted by value2.Value; its Frequency is the same
+		/// object as value1's.
 		/// </summary>
 		public static ItemModifier Add(ItemModifier value1, ItemStatistic value2)
 		{
 			ItemModifier stat = new ItemModifier();
+			stat.statisticType = value1.statisticType;
+			stat.trigger = value1.trigger;
 			stat.ModifyRange = value1.ModifyRange + value2.Value;
+			stat.Frequency = value1.Frequency;
 			return stat;
 		}
 

@@ -26,7 +26,7 @@ namespace RALLARIO.Common.Define.Content
             NONE,
             SHOOTER,
             SHIELD,
-            INFLUENCER = 2,
+            INFLUENCER,
             EXPLOSIVE,
             TAP,
             STACKABLE,

@@ -61,11 +61,11 @@ namespace RALLARIO.Common.Define.Content
         }
 
         /// <summary>
-        /// Gives the hash from the base object.
+        /// Hashes the fields Equals compares, so equal entries give equal hashes.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return System.HashCode.Combine(contentName, mapPosition, direction);
         }
     }
 }

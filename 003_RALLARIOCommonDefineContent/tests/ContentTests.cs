@@ -5,6 +5,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using Microsoft.Xna.Framework;
 using Microsoft.Xna.Framework.Content;
+using Microsoft.Xna.Framework.Graphics;
 using Xunit;
 
 namespace RALLARIO.Common.Define.Content.Tests
@@ -101,6 +102,97 @@ namespace RALLARIO.Common.Define.Content.Tests
             Assert.Equal(3, original.Animations[1].FrameCount);
             Step(original, 100);
             Assert.Equal(30, original.SourceRectangle.X);
+        }
+    }
+
+    public class CopyAndEqualityTests
+    {
+        [Fact]
+        public void ClonesKeepEveryLoadedField()
+        {
+            var challenge = new Challenge { Intent = Challenge.ChallengeIntent.Arcade, HasAssists = true,
+                FailureMessage = "Lost", MusicCueName = "Theme", ItemsExcluded = "Mix",
+                ItemSelectionMethod = Challenge.ItemSelectionMethodOptions.TUMBLER,
+                SlotsAvailableForInventory = 4, TimeBonusRequirement = 60 };
+            challenge.CharacterCards.Add("Katz");
+            challenge.ChallengeCharacterRequirements.Add(new ChallengeRequirement());
+            challenge.MonInteractiveContent.Add(new ContentNameCount());
+            challenge.BuildableItems.Add(new ContentNameCount());
+            challenge.TimeRewardEntries.Add(new ContentNameCount());
+            challenge.Tips.Add("Tap twice");
+            var copy = (Challenge)challenge.Clone();
+            Assert.Equal(new object[] { Challenge.ChallengeIntent.Arcade, true, "Lost", "Theme", "Mix",
+                Challenge.ItemSelectionMethodOptions.TUMBLER, 4, true },
+                new object[] { copy.Intent, copy.HasAssists, copy.FailureMessage, copy.MusicCueName, copy.ItemsExcluded,
+                copy.ItemSelectionMethod, copy.SlotsAvailableForInventory, copy.HasTimeBonus });
+            Assert.Equal(new[] { 1, 1, 1, 1, 1, 1 }, new[] { copy.CharacterCards.Count, copy.ChallengeCharacterRequirements.Count,
+                copy.MonInteractiveContent.Count, copy.BuildableItems.Count, copy.TimeRewardEntries.Count, copy.Tips.Count });
+
+            var attribute = new ItemAttribute(ItemAttribute.ItemAttributeType.Stackable, 2) { Data = "Tower" };
+            Assert.Equal("Tower", ((ItemAttribute)attribute.Clone()).Data);
+        }
+
+        [Fact]
+        public void AddingAStatisticToAModifierKeepsItsTargetAndTrigger()
+        {
+            var statistic = new ItemStatistic(ItemStatistic.ItemStatisticType.Energy, 3);
+            var modifier = new ItemModifier { StatisticType = ItemStatistic.ItemStatisticType.Durability,
+                Trigger = ItemModifier.ItemModifierTrigger.Use, ModifyRange = new Int32Range { Minimum = 2, Maximum = 5 } };
+            var sum = modifier + statistic;
+            Assert.Equal("Durability:5-8", sum.ToString());
+            Assert.Equal(ItemModifier.ItemModifierTrigger.Use, sum.Trigger);
+
+            var statisticModifier = new ItemStatisticModifier { StatisticType = ItemStatistic.ItemStatisticType.Speed,
+                Trigger = ItemModifier.ItemModifierTrigger.Impact, ModifyRange = new Int32Range { Minimum = 1, Maximum = 1 },
+                Frequency = new Int32Range { Minimum = 7, Maximum = 9 } };
+            statisticModifier.Duration.Maximum = 4;
+            var statisticSum = statisticModifier + statistic;
+            Assert.Equal("Speed:4-4", statisticSum.ToString());
+            Assert.Equal(ItemModifier.ItemModifierTrigger.Impact, statisticSum.Trigger);
+            Assert.Equal("7-9 0-4", statisticSum.Frequency + " " + statisticSum.Duration);
+        }
+
+        [Fact]
+        public void EqualMapContentIsOneKeyAndEveryDefenseTypeIsItsOwn()
+        {
+            var first = new MapContent { Name = "One", ContentName = "Katz", MapPosition = new Point(2, 3), Direction = Direction.East };
+            var second = new MapContent { Name = "Two", ContentName = "Katz", MapPosition = new Point(2, 3), Direction = Direction.East };
+            Assert.Single(new HashSet<MapContent> { first, second });
+
+            var defenseTypes = Enum.GetValues<KardzHelp.DefenseTypeOptions>();
+            Assert.Equal(defenseTypes.Length, defenseTypes.Distinct().Count());
+        }
+    }
+
+    public class BaseItemTests
+    {
+        [Fact]
+        public void ADescriptionBreaksIntoAsManyLinesAsItNeeds()
+        {
+            using (var game = new Game())
+            {
+                var manager = new GraphicsDeviceManager(game);
+                ((IGraphicsDeviceManager)manager).CreateDevice();
+                GraphicsDevice device = game.GraphicsDevice;
+                var pixel = new Texture2D(device, 1, 1);
+                pixel.SetData(new[] { Color.White });
+                // Every glyph, the space too, is one white pixel wide, and lines are 2 pixels apart:
+                // a row's white pixels count the characters of a line.
+                var glyphs = new List<Rectangle> { new Rectangle(0, 0, 1, 1), new Rectangle(0, 0, 1, 1), new Rectangle(0, 0, 1, 1) };
+                var font = new SpriteFont(pixel, glyphs, glyphs, new List<char> { ' ', 'a', 'b' }, 2, 0,
+                    new List<Vector3> { Vector3.UnitY, Vector3.UnitY, Vector3.UnitY }, null);
+                var target = new RenderTarget2D(device, 32, 8);
+                device.SetRenderTarget(target);
+                device.Clear(Color.Transparent);
+                var batch = new SpriteBatch(device);
+                batch.Begin();
+                new BaseItem { Description = "aaa bbb aaa bbb aaa" }.DrawDescription(batch, font, Color.White, Vector2.Zero, 8, 4);
+                batch.End();
+                device.SetRenderTarget(null);
+                var pixels = new Color[32 * 8];
+                target.GetData(pixels);
+                Assert.Equal(new[] { 7, 7, 3, 0 }, new[] { 0, 2, 4, 6 }.Select(y => pixels.Skip(y * 32).Take(32).Count(p => p.A > 0)));
+            }
         }
     }
 
