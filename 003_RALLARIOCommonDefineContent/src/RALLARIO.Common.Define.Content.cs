@@ -315,10 +315,12 @@ namespace RALLARIO.Common.Define.Content {
                 if (entry == null) {
                     entry = new ContentEntry<T>();
                 }
-                // The compiled format holds ContentName and then Count as an Int32. Reading
-                // them in another order would misalign the stream.
-                entry.ContentName= input.ReadString ();
-                entry.Count=input.ReadInt32();
+               try {
+                   // The compiled format holds ContentName and then Count as an Int32. Reading
+                   // them in another order would misalign the stream.
+                   entry.ContentName= input.ReadString ();
+                   entry.Count=input.ReadInt32();
+               } catch (Exception ex){ex.ToString(); throw;}
                 return entry;
             }
         }
