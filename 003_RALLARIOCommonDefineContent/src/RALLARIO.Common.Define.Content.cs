@@ -320,7 +320,7 @@ namespace RALLARIO.Common.Define.Content {
                    // them in another order would misalign the stream.
                    entry.ContentName= input.ReadString ();
                    entry.Count=input.ReadInt32();
-               } catch (Exception ex){ex.ToString();}
+               } catch (Exception ex){ex.ToString(); throw;}
                 return entry;
             }
         }
@@ -366,7 +366,7 @@ namespace RALLARIO.Common.Define.Content {
 
         public override int GetHashCode ()
         {
-            return base.GetHashCode ();
+            return HashCode.Combine (Content, mapPosition, Direction);
         }
 
 
