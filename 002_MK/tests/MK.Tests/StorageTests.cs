@@ -1,7 +1,9 @@
 using System;
 using System.IO;
+using System.Xml;
 using MK.Exceptions;
 using MK.Managers;
+using MK.Storage;
 using CALNELIA.Storage;
 using Xunit;
 
@@ -49,6 +51,7 @@ namespace MK.Tests
             var profiles = StorageManager.GetSavedProfiles();
             Assert.Equal(new[] { "Ann", "Bob" }, profiles.ConvertAll(p => p.ProfileName));
             Assert.Equal(42, profiles[0].Player.GameCoin);
+            Assert.Equal(ann.FileSavedDate, profiles[0].FileSavedDate);
             Assert.Equal(new[] { "WaterPistol", "Tank" }, profiles[0].Player.InventoryContentNames);
             Assert.Equal(2, StorageManager.GameStateData.NextFileNum);
 
@@ -83,6 +86,20 @@ namespace MK.Tests
 
             File.WriteAllBytes(path, saved[..(saved.Length - 3)]);
             Assert.Throws<SaveLoadException>(() => StorageManager.GetSavedProfiles());
+        }
+
+        [Fact]
+        public void AChallengeStateSavedAsXmlLoadsBack()
+        {
+            StringWriter text = new StringWriter();
+            using (XmlWriter writer = XmlWriter.Create(text))
+                new ChallengeState().Save(writer);
+            using (XmlReader reader = XmlReader.Create(new StringReader(text.ToString())))
+            {
+                reader.MoveToContent();
+                new ChallengeState().Load(reader);
+                Assert.True(reader.EOF);
+            }
         }
 
         [Fact]

@@ -90,6 +90,7 @@ namespace CALNELIA.Items
 				this.sourceTapped.UnTap(gameTime);
 			}
 			this.sourceTapped = null;
+			this.sourceTappedId = 0;
 
 		}
 
@@ -153,13 +154,13 @@ namespace CALNELIA.Items
 			writer.Write(this.rechargeTime);
 
 			// Writes false with no id when untapped, or true followed by the id, matching the
-			// conditional read in Load.
-			if (this.sourceTapped == null)
+			// conditional read in Load; a loaded id not yet resolved to its source is kept.
+			if (this.sourceTapped == null && this.sourceTappedId == 0)
 				writer.Write(false);
 			else
 			{
 				writer.Write(true);
-				writer.Write(this.sourceTapped.Id);
+				writer.Write(this.sourceTapped != null ? this.sourceTapped.Id : this.sourceTappedId);
 			}
 
 			writer.Write(this._needsWind);

@@ -122,9 +122,8 @@ namespace CALNELIA.Storage
             writer.Write("DataVersion1.0.0.22");
             _dataVersion = "1.0.0.22";
             writer.Write(_sessionFileName);
-            // Stores only the long time-of-day text, so the date part of _fileSavedDate is not
-            // saved.
-            writer.Write(_fileSavedDate.ToLongTimeString());
+            // The round-trip text keeps the date and the time, which Load parses back.
+            writer.Write(_fileSavedDate.ToString("o"));
             writer.Write(_profileName);
             _player.Save(writer);
         }

@@ -152,6 +152,21 @@ namespace MK.Items
         }
 
         /// <summary>
+        /// After a Load: links the companion saved by id among the active portals.
+        /// </summary>
+        public override void Resume()
+        {
+            base.Resume();
+            if (companionId != 0)
+            {
+                foreach (PortalItem portal in TowerManager.ActivePortals)
+                {
+                    LinkCompanion(portal);
+                }
+            }
+        }
+
+        /// <summary>
         /// Call it with each candidate portal after loading; it links only the one whose Id
         /// matches.
         /// </summary>

@@ -148,9 +148,11 @@ namespace MK.Storage
         public virtual void Load(XmlReader xmlReader)
         {
             // Load must match Save exactly; ReadStartElement throws XmlException if the reader is
-            // not on an Item element.
+            // not on an Item element. An empty Item element, as Save writes it, has no end tag.
+            bool isEmpty = xmlReader.IsEmptyElement;
             xmlReader.ReadStartElement("Item");
-            xmlReader.ReadEndElement();
+            if (!isEmpty)
+                xmlReader.ReadEndElement();
         }
 
         #endregion

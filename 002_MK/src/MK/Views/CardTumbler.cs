@@ -96,7 +96,7 @@ namespace MK.Views
         /// <summary>
         /// Saves a block of memory to the disk for this class.
         /// </summary>
-        public virtual void Save(BinaryWriter writer)
+        public override void Save(BinaryWriter writer)
         {
             // Writes the base block before spinTime so that Load reads back the same layout.
             base.Save(writer);
