@@ -9,7 +9,9 @@ using Xunit;
 using MK.Characters;
 using MK.Items;
 using MK.Managers;
+using MK.Views;
 using CALNELIA.Items;
+using CALNELIA.Managers;
 using StatisticType = RALLARIO.Common.Define.Content.ItemStatistic.ItemStatisticType;
 
 namespace MK.Tests
@@ -203,6 +205,78 @@ namespace MK.Tests
                 Assert.Equal(new Point(3, 4), loaded.GameTile);
                 Assert.Equal(item.IsStarting, loaded.IsStarting);
             }
+        }
+
+        /// <summary>
+        /// A portal loaded from what it saved, or else from an item's content, an end point and no
+        /// companion.
+        /// </summary>
+        private static PortalItem LoadedPortal(byte[] saved = null)
+        {
+            saved ??= Saved(new GameItem(Kard("Wind"))).Concat(new byte[5]).ToArray();
+            PortalItem portal = new PortalItem();
+            portal.Load(new BinaryReader(new MemoryStream(saved)));
+            portal.Resume();
+            return portal;
+        }
+
+        [Fact]
+        public void ALinkToAnotherItemByIdIsKeptThroughALoadAndTheNextSave()
+        {
+            SourceTap tap = new SourceTap(Kard("WaterPump"));
+            tap.Init();
+            byte[] untapped = Saved(tap);
+            // The flag before the tapped source's id is followed by a bool and four ints.
+            byte[] tapped = untapped[..^18].Concat(new byte[] { 1 }).Concat(BitConverter.GetBytes(7)).Concat(untapped[^17..]).ToArray();
+            SourceTap loaded = new SourceTap();
+            loaded.Load(new BinaryReader(new MemoryStream(tapped)));
+            Assert.Equal(tapped, Saved(loaded));
+            loaded.UnlinkToSources(At(0));
+            Assert.Equal(untapped, Saved(loaded));
+
+            PortalItem portal = LoadedPortal(), companion = LoadedPortal();
+            portal.SetCompanion(companion);
+            TowerManager.ActivePortals.Add(companion);
+            PortalItem again = LoadedPortal(Saved(portal));
+            TowerManager.ActivePortals.Clear();
+            Assert.Same(companion, again.Companion);
+            Assert.Equal(Saved(portal), Saved(again));
+        }
+
+        [Fact]
+        public void ASleepBlockRecordsTheKatzThatActivatesIt()
+        {
+            GameCharacter katz = Katz("FlyingKatz");
+            SleepBlock block = new SleepBlock();
+            block.Awake(At(0), katz);
+            Assert.Equal(new[] { katz.Id }, block.Sleepers);
+        }
+
+        [Fact]
+        public void AModifierExpiresOnceItsAgeReachesItsLifetime()
+        {
+            CharacterStatisticModifierStatus status = new CharacterStatisticModifierStatus();
+            ItemStatisticModifierStatus itemStatus = new ItemStatisticModifierStatus();
+            status.Lifetime = itemStatus.Lifetime = 1000;
+            status.SetPendingApplications(2);
+            status.Age = itemStatus.Age = TimeSpan.FromMilliseconds(999);
+            Assert.False(status.HasExpired || itemStatus.HasExpired);
+            status.Apply();
+            status.Age = itemStatus.Age = TimeSpan.FromMilliseconds(1000);
+            Assert.True(status.HasExpired && itemStatus.HasExpired);
+            status.Apply();
+            Assert.Equal(1, status.AppliedCount);
+        }
+
+        [Fact]
+        public void ATumblerSavedAsAKardLoadsBackWhole()
+        {
+            Card card = new CardTumbler();
+            MemoryStream stream = new MemoryStream();
+            card.Save(new BinaryWriter(stream));
+            BinaryReader reader = new BinaryReader(new MemoryStream(stream.ToArray()));
+            new CardTumbler().Load(reader);
+            Assert.Equal(reader.BaseStream.Length, reader.BaseStream.Position);
         }
     }
 }

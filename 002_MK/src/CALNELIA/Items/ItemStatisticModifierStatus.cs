@@ -104,9 +104,10 @@ namespace CALNELIA.Items
 		public bool HasLifetime { get { return this.lifetime > 0; } }
 
 		/// <summary>
-		/// Get-only with no setter or initializer, so this always reads false.
+		/// Expired once the age, in milliseconds, reaches a lifetime; an age not started
+		/// (MinValue) has not.
 		/// </summary>
-		public bool HasExpired { get; }
+		public bool HasExpired { get { return this.HasLifetime && this.age.TotalMilliseconds >= this.lifetime; } }
 
 		/// <summary>
 		/// Get-only with no setter or initializer, so this always reads false.
@@ -122,8 +123,8 @@ namespace CALNELIA.Items
 		}
 
 		/// <summary>
-		/// Because HasExpired and IsComplete are always false, this reduces to whether pending
-		/// applications remain above zero.
+		/// Because IsComplete is always false, this reduces to whether the status has not expired
+		/// and pending applications remain above zero.
 		/// </summary>
 		public bool CanBeApplied { get { return !this.HasExpired && !this.IsComplete && this.pendingApplications > 0; } }
 

@@ -33,13 +33,10 @@ namespace CALNELIA.Items
 		{
 			base.Init();
 
-			// The animation starts on the current draw sprite before it is replaced by the idle
-			// sprite.
-			this.drawSprite.PlayAnimation("IdleNormal");
-
-			// After this the idle sprite is drawn, so the animation set above applies to the old
-			// sprite.
+			// The idle sprite is drawn, and its animation starts on it.
 			this.drawSprite = this.idleSprite;
+
+			this.drawSprite.PlayAnimation("IdleNormal");
 
 		}
 		#region Init and Term

@@ -66,8 +66,11 @@ namespace CALNELIA.Items
         /// </summary>
         public void Awake(GameTime gameTime, GameCharacter sleeper)
         {
-            // Each activation costs this block one hit point, whichever character is passed in.
+            // Each activation costs this block one hit point and records the character as its
+            // sleeper, so StopSleep can wake it.
             Damage(gameTime, 1);
+            _sleeper = sleeper;
+            _sleepers.Add(sleeper.Id);
         }
 
         /// <summary>

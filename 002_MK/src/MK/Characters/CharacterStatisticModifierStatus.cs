@@ -170,11 +170,11 @@ namespace MK.Characters
         {
             get
             {
-                // Only true when both checks hold, lifetime > 0 and lifetime <= 0, so this always
-                // returns false.
+                // Expired once its age, in milliseconds, reaches the lifetime; an age not started
+                // (MinValue) has not.
                 if (HasLifetime)
                 {
-                    return (lifetime <= 0);
+                    return (age.TotalMilliseconds >= lifetime);
                 }
 
                 return false;

@@ -299,29 +299,21 @@ namespace MK.Views
         /// </summary>
         public void StartSpin(GameTime gameTime, int delay)
         {
-            try
+            // These fields are cleared before the counter and animation start.
+            _isNew = false;
+            item = null;
+            canChoose = false;
+
+            // 0 means use default
+            if (delay <= 0)
             {
-                // These fields are cleared before the counter and animation start, so they stay
-                // cleared even if a later step throws and is caught below.
-                _isNew = false;
-                item = null;
-                canChoose = false;
+                delay = defaultSpinTime;
+            }
 
-                // 0 means use default
-                if (delay <= 0)
-                {
-                    delay = defaultSpinTime;
-                }
-
-                SpinCounter.Start(gameTime, delay);
+            SpinCounter.Start(gameTime, delay);
+            // A card without a tumbler spins unseen.
+            if (tumbler != null)
                 tumbler.PlayAnimation("Spin");
-            }
-            catch (NullReferenceException)
-            {
-            }
-            catch (Exception e)
-            {
-            }
         }
 
         /// <summary>
