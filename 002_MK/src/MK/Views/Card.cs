@@ -299,21 +299,31 @@ namespace MK.Views
         /// </summary>
         public void StartSpin(GameTime gameTime, int delay)
         {
-            // These fields are cleared before the counter and animation start.
-            _isNew = false;
-            item = null;
-            canChoose = false;
-
-            // 0 means use default
-            if (delay <= 0)
+            try
             {
-                delay = defaultSpinTime;
-            }
+                // These fields are cleared before the counter and animation start, so they stay
+                // cleared even if a later step throws and is caught below.
+                _isNew = false;
+                item = null;
+                canChoose = false;
 
-            SpinCounter.Start(gameTime, delay);
-            // A card without a tumbler spins unseen.
-            if (tumbler != null)
+                // 0 means use default
+                if (delay <= 0)
+                {
+                    delay = defaultSpinTime;
+                }
+
+                SpinCounter.Start(gameTime, delay);
                 tumbler.PlayAnimation("Spin");
+            }
+            catch (NullReferenceException)
+            {
+                // A card without a tumbler spins unseen.
+            }
+            catch (Exception e)
+            {
+                throw;
+            }
         }
 
         /// <summary>
