@@ -318,9 +318,11 @@ namespace MK.Views
             }
             catch (NullReferenceException)
             {
+                // A card without a tumbler spins unseen.
             }
             catch (Exception e)
             {
+                throw;
             }
         }
 
