@@ -65,11 +65,10 @@ Namespace CALNELIA.Controls
             Me.Text = .Text
             Me.Width = .WidthSize
             Me.Height = .HeightSize
-            ' Setting Left or Top raises Move. Once the control has a parent, HandleMove may clamp
-            ' it and write the position back to the object before the remaining values are
-            ' applied.
-            Me.Left = .LeftLocation
-            Me.Top = .TopLocation
+            ' Setting the location raises Move. Once the control has a parent, HandleMove may
+            ' clamp it and write the position back to the object before the remaining values are
+            ' applied. Left and Top are set at once, as a Move between them would save the old Top.
+            Me.Location = New Point(.LeftLocation, .TopLocation)
             Me.Visible = .IsVisible
             Me.BackColor = .BackColor
 
@@ -120,6 +119,7 @@ Namespace CALNELIA.Controls
             ' The container is told only on OK. Cancelling raises nothing.
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        pForm.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()

@@ -46,9 +46,9 @@ Partial Public Class CustomCalculatedFieldControl
         With mCustomObject
             Me.Width = .WidthSize
             Me.Height = .HeightSize
-            ' Setting Left and Top raises Move, so HandleMove also runs during initialization.
-            Me.Left = .LeftLocation
-            Me.Top = .TopLocation
+            ' Setting the location raises Move, so HandleMove also runs during initialization.
+            ' Left and Top are set at once, as a Move between them would save the old Top.
+            Me.Location = New Point(.LeftLocation, .TopLocation)
             Me.Text = .LabelText
             Me.Font = .TextFieldFont
             Me.Visible = .IsVisible
@@ -99,6 +99,7 @@ Partial Public Class CustomCalculatedFieldControl
             ' raise an event to refresh the parent
             RaiseEvent RefreshParent(Me, New EventArgs)
         End If
+        CalculatedFieldProperties.Dispose()
 
     End Sub
 

@@ -105,8 +105,14 @@ Friend Class CustomCalculatedFieldProperties
                 grpDateBeforeAfter.Visible = True
         End Select
     End Sub
-    Private Sub OnComboBoxOrTextFieldChange(ByVal sender As Object, ByVal e As EventArgs) Handles calcMathFieldField_Field2.SelectedIndexChanged, calcMathFieldField_Operator.SelectedIndexChanged, calcMathFieldField_Field1.SelectedIndexChanged, calcMathFieldValue_Value_New.TextChanged, calcMathFieldValue_Operator.SelectedIndexChanged, calcMathFieldValue_Field.SelectedIndexChanged, calcCombineFieldField_Seperator.TextChanged, calcCombineFieldField_Field2.SelectedIndexChanged, calcCombineFieldField_Field1.SelectedIndexChanged, calcCombineFieldValue_Value.TextChanged, calcCombineFieldValue_Field.SelectedIndexChanged, txtPrompt.TextChanged, chkLBSumFields.SelectedIndexChanged
+    Private Sub OnComboBoxOrTextFieldChange(ByVal sender As Object, ByVal e As EventArgs) Handles calcMathFieldField_Field2.SelectedIndexChanged, calcMathFieldField_Operator.SelectedIndexChanged, calcMathFieldField_Field1.SelectedIndexChanged, calcMathFieldValue_Value_New.TextChanged, calcMathFieldValue_Operator.SelectedIndexChanged, calcMathFieldValue_Field.SelectedIndexChanged, calcCombineFieldField_Seperator.TextChanged, calcCombineFieldField_Field2.SelectedIndexChanged, calcCombineFieldField_Field1.SelectedIndexChanged, calcCombineFieldValue_Value.TextChanged, calcCombineFieldValue_Field.SelectedIndexChanged, txtPrompt.TextChanged, chkLBSumFields.SelectedIndexChanged, DateCalcDateField.SelectedIndexChanged
         CheckEnableOKButton()
+    End Sub
+
+    Private Sub chkLBSumFields_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles chkLBSumFields.ItemCheck
+        ' A tick toggled on the selected item changes no selection, and the list takes the new
+        ' state only after this event, so the check runs once it has.
+        If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf CheckEnableOKButton))
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -660,8 +666,7 @@ Friend Class CustomCalculatedFieldProperties
 #End Region
 
     ''' <summary>
-    ''' The date calculation has no case here, so OK enables for it once a name and a type are
-    ''' chosen.
+    ''' OK enables once a name, a type and what that type needs are chosen.
     ''' </summary>
     Private Sub CheckEnableOKButton()
 
@@ -694,12 +699,19 @@ Friend Class CustomCalculatedFieldProperties
                     Exit Sub
                 End If
             Case 1
-                If Len(calcMathFieldValue_Field.Text) = 0 Or Len(calcMathFieldValue_Value_New.Text) = 0 Or Len(calcMathFieldValue_Operator.Text) = 0 Then
+                ' The value must be a number, as a reload takes the side that is not numeric as the
+                ' field.
+                If Len(calcMathFieldValue_Field.Text) = 0 Or Not IsNumeric(calcMathFieldValue_Value_New.Text) Or Len(calcMathFieldValue_Operator.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
             Case 4
                 If chkLBSumFields.CheckedItems.Count = 0 Then
+                    btnOK.Enabled = False
+                    Exit Sub
+                End If
+            Case 5
+                If Len(DateCalcDateField.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If

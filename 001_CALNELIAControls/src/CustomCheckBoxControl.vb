@@ -37,10 +37,9 @@ Namespace CALNELIA.Controls
         With CType(CustomObject, CustomCheckBoxObject)
             Me.Width = .WidthSize
             Me.Height = .HeightSize
-            ' Setting Left and Top each raises Move, so HandleMove also runs during
-            ' initialisation.
-            Me.Left = .LeftLocation
-            Me.Top = .TopLocation
+            ' Setting the location raises Move, so HandleMove also runs during initialisation.
+            ' Left and Top are set at once, as a Move between them would save the old Top.
+            Me.Location = New Point(.LeftLocation, .TopLocation)
             ' Checked is reset to the stored default on every reload, so a box the user ticked
             ' loses its tick when Refresh runs.
             Checked = .CheckedDefault
@@ -92,6 +91,7 @@ Namespace CALNELIA.Controls
             RaiseEvent RefreshParent(Me, New EventArgs)
 
         End If
+        frm.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()

@@ -36,10 +36,9 @@ Namespace CALNELIA.Controls
 		With CType(CustomObject, CALNELIA.Lib.Display.CustomDateFieldObject)
 			Me.Width = .WidthSize
 			Me.Height = .HeightSize
-			' Setting Left and Top raises Move, so the common handler also sees these position
-			' changes.
-			Me.Left = .LeftLocation
-			Me.Top = .TopLocation
+			' Setting the location raises Move, so the common handler also sees this position
+			' change. Left and Top are set at once, as a Move between them would save the old Top.
+			Me.Location = New Point(.LeftLocation, .TopLocation)
 
 			Me.Font = .DateFont
 		End With
@@ -91,6 +90,7 @@ Namespace CALNELIA.Controls
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        CustomObject.Dispose()
 
     End Sub
 

@@ -27,10 +27,10 @@ Public Class CustomGroupBoxControl : Inherits System.Windows.Forms.GroupBox : Im
         Me.Font = mCustomObject.Font
         Me.Height = mCustomObject.HeightSize
         Me.Width = mCustomObject.WidthSize
-        ' Setting Left and Top raises Move, so loading a definition also goes through the common
-        ' move handling.
-        Me.Left = mCustomObject.LeftLocation
-        Me.Top = mCustomObject.TopLocation
+        ' Setting the location raises Move, so loading a definition also goes through the common
+        ' move handling. Left and Top are set at once, as a Move between them would save the old
+        ' Top.
+        Me.Location = New Point(mCustomObject.LeftLocation, mCustomObject.TopLocation)
         Me.Visible = mCustomObject.IsVisible
     End Sub
 
@@ -77,6 +77,7 @@ Public Class CustomGroupBoxControl : Inherits System.Windows.Forms.GroupBox : Im
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        myForm.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()

@@ -35,15 +35,16 @@ Friend Class CustomGroupBoxControlProperties
     End Sub
 
     Private Sub btnSelectFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectFont.Click
-        Dim lvDialog As New System.Windows.Forms.FontDialog
+        Using lvDialog As New System.Windows.Forms.FontDialog
 
-        If lvDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-        ' Is compares references, so the sample is only left alone when the dialog returns the
-        ' very same Font instance.
-        If Not lvDialog.Font Is lblFontSample.Font Then
-            lblFontSample.Font = lvDialog.Font
-            lblFontSample.Text = lvDialog.Font.Name
-        End If
+            If lvDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+            ' Is compares references, so the sample is only left alone when the dialog returns the
+            ' very same Font instance.
+            If Not lvDialog.Font Is lblFontSample.Font Then
+                lblFontSample.Font = lvDialog.Font
+                lblFontSample.Text = lvDialog.Font.Name
+            End If
+        End Using
     End Sub
 
     Private Sub PopulateFormWithObjectProperties()

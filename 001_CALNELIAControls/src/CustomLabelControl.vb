@@ -56,8 +56,8 @@ Partial Public Class CustomLabelControl
             Text = lvCustomObject.LabelText
             Me.Width = lvCustomObject.LabelWidth
             Me.Height = lvCustomObject.LabelHeight
-            Me.Left = lvCustomObject.LabelLeft
-            Me.Top = lvCustomObject.LabelTop
+            ' Left and Top are set at once, as a Move between them would save the old Top.
+            Me.Location = New Point(lvCustomObject.LabelLeft, lvCustomObject.LabelTop)
             Me.Font = lvCustomObject.LabelFont
             ' Visibility is only taken from the object in this branch.
             Me.Visible = lvCustomObject.LabelVisible
@@ -70,8 +70,7 @@ Partial Public Class CustomLabelControl
             Text = lvCustomObject.Text
             Me.Width = lvCustomObject.WidthSize
             Me.Height = lvCustomObject.HeightSize
-            Me.Left = lvCustomObject.LeftLocation
-            Me.Top = lvCustomObject.TopLocation
+            Me.Location = New Point(lvCustomObject.LeftLocation, lvCustomObject.TopLocation)
             Me.Font = lvCustomObject.Font
         Else
             ' Refresh passes Tag here, so Tag must always hold one of the types handled above.
@@ -147,6 +146,7 @@ Partial Public Class CustomLabelControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        lvFormToOpen.Dispose()
     End Sub
 
     ''' <summary>

@@ -46,9 +46,9 @@ Public Class CustomListFieldControl
         Me.mCustomObject = CustomObject
         Me.Width = CustomObject.WidthSize
         Me.Height = CustomObject.HeightSize
-        ' Setting Left or Top raises Move, which runs HandleMove during initialization too.
-        Me.Left = CustomObject.LeftLocation
-        Me.Top = CustomObject.TopLocation
+        ' Setting the location raises Move, which runs HandleMove during initialization too.
+        ' Left and Top are set at once, as a Move between them would save the old Top.
+        Me.Location = New Point(CustomObject.LeftLocation, CustomObject.TopLocation)
         Me.Visible = CustomObject.IsVisible
         ' Font and Text come from mCustomObject, so it must be assigned on the line above first.
         Me.Font = mCustomObject.TextFieldFont
@@ -95,6 +95,7 @@ Public Class CustomListFieldControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New EventArgs)
         End If
+        PropertiesBox.Dispose()
 
     End Sub 'ModifyProperties
 

@@ -39,8 +39,8 @@ Public Class CustomLogoControl
         With mCustomObject
             Width = .WidthSize
             Height = .HeightSize
-            Left = .LeftLocation
-            Top = .TopLocation
+            ' Left and Top are set at once, as a Move between them would save the old Top.
+            Location = New Point(.LeftLocation, .TopLocation)
             SizeMode = mCustomObject.SizeMode
             Image = mCustomObject.BackgroundImage
         End With
@@ -71,6 +71,7 @@ Public Class CustomLogoControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        PropertiesForm.Dispose()
     End Sub
     Public Overrides Sub Refresh()
         ' Every Refresh reloads size, position, fit mode and image from the stored object, so

@@ -59,7 +59,8 @@ Friend Class CustomLogoControlProperties
         pictPreview.Image = Nothing
         pictPreview.Image = TmpImage
         pictPreview.Refresh()
-        btnOK.Enabled = True
+        ' A new logo, which has no Cancel, takes OK only once it has an image.
+        btnOK.Enabled = btnCancel.Enabled OrElse pictPreview.Image IsNot Nothing
     End Sub
     Private Sub PopulateFormWithObjectProperties()
         Select Case mCustomLogoObject.SizeMode
@@ -97,14 +98,24 @@ Friend Class CustomLogoControlProperties
         mCustomLogoObject.BackgroundImage = pictPreview.Image
     End Sub
     Private Sub SelectImage()
-        Dim OFDialog As New OpenFileDialog
-        OFDialog.Filter = "Image Files(*.BMP;*.JPG;*.GIF;*.PNG)|*.BMP;*.JPG;*.GIF;*.PNG"
-        OFDialog.ShowDialog()
-        If OFDialog.FileName > "" Then
-            pictPreview.Image = Image.FromFile(OFDialog.FileName)
-            ' Setting the path raises TextChanged, which enables OK.
-            txtImagePath.Text = OFDialog.FileName
-        End If
+        Using OFDialog As New OpenFileDialog
+            OFDialog.Filter = "Image Files(*.BMP;*.JPG;*.GIF;*.PNG)|*.BMP;*.JPG;*.GIF;*.PNG"
+            OFDialog.ShowDialog()
+            If OFDialog.FileName > "" Then
+                Dim Replaced As Image = pictPreview.Image
+                Try
+                    ' Read from memory, so that the file is not held open.
+                    pictPreview.Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(OFDialog.FileName)))
+                Catch ex As Exception
+                    MessageBox.Show("The file could not be read as an image.", "Unable to Open")
+                    Exit Sub
+                End Try
+                ' An image chosen earlier in this dialog is released; the object's own stays.
+                If Replaced IsNot Nothing AndAlso Replaced IsNot mCustomLogoObject.BackgroundImage Then Replaced.Dispose()
+                ' Setting the path raises TextChanged, which enables OK.
+                txtImagePath.Text = OFDialog.FileName
+            End If
+        End Using
     End Sub
 End Class
 End Namespace

@@ -36,8 +36,8 @@ Public Class CustomNoteFieldControl
 
         Me.Width = CustomObject.WidthSize
         Me.Height = CustomObject.HeightSize
-        Me.Left = CustomObject.LeftLocation
-        Me.Top = CustomObject.TopLocation
+        ' Left and Top are set at once, as a Move between them would save the old Top.
+        Me.Location = New Point(CustomObject.LeftLocation, CustomObject.TopLocation)
         Me.Visible = CustomObject.IsVisible
 
         Me.BackColor = mCustomObject.TextBackColor
@@ -90,6 +90,7 @@ Public Class CustomNoteFieldControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New EventArgs)
         End If
+        oProperties.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()

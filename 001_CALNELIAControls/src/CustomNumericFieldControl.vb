@@ -27,8 +27,8 @@ Public Class CustomNumericFieldControl
         With CustomObject
             Me.Width = .WidthSize
             Me.Height = .HeightSize
-            Me.Left = .LeftLocation
-            Me.Top = .TopLocation
+            ' Left and Top are set at once, as a Move between them would save the old Top.
+            Me.Location = New Point(.LeftLocation, .TopLocation)
             Me.Visible = .IsVisible
         End With
         Me.Font = MCustomObject.TextFieldFont
@@ -51,13 +51,16 @@ Public Class CustomNumericFieldControl
                 End If
             End If
             ' The minus key toggles a sign at the start of the text wherever the caret is, and the
-            ' keystroke itself is always swallowed.
+            ' keystroke itself is always swallowed. The caret keeps its place among the digits.
             If Asc(e.KeyChar) = 45 Then
+                Dim Caret As Integer = Me.SelectionStart
                 If Not Me.Text.StartsWith("-", StringComparison.Ordinal) Then
                     Me.Text = "-" & Me.text
+                    Me.SelectionStart = Caret + 1
                 Else
                     ' Drops only the leading sign, e.g. "-12" becomes "12".
                     Me.Text = Mid(Me.Text, 2, TextLength - 1)
+                    Me.SelectionStart = Math.Max(Caret - 1, 0)
                 End If
                 e.Handled = True
             ElseIf Asc(e.KeyChar) = 8 Then
@@ -98,6 +101,7 @@ Public Class CustomNumericFieldControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New EventArgs)
         End If
+        Properties.Dispose()
     End Sub
 
     ''' <summary>

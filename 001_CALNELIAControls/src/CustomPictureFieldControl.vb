@@ -50,8 +50,8 @@ Public Class CustomPictureFieldControl
 
         Width = picField.WidthSize
         Height = picField.HeightSize
-        Left = picField.LeftLocation
-        Top = picField.TopLocation
+        ' Left and Top are set at once, as a Move between them would save the old Top.
+        Location = New Point(picField.LeftLocation, picField.TopLocation)
         BorderStyle = BorderStyle.Fixed3D
 
     End Sub
@@ -98,6 +98,7 @@ Public Class CustomPictureFieldControl
             Refresh()
             RaiseEvent RefreshParent(Me, New EventArgs)
         End If
+        frm.Dispose()
 
     End Sub
     Public Overrides Sub Refresh()

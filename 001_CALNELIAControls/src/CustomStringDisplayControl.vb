@@ -29,10 +29,10 @@ Public Class CustomStringDisplayControl
         mCustomObject = CustomObject
         Me.Width = CustomObject.WidthSize
         Me.Height = CustomObject.HeightSize
-        ' Setting Left or Top raises Move, so the common handler's move handling also runs during
-        ' initialization.
-        Me.Left = CustomObject.LeftLocation
-        Me.Top = CustomObject.TopLocation
+        ' Setting the location raises Move, so the common handler's move handling also runs during
+        ' initialization. Left and Top are set at once, as a Move between them would save the old
+        ' Top.
+        Me.Location = New Point(CustomObject.LeftLocation, CustomObject.TopLocation)
         Me.Visible = CustomObject.IsVisible
         Me.Font = mCustomObject.TextFieldFont
 
@@ -76,6 +76,7 @@ Public Class CustomStringDisplayControl
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
+        listProp.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()

@@ -105,6 +105,18 @@ Public Class ControlJobTests
         Assert.Equal(New Point(0, 120), prompt.Location)
         Assert.Equal(New Point(0, 120), New Point(phone.LabelLeft, phone.LabelTop))
         Assert.Equal(New Point(200, 0), New Point(phone.LeftLocation, phone.TopLocation))
+
+        ' An object moved both ways is placed where it says when its element reloads it.
+        Dim save As CustomButtonObject = Placed(CustomButtonObject.CreateObject(), 10, 10, 75, 25)
+        save.Text = "Save"
+        Dim button As New CustomButtonControl
+        button.InitializeWithObject(save)
+        display.Controls.Add(button)
+        save.LeftLocation = 50
+        save.TopLocation = 60
+        button.Refresh()
+        Assert.Equal(New Point(50, 60), button.Location)
+        Assert.Equal(New Point(50, 60), New Point(save.LeftLocation, save.TopLocation))
     End Sub
 
     ''' <summary>A numeric field that is sent keys the way the keyboard sends them.</summary>
@@ -128,11 +140,15 @@ Public Class ControlJobTests
         field.Text = "12.5"
         Assert.False(field.Takes("."c))
         Assert.True(field.Takes(ChrW(8)))
-        ' The minus key is swallowed and toggles a leading sign instead.
+        ' The minus key is swallowed and toggles a leading sign instead; the caret stays after the
+        ' digits, so the next one typed follows them.
+        field.SelectionStart = field.TextLength
         Assert.False(field.Takes("-"c))
-        Assert.Equal("-12.5", field.Text)
+        field.SelectedText = "0"
+        Assert.Equal("-12.50", field.Text)
         field.Takes("-"c)
-        Assert.Equal("12.5", field.Text)
+        field.SelectedText = "1"
+        Assert.Equal("12.501", field.Text)
     End Sub
 
     <Fact>
@@ -186,6 +202,70 @@ Public Class ControlJobTests
             End Sub))
 
         Assert.Equal("DateAdd(day, 30, [Due])", reminder.DataSource)
+    End Sub
+
+    <Fact>
+    Public Sub CalculatedFieldTakesOkOnlyWithWhatItsTypeNeeds()
+        Dim display As New Form
+        display.Controls.Add(Field(New CustomNumericFieldControl, CustomNumericFieldObject.CreateObject(), "Qty", "Quantity"))
+        display.Controls.Add(Field(New CustomDateFieldControl, CustomDateFieldObject.CreateObject(), "Due", "Due Date"))
+        Dim total As CustomCalculatedFieldObject = CustomCalculatedFieldObject.CreateObject()
+        Dim calculated As New CustomCalculatedFieldControl
+        display.Controls.Add(Field(calculated, total, "", "Total"))
+        Dim sum As CheckedListBox = Nothing
+
+        Drive(AddressOf calculated.ModifyProperties,
+            Upon("Calculated Field",
+                Sub(f)
+                    Dim type As ComboBox = Find(Of ComboBox)(f, "cmbCalculationType")
+                    type.SelectedIndex = 5
+                    Assert.False(Find(Of Button)(f, "btnOK").Enabled)
+                    Find(Of ComboBox)(f, "DateCalcDateField").SelectedItem = "Due Date"
+                    Assert.True(Find(Of Button)(f, "btnOK").Enabled)
+                    type.SelectedIndex = 4
+                    sum = Find(Of CheckedListBox)(f, "chkLBSumFields")
+                    sum.SetItemChecked(0, True)
+                End Sub),
+            Upon("Calculated Field",
+                Sub(f)
+                    ' A tick toggled without a change of selection rechecks OK too.
+                    Assert.True(Find(Of Button)(f, "btnOK").Enabled)
+                    sum.SetItemChecked(0, False)
+                End Sub),
+            Upon("Calculated Field",
+                Sub(f)
+                    Assert.False(Find(Of Button)(f, "btnOK").Enabled)
+                    Click(f, "btnCancel")
+                End Sub))
+        Assert.Equal("", total.DataSource)
+    End Sub
+
+    <Fact>
+    Public Sub LogoDialogTellsOfAFileThatIsNoImage()
+        Dim unreadable As String = IO.Path.Combine(IO.Path.GetTempPath(), "unreadable-logo.png")
+        IO.File.WriteAllText(unreadable, "not a picture")
+        Dim shown As New Bitmap(20, 20)
+        Dim logo As CustomLogoObject = Placed(CustomLogoObject.CreateObject(), 0, 0, 100, 50)
+        logo.BackgroundImage = shown
+        Dim element As New CustomLogoControl
+        element.InitializeWithObject(logo)
+
+        Drive(AddressOf element.ModifyProperties,
+            Upon("Logo Properties", Sub(f) Click(f, "btnSelectImage")),
+            Upon("Open",
+                Sub(f)
+                    All(Of ComboBox)(f).Single(Function(c) c.Text = "").Text = unreadable
+                    Dim open As Button = All(Of Button)(f).Single(Function(b) b.Text = "Open")
+                    f.BeginInvoke(New MethodInvoker(AddressOf open.PerformClick))
+                End Sub),
+            Upon("Unable to Open", Sub(f) f.Close()),
+            Upon("Logo Properties",
+                Sub(f)
+                    Assert.Same(shown, Find(Of PictureBox)(f, "pictPreview").Image)
+                    Click(f, "btnCancel")
+                End Sub))
+        IO.File.Delete(unreadable)
+        Assert.Same(shown, logo.BackgroundImage)
     End Sub
 
     <Fact>
