@@ -91,17 +91,17 @@ Friend Class CustomCalculatedFieldProperties
         HideGroupBoxes()
         lblInstructions.Visible = False
         Select Case cmbCalculationType.SelectedIndex
-            Case 0
+            Case CalculationType.MathFieldField
                 grpMathFieldField.Visible = True
-            Case 1
+            Case CalculationType.MathFieldValue
                 grpMathFieldValue.Visible = True
-            Case 2
+            Case CalculationType.CombineFieldField
                 grpConcatFieldField.Visible = True
-            Case 3
+            Case CalculationType.CombineFieldValue
                 grpConcatFieldValue.Visible = True
-            Case 4
+            Case CalculationType.SumNumericFields
                 grpSumNumericFields.Visible = True
-            Case 5
+            Case CalculationType.DateBeforeAfter
                 grpDateBeforeAfter.Visible = True
         End Select
     End Sub
@@ -509,7 +509,7 @@ Friend Class CustomCalculatedFieldProperties
         Dim TempOperator As String
 
         Select Case cmbCalculationType.SelectedIndex
-            Case 0 ' Math field / field
+            Case CalculationType.MathFieldField ' Math field / field
                 ' Convert labels back to field names.
                 FieldName1 = GetFieldNameFromFieldLabel(calcMathFieldField_Field1.Text)
                 FieldName2 = GetFieldNameFromFieldLabel(calcMathFieldField_Field2.Text)
@@ -531,7 +531,7 @@ Friend Class CustomCalculatedFieldProperties
                     End If
                 End With
 
-            Case 1 ' Math field / value
+            Case CalculationType.MathFieldValue ' Math field / value
                 ' Convert label back to field name.
                 FieldName1 = GetFieldNameFromFieldLabel(calcMathFieldValue_Field.Text)
                 ' Trimming keeps exactly one space on each side of the operator, the layout the
@@ -563,7 +563,7 @@ Friend Class CustomCalculatedFieldProperties
                     End If
                 End With
 
-            Case 2 ' Combine field / field 
+            Case CalculationType.CombineFieldField ' Combine field / field 
                 ' Note: This uses an " + " operator for combining the fields.
                 FieldName1 = GetFieldNameFromFieldLabel(calcCombineFieldField_Field1.Text)
                 FieldName2 = GetFieldNameFromFieldLabel(calcCombineFieldField_Field2.Text)
@@ -571,7 +571,7 @@ Friend Class CustomCalculatedFieldProperties
                 ' "it's" is saved as "[A] + 'it''s' + [B]".
                 mCustomCalculatedFieldObject.DataSource = FieldName1 & " + '" & Replace(calcCombineFieldField_Seperator.Text, "'", "''") & "' + " & FieldName2
 
-            Case 3 ' Combine field / value
+            Case CalculationType.CombineFieldValue ' Combine field / value
                 ' Note: This uses an " + " operator for combining the field and text string.
                 FieldName1 = GetFieldNameFromFieldLabel(calcCombineFieldValue_Field.Text)
                 FinalText = calcCombineFieldValue_Value.Text
@@ -582,7 +582,7 @@ Friend Class CustomCalculatedFieldProperties
                 Else
                     mCustomCalculatedFieldObject.DataSource = "'" & FinalText & "' + " & FieldName1
                 End If
-            Case 4 ' Sum numeric fields.
+            Case CalculationType.SumNumericFields ' Sum numeric fields.
                 FinalText = ""
                 For Each TempText As String In chkLBSumFields.CheckedItems
                     FinalText += GetFieldNameFromFieldLabel(TempText) & " + "
@@ -591,7 +591,7 @@ Friend Class CustomCalculatedFieldProperties
                 ' [B] + " becomes "[A] + [B] ".
                 FinalText = Mid(FinalText, 1, Len(FinalText) - 2)
                 mCustomCalculatedFieldObject.DataSource = FinalText
-            Case 5 ' Date before / after.
+            Case CalculationType.DateBeforeAfter ' Date before / after.
                 FieldName1 = GetFieldNameFromFieldLabel(DateCalcDateField.Text)
                 If UCase(DateCalcBeforeAfter.Text).Contains("BEFORE") Then
                     ' This writes, for example, "DateAdd(day, -14, [Due])".
@@ -683,34 +683,34 @@ Friend Class CustomCalculatedFieldProperties
         End If
 
         Select Case cmbCalculationType.SelectedIndex
-            Case 2 ' Combine fields.
+            Case CalculationType.CombineFieldField ' Combine fields.
                 If Len(calcCombineFieldField_Field1.Text) = 0 Or Len(calcCombineFieldField_Field2.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
-            Case 3 ' Combine fields and value.
+            Case CalculationType.CombineFieldValue ' Combine fields and value.
                 If Len(calcCombineFieldValue_Field.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
-            Case 0
+            Case CalculationType.MathFieldField
                 If Len(calcMathFieldField_Field1.Text) = 0 Or Len(calcMathFieldField_Field2.Text) = 0 Or Len(calcMathFieldField_Operator.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
-            Case 1
+            Case CalculationType.MathFieldValue
                 ' The value must be a number, as a reload takes the side that is not numeric as the
                 ' field.
                 If Len(calcMathFieldValue_Field.Text) = 0 Or Not IsNumeric(calcMathFieldValue_Value_New.Text) Or Len(calcMathFieldValue_Operator.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
-            Case 4
+            Case CalculationType.SumNumericFields
                 If chkLBSumFields.CheckedItems.Count = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
                 End If
-            Case 5
+            Case CalculationType.DateBeforeAfter
                 If Len(DateCalcDateField.Text) = 0 Then
                     btnOK.Enabled = False
                     Exit Sub
