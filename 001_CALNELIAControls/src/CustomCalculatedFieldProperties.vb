@@ -403,7 +403,7 @@ Friend Class CustomCalculatedFieldProperties
     Private Sub PopulateMathFieldValueGroupBox()
         Dim TempFieldName As String
         Dim TempLabelText As String
-        Dim OperatorText As String
+        Dim FieldText As String
         Dim MyDelinator As Int32
         Dim MyOperatorText As String
         Dim MyValue As String
@@ -434,18 +434,17 @@ Friend Class CustomCalculatedFieldProperties
         Dim MyNum As String
         If IsNumeric(MyValue) Then
             MyNum = MyValue
-            ' Whichever side is not numeric is the bracketed field. In this branch OperatorText
-            ' holds that field text, not the operator.
-            OperatorText = MySFValue
+            ' Whichever side is not numeric is the bracketed field.
+            FieldText = MySFValue
             rbtnMathFieldValue_ValueFirst.Checked = True
         Else
             MyNum = MySFValue
-            OperatorText = MyValue
+            FieldText = MyValue
             rbtnMathFieldValue_FieldFirst.Checked = True
         End If
 
         ' We currently only use math with fields so it will always start with "["
-        TempFieldName = Mid(OperatorText, 2, Len(OperatorText) - 2)
+        TempFieldName = Mid(FieldText, 2, Len(FieldText) - 2)
 
         ' Convert the field name to a label.
         TempLabelText = GetFieldLabelFromFieldName(TempFieldName)

@@ -81,16 +81,16 @@ Namespace CALNELIA.Controls
 
     Public Sub ModifyProperties() Implements ICustomControl.ModifyProperties
 
-        Dim CustomObject As CustomDateFieldProperties = New CustomDateFieldProperties(CType(Me.Tag, CALNELIA.Lib.Display.CustomDateFieldObject))
-        CustomObject.ShowDialog()
+        Dim PropertiesForm As CustomDateFieldProperties = New CustomDateFieldProperties(CType(Me.Tag, CALNELIA.Lib.Display.CustomDateFieldObject))
+        PropertiesForm.ShowDialog()
 
         ' Only OK reapplies the edited object and tells the host. A cancelled dialog leaves the
         ' control as it was.
-        If CustomObject.DialogResult = System.Windows.Forms.DialogResult.OK Then
+        If PropertiesForm.DialogResult = System.Windows.Forms.DialogResult.OK Then
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
-        CustomObject.Dispose()
+        PropertiesForm.Dispose()
 
     End Sub
 

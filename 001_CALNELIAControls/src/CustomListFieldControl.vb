@@ -80,7 +80,7 @@ Public Class CustomListFieldControl
         End Get
     End Property
 
-    Private Sub CustomTextField_Move(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Move
+    Private Sub CustomListField_Move(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Move
         Me.mCommonHandler.HandleMove(CType(Me, Control))
     End Sub
 

@@ -72,14 +72,14 @@ Friend Class CustomPictureFieldProperties
     End Property
     
     Private Sub btnPromptFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPromptFont.Click
-        Dim TheFont As New System.Windows.Forms.FontDialog
+        Dim MyDialog As New System.Windows.Forms.FontDialog
 
-        TheFont.Font = lblFontPromptSample.Font
-        TheFont.ShowDialog()
+        MyDialog.Font = lblFontPromptSample.Font
+        MyDialog.ShowDialog()
 
-        If Not IsNothing(TheFont.Font) Then
-            lblFontPromptSample.Font = TheFont.Font
-            lblFontPromptSample.Text = TheFont.Font.Name
+        If Not IsNothing(MyDialog.Font) Then
+            lblFontPromptSample.Font = MyDialog.Font
+            lblFontPromptSample.Text = MyDialog.Font.Name
         End If
 
     End Sub

@@ -68,15 +68,15 @@ Public Class CustomStringDisplayControl
     End Sub
 
     Public Sub ModifyProperties() Implements ICustomControl.ModifyProperties
-        Dim listProp As New CustomStringDisplayProperties(Me.Tag)
-        listProp.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
-        listProp.ShowDialog()
+        Dim PropertiesBox As New CustomStringDisplayProperties(Me.Tag)
+        PropertiesBox.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
+        PropertiesBox.ShowDialog()
         ' The control is re-read and the parent refreshed only when the dialog closes with OK.
-        If listProp.DialogResult = DialogResult.OK Then
+        If PropertiesBox.DialogResult = DialogResult.OK Then
             Me.Refresh()
             RaiseEvent RefreshParent(Me, New System.EventArgs)
         End If
-        listProp.Dispose()
+        PropertiesBox.Dispose()
     End Sub
 
     Public Overrides Sub Refresh()
