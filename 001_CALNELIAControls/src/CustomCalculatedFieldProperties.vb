@@ -505,7 +505,6 @@ Friend Class CustomCalculatedFieldProperties
         Dim FieldName1 As String
         Dim FieldName2 As String
         Dim FinalText As String
-        Dim TempOperator As String
 
         Select Case cmbCalculationType.SelectedIndex
             Case CalculationType.MathFieldField ' Math field / field
@@ -596,11 +595,9 @@ Friend Class CustomCalculatedFieldProperties
                     ' This writes, for example, "DateAdd(day, -14, [Due])".
                     ' PopulateDateBeforeAfterGroupBox reads it back by the brackets and the second
                     ' comma.
-                    TempOperator = "DateAdd(day, -" & DateCalcDaysSpin.Value.ToString & ", " & FieldName1 & ")"
-                    mCustomCalculatedFieldObject.DataSource = TempOperator
+                    mCustomCalculatedFieldObject.DataSource = "DateAdd(day, -" & DateCalcDaysSpin.Value.ToString & ", " & FieldName1 & ")"
                 Else
-                    TempOperator = "DateAdd(day, " & DateCalcDaysSpin.Value.ToString & ", " & FieldName1 & ")"
-                    mCustomCalculatedFieldObject.DataSource = TempOperator
+                    mCustomCalculatedFieldObject.DataSource = "DateAdd(day, " & DateCalcDaysSpin.Value.ToString & ", " & FieldName1 & ")"
                 End If
         End Select
 

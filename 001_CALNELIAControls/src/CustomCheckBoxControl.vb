@@ -45,7 +45,7 @@ Namespace CALNELIA.Controls
             Checked = .CheckedDefault
             Font = .PromptFont
 
-            Text = (CType(CustomObject, CustomCheckBoxObject)).Text
+            Text = .Text
         End With
 
     End Sub

@@ -75,7 +75,7 @@ Namespace CALNELIA.Controls
     Private Sub CustomDateField_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move
 
         'This Handles the case when control is moved by dragging
-        mCommonHandler.HandleMove(DirectCast(Me, Control))
+        mCommonHandler.HandleMove(Me)
 
     End Sub
 

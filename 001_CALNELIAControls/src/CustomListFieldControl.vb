@@ -81,7 +81,7 @@ Public Class CustomListFieldControl
     End Property
 
     Private Sub CustomListField_Move(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Move
-        Me.mCommonHandler.HandleMove(CType(Me, Control))
+        Me.mCommonHandler.HandleMove(Me)
     End Sub
 
     Public Sub ModifyProperties() Implements ICustomControl.ModifyProperties
