@@ -23,7 +23,7 @@ Public Class CustomNumericFieldControl
     Public Sub InitializeWithObject(ByVal CustomObject As [Lib].ControlBase) Implements ICustomControl.InitializeWithObject
         Me.Tag = CustomObject
         ' Tag must hold a CustomStringDisplayObject, or this cast throws an InvalidCastException.
-        MCustomObject = CType(CustomObject, [Lib].Display.CustomStringDisplayObject)
+        mCustomObject = CType(CustomObject, [Lib].Display.CustomStringDisplayObject)
         With CustomObject
             Me.Width = .WidthSize
             Me.Height = .HeightSize
@@ -31,8 +31,8 @@ Public Class CustomNumericFieldControl
             Me.Location = New Point(.LeftLocation, .TopLocation)
             Me.Visible = .IsVisible
         End With
-        Me.Font = MCustomObject.TextFieldFont
-        Me.Text = MCustomObject.LabelText
+        Me.Font = mCustomObject.TextFieldFont
+        Me.Text = mCustomObject.LabelText
     End Sub
 
     Private Sub CustomNumericField_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
@@ -55,7 +55,7 @@ Public Class CustomNumericFieldControl
             If Asc(e.KeyChar) = 45 Then
                 Dim Caret As Integer = Me.SelectionStart
                 If Not Me.Text.StartsWith("-", StringComparison.Ordinal) Then
-                    Me.Text = "-" & Me.text
+                    Me.Text = "-" & Me.Text
                     Me.SelectionStart = Caret + 1
                 Else
                     ' Drops only the leading sign, e.g. "-12" becomes "12".
@@ -145,8 +145,8 @@ Public Class CustomNumericFieldControl
     End Property
 
     Private Sub ICustomControl_PopulateTagWithNewObject() Implements ICustomControl.PopulateTagWithNewObject
-        MCustomObject = [Lib].Display.CustomNumericFieldObject.CreateObject()
-        With MCustomObject
+        mCustomObject = [Lib].Display.CustomNumericFieldObject.CreateObject()
+        With mCustomObject
             .WidthSize = Me.Width
             .HeightSize = Me.Height
             .TopLocation = Me.Top
@@ -154,7 +154,7 @@ Public Class CustomNumericFieldControl
             .LabelText = Me.Text
         End With
         ' Tag must be set before ModifyProperties, which builds the dialog from Tag.
-        Me.Tag = MCustomObject
+        Me.Tag = mCustomObject
         ModifyProperties()
     End Sub
 End Class
