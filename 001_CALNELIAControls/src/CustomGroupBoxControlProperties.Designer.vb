@@ -21,7 +21,7 @@ Partial Class CustomGroupBoxControlProperties
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.grpSetTitle = New System.Windows.Forms.GroupBox
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblBoxText = New System.Windows.Forms.Label
         Me.lblEmptyOKMessage = New System.Windows.Forms.Label
         Me.lblFontSample = New System.Windows.Forms.Label
         Me.lblFont = New System.Windows.Forms.Label
@@ -35,7 +35,7 @@ Partial Class CustomGroupBoxControlProperties
         '
         'grpSetTitle
         '
-        Me.grpSetTitle.Controls.Add(Me.Label1)
+        Me.grpSetTitle.Controls.Add(Me.lblBoxText)
         Me.grpSetTitle.Controls.Add(Me.lblEmptyOKMessage)
         Me.grpSetTitle.Controls.Add(Me.lblFontSample)
         Me.grpSetTitle.Controls.Add(Me.lblFont)
@@ -48,14 +48,14 @@ Partial Class CustomGroupBoxControlProperties
         Me.grpSetTitle.TabStop = False
         Me.grpSetTitle.Text = "Box Text"
         '
-        'Label1
+        'lblBoxText
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(14, 32)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(49, 13)
-        Me.Label1.TabIndex = 0
-        Me.Label1.Text = "Box Text"
+        Me.lblBoxText.AutoSize = True
+        Me.lblBoxText.Location = New System.Drawing.Point(14, 32)
+        Me.lblBoxText.Name = "lblBoxText"
+        Me.lblBoxText.Size = New System.Drawing.Size(49, 13)
+        Me.lblBoxText.TabIndex = 0
+        Me.lblBoxText.Text = "Box Text"
         '
         'lblEmptyOKMessage
         '
@@ -153,7 +153,7 @@ Partial Class CustomGroupBoxControlProperties
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents lblEmptyOKMessage As System.Windows.Forms.Label
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblBoxText As System.Windows.Forms.Label
     Friend WithEvents ContextHelp As System.Windows.Forms.HelpProvider
 End Class
 End Namespace
