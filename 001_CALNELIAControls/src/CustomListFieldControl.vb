@@ -80,8 +80,8 @@ Public Class CustomListFieldControl
         End Get
     End Property
 
-    Private Sub CustomTextField_Move(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Move
-        Me.mCommonHandler.HandleMove(CType(Me, Control))
+    Private Sub CustomListField_Move(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Move
+        Me.mCommonHandler.HandleMove(Me)
     End Sub
 
     Public Sub ModifyProperties() Implements ICustomControl.ModifyProperties
