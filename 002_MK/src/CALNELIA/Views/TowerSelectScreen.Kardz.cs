@@ -24,7 +24,7 @@ namespace CALNELIA.Views
         /// Set once the player has been asked whether the kardz chosen will do; the question is
         /// not asked again until the choice changes.
         /// </summary>
-        private bool gk;
+        private bool _hasAskedToContinue;
 
         private Texture2D selectionTexture;
         private Texture2D xButtonTexture;
@@ -155,7 +155,7 @@ namespace CALNELIA.Views
             available.TimesSelected++;
             TowerManager.AvailableCards[index] = available;
             available.TheCard.Choose(gameTime);
-            gk = false;
+            _hasAskedToContinue = false;
             return true;
         }
 
@@ -177,7 +177,7 @@ namespace CALNELIA.Views
             availableCards[availableIndex].IsChosen = entry.TimesSelected > 0;
             selectedChosenCard = chosenCards.Count == 0 ? -1 : Math.Min(index, chosenCards.Count - 1);
             hasFocusChosenCard = Math.Max(0, selectedChosenCard);
-            gk = false;
+            _hasAskedToContinue = false;
         }
 
         /// <summary>
@@ -193,10 +193,10 @@ namespace CALNELIA.Views
                 message = _MSG_MISSING_TAP;
             else if (chosenCards.Count < _maxSlots)
                 message = _MSG_SLOTS_AVAILABLE;
-            if (message == null || gk)
+            if (message == null || _hasAskedToContinue)
                 return true;
 
-            gk = true;
+            _hasAskedToContinue = true;
             MessagePopup confirm = new MessagePopup(message);
             confirm.Accepted += ConfirmContinueAccepted;
             ScreenManager.AddScreen(confirm);

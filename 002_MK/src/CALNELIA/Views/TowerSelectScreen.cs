@@ -178,7 +178,7 @@ namespace CALNELIA.Views
         {
             // The session is reset and a new one started before the screen changes, so the main
             // menu opens on a fresh session.
-            gk = false;
+            _hasAskedToContinue = false;
             SessionManager.CurrentSession.ResetSession();
             SessionManager.StartNewSession(ScreenManager);
             ReturnToMainMenu();
