@@ -42,7 +42,7 @@ namespace CALNELIA.Common
         {
         }
 
-        #region Serializa.s
+        #region Serialization
 
         public void Save(XmlWriter xmlWriter)
         {

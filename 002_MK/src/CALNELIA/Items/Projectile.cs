@@ -296,7 +296,7 @@ namespace CALNELIA.Items
 
 
         #endregion
-        #region Serializa.s
+        #region Serialization
 
         /// <summary>
         /// Only a GameCharacter can be set here, though Target is typed as Object.

@@ -96,7 +96,7 @@ namespace CALNELIA.Items
             base.Resume();
         }
         #endregion
-        #region Serializa.s
+        #region Serialization
         public override void Load(BinaryReader reader)
         {
             base.Load(reader);

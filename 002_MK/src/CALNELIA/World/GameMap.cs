@@ -64,7 +64,7 @@ namespace CALNELIA.World
         }
         #endregion
         
-        #region Serializa.s
+        #region Serialization
         public void Resume()
         {
         }
