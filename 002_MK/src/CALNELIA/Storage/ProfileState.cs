@@ -17,7 +17,7 @@ namespace CALNELIA.Storage
         /// <summary>
         /// Save resets this to the same version string it writes into the stream.
         /// </summary>
-        public string _dataVersion = "1.0.0.22";
+        public string _dataVersion = StorageVersion.CURRENT_DATA_VERSION;
 
         private bool _isDirty = false;
         private DateTime _fileSavedDate;
@@ -119,8 +119,8 @@ namespace CALNELIA.Storage
         /// </summary>
         public void Save(System.IO.BinaryWriter writer)
         {
-            writer.Write("DataVersion1.0.0.22");
-            _dataVersion = "1.0.0.22";
+            writer.Write(StorageVersion.PREFIX_DATA_VERSION + StorageVersion.CURRENT_DATA_VERSION);
+            _dataVersion = StorageVersion.CURRENT_DATA_VERSION;
             writer.Write(_sessionFileName);
             // The round-trip text keeps the date and the time, which Load parses back.
             writer.Write(_fileSavedDate.ToString("o"));
