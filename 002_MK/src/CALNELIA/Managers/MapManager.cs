@@ -202,8 +202,6 @@ namespace CALNELIA.Managers
 
         public static void Update(GameTime gameTime)
         {
-            // Computed here, but only gameTime is passed on to updateBackground.
-            double elapsedGameTime = (double)gameTime.ElapsedGameTime.TotalMilliseconds;
             //Reduce the time it should take for background and foreground animations
             updateBackground(gameTime);
         }
