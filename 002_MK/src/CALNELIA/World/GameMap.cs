@@ -43,7 +43,7 @@ namespace CALNELIA.World
         /// Returns _mapData, which is not assigned in this file.
         /// </summary>
         public Map MapData { get { return _mapData; } }
-        public MapOrientation Orienatation { get { return _orientation; } }
+        public MapOrientation Orientation { get { return _orientation; } }
 
         public Point ScaledTileSize { get { return _scaledtileSize; } set { _scaledtileSize = value; } }
         public Point ScaledGameTileSize { get { return _scaledGameTileSize; } set { _scaledGameTileSize = value; } }
