@@ -58,7 +58,7 @@ namespace MK.Views
             musicVolumeEntry = new MenuEntry("");
             musicVolumeEntry.Selected += MusicVolumeEntrySelected;
             soundFXVolumeEntry = new MenuEntry("");
-            soundFXVolumeEntry.Selected += SourceFXVolumeEntrySelected;
+            soundFXVolumeEntry.Selected += SoundFXVolumeEntrySelected;
             fullScreenEntry = new MenuEntry("");
             fullScreenEntry.Selected += FullScreenEntrySelected;
             fullScreenId = 2;
@@ -165,7 +165,7 @@ namespace MK.Views
             updateEntryTexts();
         }
 
-        private void SourceFXVolumeEntrySelected(object sender, EventArgs e)
+        private void SoundFXVolumeEntrySelected(object sender, EventArgs e)
         {
             _isSoundFXSelected = true;
             updateEntryTexts();

@@ -40,7 +40,7 @@ namespace MK.Views
             musicVolumeEntry = new MenuEntry("");
             musicVolumeEntry.Selected += MusicVolumeEntrySelected;
             soundFXVolumeEntry = new MenuEntry("");
-            soundFXVolumeEntry.Selected += SourceFXVolumeEntrySelected;
+            soundFXVolumeEntry.Selected += SoundFXVolumeEntrySelected;
             fullScreenEntry = new MenuEntry("");
             fullScreenEntry.Selected += FullscreenEntrySelected;
             MenuEntry mainMenuEntry = new MenuEntry("Main Menu");

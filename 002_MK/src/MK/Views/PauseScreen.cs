@@ -99,7 +99,7 @@ namespace MK.Views
             updateEntryTexts();
         }
 
-        private void SourceFXVolumeEntrySelected(object sender, EventArgs e)
+        private void SoundFXVolumeEntrySelected(object sender, EventArgs e)
         {
             _isSoundFXSelected = true;
             updateEntryTexts();
