@@ -147,8 +147,7 @@ namespace MK.Views
         /// </summary>
         protected void OnCancel()
         {
-            String message = string.Empty;
-            CLOSE_MESSAGE = message;
+            CLOSE_MESSAGE = string.Empty;
             ContinueButtonSelected(this, EventArgs.Empty);
         }
 
