@@ -145,8 +145,8 @@ namespace RALLARIO.Common.Define.Content
 					if (value1.MaxCombineValue > 0 || value2.MaxCombineValue > 0)
 					{
 						// choose the minimum of that combined value and the maximum combine value
-						int value = Math.Max(value1.MaxCombineValue, value2.MaxCombineValue);
-						result.RemainingValue = (value1.RemainingValue + value2.RemainingValue) < value ? (value1.RemainingValue + value2.RemainingValue) : value;
+						int maxCombineValue = Math.Max(value1.MaxCombineValue, value2.MaxCombineValue);
+						result.RemainingValue = (value1.RemainingValue + value2.RemainingValue) < maxCombineValue ? (value1.RemainingValue + value2.RemainingValue) : maxCombineValue;
 					}
 					else
 					{

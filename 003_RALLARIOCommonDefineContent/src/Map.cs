@@ -134,18 +134,18 @@ namespace RALLARIO.Common.Define.Content
           SpawnPoint rv = null;
           List<SpawnPoint> validPoints = new List<SpawnPoint>();
           spawnMapPositions.ForEach(item => {
-            bool inQualified = false;
+            bool isUsedUp = false;
             if(item.MaxTimesUsed != null)
             {
-              int min = item.MaxTimesUsed.GenerateValue(null);
+              int maxTimesUsed = item.MaxTimesUsed.GenerateValue(null);
               if(item.MaxTimesUsed.IsPinnable) item.MaxTimesUsed .Pin();
               // A point drops out once TimesUsed reaches the generated cap. Drop points only drop
               // out when the count is strictly greater.
-              if(item.TimesUsed >= min) inQualified = true;
+              if(item.TimesUsed >= maxTimesUsed) isUsedUp = true;
             }
 
             bool isQualified = false;
-            if(!inQualified)
+            if(!isUsedUp)
             { 
               // With no qualifiers, any asset is allowed. Otherwise one matching qualifier is
               // enough. An empty or null asset name matches only None qualifiers. Include and
@@ -433,10 +433,10 @@ namespace RALLARIO.Common.Define.Content
           {return Rectangle.Empty;}
           try
           {
-            int normalizer = GetNonInteractiveLayerValue(mapPosition);
+            int layerValue = GetNonInteractiveLayerValue(mapPosition);
             // Values here are used without the -1 offset, and only positive values draw. Sheet
             // tile 0 therefore cannot appear on this layer.
-            if(normalizer > 0) rv = new Rectangle((normalizer % tilesPerRow) * tileSize.X , (normalizer / tilesPerRow) * tileSize.Y , tileSize.X, tileSize.Y);
+            if(layerValue > 0) rv = new Rectangle((layerValue % tilesPerRow) * tileSize.X , (layerValue / tilesPerRow) * tileSize.Y , tileSize.X, tileSize.Y);
           }
           catch(Exception) {}
           return rv;
