@@ -134,7 +134,7 @@ namespace RALLARIO.Common.Define.Content
 
 			result = new Vector3(distanceInXYZ.X / steps, distanceInXYZ.Y / steps, distanceInXYZ.Z / steps);
 
-			Vector3.SmoothStep(new Vector3(this.startCoordinate.X, this.startCoordinate.Y, this.startCoordinate.Z), new Vector3(this.endCoordinate.X, this.endCoordinate.Y, this.endCoordinate.Z), (float)steps);
+			Vector3.SmoothStep(new Vector3(this.startCoordinate.X, this.startCoordinate.Y, this.startCoordinate.Z), new Vector3(this.endCoordinate.X, this.endCoordinate.Y, this.endCoordinate.Z), steps);
 
 			return result;
 		}

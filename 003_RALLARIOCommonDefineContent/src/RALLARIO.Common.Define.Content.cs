@@ -393,7 +393,7 @@ namespace RALLARIO.Common.Define.Content {
                 // Reads the base fields into this same instance first: ContentName, then Count.
                 // MapPosition and Direction follow. This order must match the order the content
                 // writer used, or every later field is read from the wrong bytes.
-                input.ReadRawObject<ContentEntry<T>>((ContentEntry<T>)entry);
+                input.ReadRawObject<ContentEntry<T>>(entry);
                 entry.MapPosition = input.ReadObject<Point>();
                 // Direction is stored as a plain Int32 and cast back to the enum, so its numeric
                 // values must match those that were written.
@@ -433,7 +433,7 @@ namespace RALLARIO.Common.Define.Content {
                 }
                 // Reads all MapEntry fields into this instance, then MapContentName last. The
                 // order must mirror the writer, as in MapEntryReader.
-                input.ReadRawObject<MapEntry<T>>((MapEntry<T>)entry);
+                input.ReadRawObject<MapEntry<T>>(entry);
                 entry.MapContentName = input.ReadString();
                 return entry;
             }
