@@ -446,7 +446,6 @@ namespace RALLARIO.Common.Define.Content
                     description.Length - previousIndex > maximumCharactersPerLine && lineIndex < maximumLines;
                     lineIndex++)
                 {
-                    int index = description.IndexOf(' ', 0);
                     int searchIndex = previousIndex;
                     int lineLimit = (lineIndex == 0 ? 0 : previousIndex + 1) + maximumCharactersPerLine;
 

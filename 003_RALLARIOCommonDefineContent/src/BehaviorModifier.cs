@@ -184,10 +184,9 @@ namespace RALLARIO.Common.Define.Content
         /// </summary>
         public BehaviorStatistic GenerateModified(Random random)
         {
-            Random _random = random;
-            if (_random == null) _random = new Random();
+            if (random == null) random = new Random();
 
-            BehaviorStatistic statistic = new BehaviorStatistic(behaviorModifierType, ModifyRange.GenerateValue(_random));
+            BehaviorStatistic statistic = new BehaviorStatistic(behaviorModifierType, ModifyRange.GenerateValue(random));
             return statistic;
         }
 

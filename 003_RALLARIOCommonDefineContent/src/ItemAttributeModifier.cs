@@ -33,9 +33,8 @@ namespace RALLARIO.Common.Define.Content
 		/// </summary>
 		public ItemAttribute GenerateModified(Random random)
 		{
-			Random randomNumber = random;
-			if(randomNumber == null) randomNumber = new Random();
-			ItemAttribute rv = new ItemAttribute(AttributeType,ModifyRange.GenerateValue(randomNumber));
+			if(random == null) random = new Random();
+			ItemAttribute rv = new ItemAttribute(AttributeType,ModifyRange.GenerateValue(random));
 			return rv;
 		}
 		public override string ToString ()
