@@ -344,7 +344,7 @@ namespace RALLARIO.Common.Define.Content
         }
 
         /// <summary>
-        /// Read-only, and never serialized. Nothing shown here assigns it, so DrawIcon draws
+        /// Read-only, and never serialized. Nothing in this class assigns it, so DrawIcon draws
         /// nothing until it is set.
         /// </summary>
         [ContentSerializerIgnore]

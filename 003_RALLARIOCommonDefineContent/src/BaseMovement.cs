@@ -15,8 +15,8 @@ namespace RALLARIO.Common.Define.Content
         protected int endDelay;
 
         /// <summary>
-        /// The shown code gives no time unit for these delays, so the playing code decides how they
-        /// are read.
+        /// No time unit is given for these delays here, so the playing code decides how they are
+        /// read.
         /// </summary>
         public int StartDelay { get { return startDelay; } set { startDelay = value; } }
         public int EndDelay { get { return endDelay; } set { endDelay = value; } }

@@ -51,8 +51,8 @@ namespace RALLARIO.Common.Define.Content
 
 
         /// <summary>
-        /// Optional. When content leaves it out, it keeps its default value, and GenerateModified
-        /// then draws from that default.
+        /// Optional. When content leaves it out, it stays null, and GenerateModified then has no
+        /// range to draw from.
         /// </summary>
         [ContentSerializer(Optional = true)]
         public Int32Range ModifyRange;

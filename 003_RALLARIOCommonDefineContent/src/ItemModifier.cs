@@ -22,8 +22,8 @@ namespace RALLARIO.Common.Define.Content
 		private ItemModifier.ItemModifierTrigger trigger = ItemModifier.ItemModifierTrigger.None;
 
 		/// <summary>
-		/// ModifyRange and Frequency have no initializer, unlike the other ranges, so they hold
-		/// whatever default Int32Range gives until content or the Min/Max properties set them.
+		/// ModifyRange and Frequency have no initializer, unlike the other ranges, so they stay null
+		/// until content or code assigns them, and their Min/Max properties need them assigned.
 		/// </summary>
 		[ContentSerializer(Optional = true)]
 		public Int32Range ModifyRange;

@@ -1,7 +1,7 @@
 namespace RALLARIO.Common.Define.Content.Items
 {
     /// <summary>
-    /// Holds no members and defines nothing used elsewhere in these files.
+    /// Empty placeholder type that gives this namespace a member.
     /// </summary>
     public class Stub
     {
