@@ -344,7 +344,7 @@ namespace RALLARIO.Common.Define.Content
         }
 
         /// <summary>
-        /// Read-only, and never serialized. Nothing shown here assigns it, so DrawIcon draws
+        /// Read-only, and never serialized. Nothing in this class assigns it, so DrawIcon draws
         /// nothing until it is set.
         /// </summary>
         [ContentSerializerIgnore]
@@ -446,7 +446,6 @@ namespace RALLARIO.Common.Define.Content
                     description.Length - previousIndex > maximumCharactersPerLine && lineIndex < maximumLines;
                     lineIndex++)
                 {
-                    int index = description.IndexOf(' ', 0);
                     int searchIndex = previousIndex;
                     int lineLimit = (lineIndex == 0 ? 0 : previousIndex + 1) + maximumCharactersPerLine;
 
