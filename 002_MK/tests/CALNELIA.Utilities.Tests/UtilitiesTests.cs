@@ -101,7 +101,7 @@ namespace CALNELIA.Utilities.Tests {
 
         const string Html = "<html><head><title>Hello</title></head><body><p>1</p><p>2</p></body></html>";
 
-        // Jobs
+        // What the utilities do
 
         [Fact]
         public void GZipCompressesAFileBesideIt() {
@@ -247,7 +247,7 @@ namespace CALNELIA.Utilities.Tests {
             }
         }
 
-        // Slips mended
+        // Faults mended
 
         [Fact]
         public void SecondGetOnAShorterPageGivesThatPageAlone() {
