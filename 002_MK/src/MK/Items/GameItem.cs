@@ -55,7 +55,7 @@ namespace MK.Items
         protected bool isComplete;
         protected bool isAutomated;
         protected bool _isGliding;
-        protected bool hm;
+        protected bool isInUse;
         /// <summary>
         /// Set when the item is done and its manager may remove it.
         /// </summary>
@@ -371,7 +371,7 @@ namespace MK.Items
             writer.Write(isComplete);
             writer.Write(isAutomated);
             writer.Write(_isGliding);
-            writer.Write(hm);
+            writer.Write(isInUse);
             writer.Write(_canTerm);
             writer.Write(effectiveTargetDistance);
             writer.Write(statistics.Count);
@@ -409,7 +409,7 @@ namespace MK.Items
             isComplete = reader.ReadBoolean();
             isAutomated = reader.ReadBoolean();
             _isGliding = reader.ReadBoolean();
-            hm = reader.ReadBoolean();
+            isInUse = reader.ReadBoolean();
             _canTerm = reader.ReadBoolean();
             effectiveTargetDistance = reader.ReadInt32();
             statistics.Clear();

@@ -41,7 +41,7 @@ namespace MK.Items
             // draw sprite.
             base.Init();
             drawSprite = usingSprite;
-            hm = true;
+            isInUse = true;
         }
 
         /// <summary>
