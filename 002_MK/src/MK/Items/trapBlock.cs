@@ -66,7 +66,7 @@ namespace MK.Items
 		#region Game Logic
 
 		/// <summary>
-		/// Lowers maximum health by 1000, stops capturing and flags the trap for termination.
+		/// Lowers Durability by 1000, stops capturing and flags the trap for termination.
 		/// </summary>
 		public void SelfDestruct(GameTime gameTime)
 		{

@@ -317,7 +317,7 @@ namespace MK.Managers
         /// </summary>
         public static bool IsComplete
         {
-            // Starts false, and only End sets it true in the code shown here.
+            // Starts false; End, or the end of the last step, sets it true.
             get { return _isComplete; }
         }
 

@@ -15,7 +15,7 @@ namespace MK.Storage
     {
         #region Properties
         /// <summary>
-        /// Public and not checked here; presumably compared on load, with a mismatch reported by
+        /// Public; Load compares it with the current data version, a mismatch reported by
         /// InvalidDataVersionException.
         /// </summary>
         public string _dataVersion;
